@@ -475,9 +475,9 @@ Module Common
         End If
     End Sub
     Public Function GetDPIX() As Integer
-        Dim cst As IntPtr = Common.GetDC(IntPtr.Zero)
-        Dim dpi As Integer = GetDeviceCaps(cst, 88)
-        Common.ReleaseDC(IntPtr.Zero, cst)
+        Dim cst As Graphics = Graphics.FromHwnd(IntPtr.Zero)
+        Dim dpi As Integer = cst.DpiX
+        cst.Dispose()
         Return CInt(dpi / 96 * 100)
     End Function
     Public Function GetDPIY() As Integer

@@ -24,7 +24,7 @@ Public Class FormMeeting
     Public tbl_updatedate(max_entry) As String
     Public tbl_linkid(max_entry) As String
     Dim regkey As RegistryKey
-    Dim keyname As String = "SOFTWARE\System Technology i\telnoNor Viewer Studio"
+    Dim keyname As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
     Dim target_path As String
     Dim server_Url As String = ""
     Dim server_Version As String = ""
@@ -143,7 +143,7 @@ Public Class FormMeeting
         End If
 
         '
-        keystr = "SOFTWARE\System Melveno Co.,Ltd.\telnoNor Viewer Studio"
+        keystr = "SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio"
         reg_home = Registry.LocalMachine.OpenSubKey(keystr, False)
         If reg_home IsNot Nothing Then
             telnonor_path = CStr(reg_home.GetValue("Path", ""))
@@ -155,7 +155,7 @@ Public Class FormMeeting
             reg_home.Close()
         Else
             If Environment.Is64BitOperatingSystem = True Then
-                keystr = "SOFTWARE\Wow6432Node\System Melveno Co.,Ltd.\telnoNor Viewer Studio"
+                keystr = "SOFTWARE\Wow6432Node\PririLix Co.,Ltd.\telnoNor Viewer Studio"
                 rk = Registry.LocalMachine.OpenSubKey(keystr, False)
 
                 If rk IsNot Nothing Then

@@ -46,7 +46,7 @@ Public Class FormUsers
             server_pass = regkey.GetValue("Pass", "")
             ' Only a stored password is decrypted; an empty one is sent as empty.
             If server_pass <> "" Then
-                server_pass = Common.DecryptString(server_pass, "DECRYPTION_KEY_PLACEHOLDER")
+                server_pass = Common.DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
         End If

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 
 Module Main
     Private regkey As RegistryKey
-    Private keyname As String = "SOFTWARE\System Technology i\telnoNor Viewer Studio"
+    Private keyname As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
 
     <STAThread()>
     Public Sub Main()

@@ -1,0 +1,15 @@
+' Replacement stand-in for DevComponents DotNetBar over WinForms: a selected appointment as the
+' Month view of a CalendarView shows it.
+Imports DevComponents.Schedule.Model
+
+Namespace DevComponents.DotNetBar.Schedule
+
+    Public Class AppointmentMonthView
+        Inherits AppointmentWeekDayView
+
+        Friend Sub New(appointment As Appointment)
+            MyBase.New(appointment)
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,82 @@
+Imports Microsoft.Win32
+Imports Xunit
+Imports velsaRix
+
+''' <summary>
+''' The meeting program's starts, through its own Main, and the options form that the first
+''' start opens.
+''' </summary>
+Public Class MeetingProgramTests
+    Private Const keyname As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
+    Private ReadOnly target As String = IO.Path.Combine(IO.Path.GetTempPath(), "meeting-target")
+
+    Public Sub New()
+        Registry.CurrentUser.DeleteSubKeyTree(keyname, False)
+        IO.Directory.CreateDirectory(target)
+        ThisAddIn.oServer = ""
+    End Sub
+
+    Private Shared Sub StartProgram()
+        GetType(FormOption).Assembly.EntryPoint.Invoke(Nothing, Nothing)
+    End Sub
+
+    Private Function FillOptions(user As String, pass As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Dim frm = DirectCast(f, FormOption)
+                   frm.TextBox_UserID.Text = user
+                   frm.TextBox_Pass.Text = pass
+                   frm.TextBox_URL.Text = "http://127.0.0.1:9/ivserver3"
+                   frm.TextBox_Target.Text = target
+                   frm.Button_Ok.PerformClick()
+                   Return False
+               End Function
+    End Function
+
+    <Fact>
+    Public Sub FirstStartOpensOptionsAndSavedSettingsOpenTheMeetingForm()
+        Dim first As New UiRunner
+        first.Run(AddressOf StartProgram, FillOptions("teacher", "secret"))
+        Assert.Equal({"FormOption"}, first.Forms)
+        Assert.Empty(first.Messages)
+
+        Using key = Registry.CurrentUser.OpenSubKey(keyname)
+            Assert.Equal("teacher", key.GetValue("User"))
+            Assert.NotEqual("secret", key.GetValue("Pass"))
+            Assert.Equal("secret", Common.DecryptString(CStr(key.GetValue("Pass")), "23iStudy45"))
+            Assert.Equal(target & "\", key.GetValue("Target"))
+            Assert.Equal("0", key.GetValue("AutoSearch"))
+        End Using
+
+        ' No server answers at that address: the meeting form's Load says so and the program ends.
+        Dim second As New UiRunner
+        second.Run(AddressOf StartProgram)
+        Assert.DoesNotContain("FormOption", second.Forms)
+        Assert.Contains(second.Messages, Function(m) m.StartsWith(velsaRix.My.Resources.MSG_SEND_ERROR2.Split("{"c)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsRefuseAnEmptyPasswordAndSaveNothing()
+        Dim ui As New UiRunner
+        ui.Run(AddressOf StartProgram, FillOptions("teacher", ""))
+        Assert.Equal({velsaRix.My.Resources.MSG_FormOption_MSG2}, ui.Messages)
+        Assert.Null(Registry.CurrentUser.OpenSubKey(keyname))
+    End Sub
+
+    <Fact>
+    Public Sub OptionsRefuseAMissingTargetFolder()
+        Dim ui As New UiRunner
+        ui.Run(Sub()
+                   Dim frm As New FormOption
+                   frm.TextBox_UserID.Text = "teacher"
+                   frm.TextBox_Pass.Text = "secret"
+                   frm.TextBox_Target.Text = IO.Path.Combine(target, "missing")
+                   Application.Run(frm)
+               End Sub,
+               Function(f)
+                   DirectCast(f, FormOption).Button_Ok.PerformClick()
+                   Return False
+               End Function)
+        Assert.Equal({velsaRix.My.Resources.MSG_FormOption_MSG4}, ui.Messages)
+        Assert.Null(Registry.CurrentUser.OpenSubKey(keyname))
+    End Sub
+End Class
