@@ -95,31 +95,27 @@ Public Class FormGoogleCalender
         End If
 
         ' Listed by start time; an event with neither a start time nor a start date is left out.
-        Dim listed As New List(Of KeyValuePair(Of DateTime, CalendarData.Event))
+        Dim listed As New List(Of KeyValuePair(Of DateTime, ListViewItem))
         For Each ev As CalendarData.Event In items
             Dim startDate, endDate As DateTime
             Dim allDay As Boolean
-            If EventTimes(ev, startDate, endDate, allDay) Then
-                listed.Add(New KeyValuePair(Of DateTime, CalendarData.Event)(startDate, ev))
-            End If
-        Next
-        listed.Sort(Function(a, b) a.Key.CompareTo(b.Key))
-
-        ListView_Events.Items.Clear()
-        For Each entry As KeyValuePair(Of DateTime, CalendarData.Event) In listed
-            Dim startDate, endDate As DateTime
-            Dim allDay As Boolean
-            EventTimes(entry.Value, startDate, endDate, allDay)
+            If Not EventTimes(ev, startDate, endDate, allDay) Then Continue For
             Dim item As New ListViewItem(startDate.ToString("yyyy/MM/dd"))
             If allDay Then
                 item.SubItems.Add("-")
             Else
                 item.SubItems.Add(startDate.ToString("HH:mm") & " - " & endDate.ToString("HH:mm"))
             End If
-            item.SubItems.Add(If(entry.Value.Summary, ""))
-            item.SubItems.Add(If(entry.Value.Location, ""))
-            item.Tag = entry.Value
-            ListView_Events.Items.Add(item)
+            item.SubItems.Add(If(ev.Summary, ""))
+            item.SubItems.Add(If(ev.Location, ""))
+            item.Tag = ev
+            listed.Add(New KeyValuePair(Of DateTime, ListViewItem)(startDate, item))
+        Next
+        listed.Sort(Function(a, b) a.Key.CompareTo(b.Key))
+
+        ListView_Events.Items.Clear()
+        For Each entry As KeyValuePair(Of DateTime, ListViewItem) In listed
+            ListView_Events.Items.Add(entry.Value)
         Next
     End Sub
 
