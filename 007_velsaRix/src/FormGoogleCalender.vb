@@ -121,7 +121,7 @@ Public Class FormGoogleCalender
 
     ''' <summary>
     ''' google.conf as lower-case keys and values: first ThisAddIn.oiStudyPath's, then the install
-    ''' Path's, the two places FormMeeting looks (both are the current directory when unset).
+    ''' Path's, the two places FormMeeting looks (the first is the current directory when unset).
     ''' </summary>
     Private Function ReadConf() As Dictionary(Of String, String)
         Dim candidates As New List(Of String)
@@ -131,7 +131,7 @@ Public Class FormGoogleCalender
             reg_home = Registry.LocalMachine.OpenSubKey(Common.keyname2.Replace("SOFTWARE\", "SOFTWARE\Wow6432Node\"), False)
         End If
         If reg_home IsNot Nothing Then
-            candidates.Add(CStr(reg_home.GetValue("Path", "")) & "google.conf")
+            candidates.Add(CStr(reg_home.GetValue("Path", "")) & "\google.conf")
             reg_home.Close()
         End If
 

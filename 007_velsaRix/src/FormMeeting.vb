@@ -191,7 +191,7 @@ Public Class FormMeeting
             End Try
         End If
 
-        If System.IO.File.Exists(telnonor_path & "google.conf") Then
+        If System.IO.File.Exists(telnonor_path & "\google.conf") Then
             ButtonX_ImportGoogle.Visible = True
         Else
             ButtonX_ImportGoogle.Visible = False
@@ -272,6 +272,7 @@ Public Class FormMeeting
                 Application.Exit()
                 Exit Sub
             End If
+            ThisAddIn.oServer = server_Url
 
         End If
 

@@ -28,6 +28,10 @@ Partial Class FormOption
         Me.LabelX_Target = New DevComponents.DotNetBar.LabelX()
         Me.TextBox_Target = New DevComponents.DotNetBar.Controls.TextBoxX()
         Me.CheckBoxX_autosearch = New DevComponents.DotNetBar.Controls.CheckBoxX()
+        Me.LabelX_GoogleID = New DevComponents.DotNetBar.LabelX()
+        Me.TextBox_GoogleID = New DevComponents.DotNetBar.Controls.TextBoxX()
+        Me.LabelX_GooglePass = New DevComponents.DotNetBar.LabelX()
+        Me.TextBox_GooglePass = New DevComponents.DotNetBar.Controls.TextBoxX()
         Me.Button_Ok = New DevComponents.DotNetBar.ButtonX()
         Me.Button_Cancel = New DevComponents.DotNetBar.ButtonX()
         Me.Label_Help = New DevComponents.DotNetBar.LabelX()
@@ -95,6 +99,33 @@ Partial Class FormOption
         Me.CheckBoxX_autosearch.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.CheckBoxX_autosearch.Name = "CheckBoxX_autosearch"
         '
+        'LabelX_GoogleID
+        '
+        resources.ApplyResources(Me.LabelX_GoogleID, "LabelX_GoogleID")
+        Me.LabelX_GoogleID.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
+        Me.LabelX_GoogleID.Name = "LabelX_GoogleID"
+        '
+        'TextBox_GoogleID
+        '
+        resources.ApplyResources(Me.TextBox_GoogleID, "TextBox_GoogleID")
+        Me.TextBox_GoogleID.Border.Class = "TextBoxBorder"
+        Me.TextBox_GoogleID.Border.CornerType = DevComponents.DotNetBar.eCornerType.Square
+        Me.TextBox_GoogleID.Name = "TextBox_GoogleID"
+        '
+        'LabelX_GooglePass
+        '
+        resources.ApplyResources(Me.LabelX_GooglePass, "LabelX_GooglePass")
+        Me.LabelX_GooglePass.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
+        Me.LabelX_GooglePass.Name = "LabelX_GooglePass"
+        '
+        'TextBox_GooglePass
+        '
+        resources.ApplyResources(Me.TextBox_GooglePass, "TextBox_GooglePass")
+        Me.TextBox_GooglePass.Border.Class = "TextBoxBorder"
+        Me.TextBox_GooglePass.Border.CornerType = DevComponents.DotNetBar.eCornerType.Square
+        Me.TextBox_GooglePass.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.TextBox_GooglePass.Name = "TextBox_GooglePass"
+        '
         'Button_Ok
         '
         resources.ApplyResources(Me.Button_Ok, "Button_Ok")
@@ -126,6 +157,10 @@ Partial Class FormOption
         Me.Controls.Add(Me.Label_Help)
         Me.Controls.Add(Me.Button_Cancel)
         Me.Controls.Add(Me.Button_Ok)
+        Me.Controls.Add(Me.TextBox_GooglePass)
+        Me.Controls.Add(Me.LabelX_GooglePass)
+        Me.Controls.Add(Me.TextBox_GoogleID)
+        Me.Controls.Add(Me.LabelX_GoogleID)
         Me.Controls.Add(Me.CheckBoxX_autosearch)
         Me.Controls.Add(Me.TextBox_Target)
         Me.Controls.Add(Me.LabelX_Target)
@@ -151,6 +186,10 @@ Partial Class FormOption
     Friend WithEvents LabelX_Target As DevComponents.DotNetBar.LabelX
     Friend WithEvents TextBox_Target As DevComponents.DotNetBar.Controls.TextBoxX
     Friend WithEvents CheckBoxX_autosearch As DevComponents.DotNetBar.Controls.CheckBoxX
+    Friend WithEvents LabelX_GoogleID As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_GoogleID As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents LabelX_GooglePass As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox_GooglePass As DevComponents.DotNetBar.Controls.TextBoxX
     Friend WithEvents Button_Ok As DevComponents.DotNetBar.ButtonX
     Friend WithEvents Button_Cancel As DevComponents.DotNetBar.ButtonX
     Friend WithEvents Label_Help As DevComponents.DotNetBar.LabelX

@@ -1,8 +1,9 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' The options form of the meeting program: the user, password, server, target folder and
-''' automatic search, saved under the per-user key that Main and FormMeeting read.
+''' The options form of the meeting program: the user, password, server, target folder,
+''' automatic search and the Google account of the calendar import, saved under the per-user
+''' key that Main and FormMeeting read.
 ''' </summary>
 Public Class FormOption
     Private regkey As RegistryKey
@@ -23,6 +24,10 @@ Public Class FormOption
                 TextBox_Pass.Text = Common.DecryptString(CStr(regkey.GetValue("Pass", "")), "23iStudy45")
             End If
             CheckBoxX_autosearch.Checked = (CStr(regkey.GetValue("AutoSearch", "1")) = "1")
+            TextBox_GoogleID.Text = CStr(regkey.GetValue("GoogleID", ""))
+            If Not CStr(regkey.GetValue("GooglePass", "")) = "" Then
+                TextBox_GooglePass.Text = Common.DecryptString(CStr(regkey.GetValue("GooglePass", "")), "23iStudy45")
+            End If
             regkey.Close()
         Else
             CheckBoxX_autosearch.Checked = True
@@ -78,6 +83,8 @@ Public Class FormOption
         ThisAddIn.oPassword = TextBox_Pass.Text
         regkey.SetValue("AutoSearch", If(CheckBoxX_autosearch.Checked, "1", "0"))
         ThisAddIn.autoSearch = CheckBoxX_autosearch.Checked
+        regkey.SetValue("GoogleID", TextBox_GoogleID.Text)
+        regkey.SetValue("GooglePass", Common.EncryptString(TextBox_GooglePass.Text, "23iStudy45"))
         regkey.Close()
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()

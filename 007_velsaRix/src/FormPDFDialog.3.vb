@@ -405,8 +405,10 @@ Partial Public Class FormPDFDialog
             Next
 
             'フッタを作成する
+            ' The last part already ended with a delimiter: an empty part follows, closed by the
+            ' close delimiter "--" + boundary + "--".
             bodyStr = _
-                "--" + vbCrLf
+                vbCrLf + vbCrLf + "--" + boundary + "--" + vbCrLf
 
             'フッタをバイト配列に変換する
             Dim bodyBytesLast As Byte() = encoding.GetBytes(bodyStr)

@@ -108,7 +108,7 @@ Partial Public Class FormPDFDialog
                 Dim index As Integer
                 ' Checking the box raises CheckedChanged, which fills the room list, so the room
                 ' lookups below only work after this line.
-                index = ComboBoxEx_Room.Items.IndexOf(event_id)
+                index = ComboBoxEx_Room.Items.IndexOf(event_roomid)
                 If index >= 0 Then
                     ComboBoxEx_Room.SelectedIndex = index
                 End If
@@ -230,7 +230,7 @@ Partial Public Class FormPDFDialog
                 For i As Integer = 0 To result.Count - 1 Step 1
                     Dim result0 As String = result(i)
                     Dim rec() As String = result0.Split(Chr(44))
-                    If rec.Count >= 2 Then
+                    If rec.Count >= 7 Then
 
                         Dim user As String = rec(0).Replace(" ", "")
                         user = user.Replace("　", "")
@@ -241,6 +241,10 @@ Partial Public Class FormPDFDialog
                         ' here.
                         users_hash.Add(user, rec(6))
                         users_hashx.Add(user, rec(0))
+                        ' The send maps member names to ids through tbl_username and tbl_userid.
+                        tbl_user_max += 1
+                        tbl_username(tbl_user_max) = rec(0)
+                        tbl_userid(tbl_user_max) = rec(6)
                     End If
                 Next
 
@@ -346,7 +350,7 @@ Partial Public Class FormPDFDialog
                 For i As Integer = 0 To member.Count - 1 Step 1
                     Dim member0 As String = member(i)
                     Dim memberx() As String = member0.Split(Chr(44))
-                    If memberx.Count >= 2 Then
+                    If memberx.Count >= 7 Then
                         tbl_user_max += 1
                         ' The name is in the first field and the id in the seventh, matching
                         ' getUsers.
@@ -450,6 +454,7 @@ Partial Public Class FormPDFDialog
 
             '会議室一覧の取得
             ComboBoxEx_Room.Items.Clear()
+            tbl_room_max = 0
 
             Dim str_url1 As String
             str_url1 = server_Url & "/restroom.php"
@@ -587,15 +592,16 @@ Partial Public Class FormPDFDialog
         '終了時間
         If DateTimeInput1.Text <> "" _
            And TextBoxX_Start.Text <> "" _
-           And TextBoxX_Start.Text <> "" _
+           And TextBoxX_End.Text <> "" _
            And ComboBoxEx_Room.SelectedIndex <> -1 Then
 
             Dim item_r As DevComponents.DotNetBar.ComboBoxItem
             item_r = ComboBoxEx_Room.Items(ComboBoxEx_Room.SelectedIndex)
 
             Dim tx_courseroomid As String
-            ' Tag holds the 1-based index given when the room list was loaded.
-            tx_courseroomid = tbl_roomid(CInt(item_r.Tag))
+            ' Tag holds the 1-based index given when the room list was loaded. The meeting list
+            ' holds room names, so the name is compared.
+            tx_courseroomid = tbl_roomname(CInt(item_r.Tag))
             Dim tx_coursestart As String = TextBoxX_Start.Text
             ' Four-digit input such as 0930 becomes 09:30. Any other length is compared as typed.
             If TextBoxX_Start.Text.Length = 4 Then

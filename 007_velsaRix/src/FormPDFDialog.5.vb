@@ -56,9 +56,9 @@ Partial Public Class FormPDFDialog
         Catch ex As System.Net.WebException
         End Try
 
-        ' Cleared rows are not reused. Reloaded rows take fresh indices from tbl_doc_max onward,
-        ' so indices only grow while the dialog is open.
+        ' The list is rebuilt from the server, so rows not yet sent are dropped with it.
         ListBox_Doc.Items.Clear()
+        tbl_doc_max = 0
         '資料追加
         Dim url_delt2 As String
         url_delt2 = server_Url + "/restdoc.php"

@@ -86,7 +86,7 @@ Public Class FormUsers
                     user = sequence(i).Split(",")
 
                     ' A line with no comma, such as the empty text after a final LF, is skipped.
-                    If user.Count >= 2 Then
+                    If user.Count >= 7 Then
 
                         ListBox_Member.Items.Add(user(0))
                         formPdf.tbl_user_max = formPdf.tbl_user_max + 1
@@ -261,7 +261,7 @@ Public Class FormUsers
 
                     user = sequence(i).Split(",")
 
-                    If user.Count >= 2 Then
+                    If user.Count >= 7 Then
 
                         ListBox_Member.Items.Add(user(0))
                         formPdf.tbl_user_max = formPdf.tbl_user_max + 1
