@@ -39,7 +39,8 @@ Public Class FormUsers
 
         If Not regkey Is Nothing Then
             target_path = regkey.GetValue("Target", "")
-            server_Url = regkey.GetValue("Server", "")
+            ' The server in use: the one found by search or autoconfig, as the meeting dialog reads it.
+            server_Url = ThisAddIn.oServer
             ' If a value is missing, its default is used. If the key itself is missing, the fields
             ' keep their empty initial values.
             server_user = regkey.GetValue("User", "ies")
@@ -230,7 +231,7 @@ Public Class FormUsers
         End If
 
         ListBox_Member.Items.Clear()
-        formPdf.tbl_user_max = 0
+        ' The hits are added to the user table, so members chosen before keep their ids.
 
         uri = server_Url & "/restuser.php?t=" & DateTime.Now.ToString("yyyyMMddhhmmss")
 
