@@ -25,7 +25,7 @@ Public Class MeetingProgramTests
                    Dim frm = DirectCast(f, FormOption)
                    frm.TextBox_UserID.Text = user
                    frm.TextBox_Pass.Text = pass
-                   frm.TextBox_URL.Text = "http://127.0.0.1:9/ivserver3"
+                   frm.TextBox_URL.Text = ServerRun.Url
                    frm.TextBox_Target.Text = target
                    frm.Button_Ok.PerformClick()
                    Return False
@@ -34,24 +34,35 @@ Public Class MeetingProgramTests
 
     <Fact>
     Public Sub FirstStartOpensOptionsAndSavedSettingsOpenTheMeetingForm()
+        Using server As New ServerRun
+            FirstStartThenSecondStart()
+        End Using
+    End Sub
+
+    Private Sub FirstStartThenSecondStart()
         Dim first As New UiRunner
-        first.Run(AddressOf StartProgram, FillOptions("teacher", "secret"))
+        first.Run(AddressOf StartProgram, FillOptions("admin", "admin123"))
         Assert.Equal({"FormOption"}, first.Forms)
         Assert.Empty(first.Messages)
 
         Using key = Registry.CurrentUser.OpenSubKey(keyname)
-            Assert.Equal("teacher", key.GetValue("User"))
-            Assert.NotEqual("secret", key.GetValue("Pass"))
-            Assert.Equal("secret", Common.DecryptString(CStr(key.GetValue("Pass")), "23iStudy45"))
+            Assert.Equal("admin", key.GetValue("User"))
+            Assert.NotEqual("admin123", key.GetValue("Pass"))
+            Assert.Equal("admin123", Common.DecryptString(CStr(key.GetValue("Pass")), "23iStudy45"))
             Assert.Equal(target & "\", key.GetValue("Target"))
             Assert.Equal("0", key.GetValue("AutoSearch"))
         End Using
 
-        ' No server answers at that address: the meeting form's Load says so and the program ends.
+        ' The saved user logs in to the saved server, and the calendar holds today's meetings.
+        Dim meetings As Integer = -1
         Dim second As New UiRunner
-        second.Run(AddressOf StartProgram)
-        Assert.DoesNotContain("FormOption", second.Forms)
-        Assert.Contains(second.Messages, Function(m) m.StartsWith(velsaRix.My.Resources.MSG_SEND_ERROR2.Split("{"c)(0)))
+        second.Run(AddressOf StartProgram, Function(f)
+                                               meetings = UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1").CalendarModel.Appointments.Count
+                                               Return False
+                                           End Function)
+        Assert.Equal({"FormMeeting"}, second.Forms)
+        Assert.Empty(second.Messages)
+        Assert.True(meetings >= 2)
     End Sub
 
     <Fact>

@@ -7,13 +7,25 @@ Namespace DevComponents.DotNetBar.Metro
 
         Private loaded As Boolean
 
-        ' Under Mono a handle recreated inside Load (ShowInTaskbar does that) raises Load again;
-        ' Windows raises it once a form.
+        ' Under Mono a modal box shown inside Load lets the form's own show message through, which
+        ' raises Load again inside the first; Windows raises it once a form.
         Protected Overrides Sub OnLoad(e As EventArgs)
             If loaded Then Return
             loaded = True
             MyBase.OnLoad(e)
         End Sub
+
+        ' Under Mono, ShowInTaskbar changed on a form whose window exists recreates the window and
+        ' leaves the old one behind, so that closing the form no longer ends its message loop. X11 without a window manager has no taskbar: once the window exists, a
+        ' change is not applied.
+        Public Shadows Property ShowInTaskbar As Boolean
+            Get
+                Return MyBase.ShowInTaskbar
+            End Get
+            Set(value As Boolean)
+                If Not IsHandleCreated Then MyBase.ShowInTaskbar = value
+            End Set
+        End Property
     End Class
 
 End Namespace
