@@ -179,7 +179,8 @@ Public Class MeetingJobsTests
     ' the dialog stays open.
     <Fact>
     Public Sub ADuplicateNumberIsWarnedAndTheServerRefusesIt()
-        Using server As New ServerRun
+        ' A server that gives out no numbers leaves the number to the user.
+        Using server As New ServerRun(Function(seed) seed.Replace("version=3", "version=3" & vbLf & "numbers=manual"))
             server.Settings("admin", "admin123")
             Dim stillOpen As Boolean
             Dim ui = RunProgram(Sub(m) UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_add").PerformClick(),
@@ -191,6 +192,7 @@ Public Class MeetingJobsTests
                                         Return True
                                     End If
                                     Dim dialog = DirectCast(f, FormPDFDialog)
+                                    Assert.False(dialog.TextBoxX_CourseId2.ReadOnly)
                                     dialog.TextBoxX_CourseId2.Text = "1"
                                     UiRunner.Raise(dialog.TextBoxX_CourseId2, "OnLeave", EventArgs.Empty)
                                     dialog.TextBoxX_CourseName2.Text = "Second planning"

@@ -32,6 +32,7 @@ Partial Public Class MeetingServer
                     m.Description, "", "", "", "", m.Updated, m.LinkId)))
 
             Case "resteventid.php"
+                If store.ManualNumbers Then Return Text("", 400)
                 Dim max As Long = 0
                 For Each meeting As Meeting In store.Meetings
                     Dim number As Long

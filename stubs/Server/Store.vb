@@ -2,7 +2,7 @@
 ' their members and documents, the Google Calendar events and the SSDP device names, all held in
 ' memory and filled at start from <data>/seed.txt. The seed has [sections]; a line starting with #
 ' is a comment, blank lines are skipped, fields are comma-separated:
-'   [server]     version=3
+'   [server]     version=3, and numbers=manual for a server that gives out no meeting numbers
 '   [devices]    one UPnP root device per line: its friendlyName
 '   [autolist]   host;display name          (host without http://, e.g. 127.0.0.1:8080/ivserver3)
 '   [users]      userid,password,display name,roles,email
@@ -48,6 +48,7 @@ End Class
 
 Friend Class Store
     Public Version As String = "3"
+    Public ManualNumbers As Boolean
     Public ReadOnly Devices As New List(Of String)
     Public ReadOnly Autolist As New List(Of String)
     Public ReadOnly Users As New List(Of User)
@@ -72,6 +73,7 @@ Friend Class Store
             Select Case section
                 Case "server"
                     If line.StartsWith("version=") Then store.Version = line.Substring(8).Trim()
+                    If line = "numbers=manual" Then store.ManualNumbers = True
                 Case "devices"
                     store.Devices.Add(line)
                 Case "autolist"
