@@ -36,6 +36,16 @@ Public Class MeetingJobsTests
                End Function
     End Function
 
+    ''' <summary>FormMeeting's calendar (the designer keeps it private).</summary>
+    Private Shared Function Calendar(m As FormMeeting) As DevComponents.DotNetBar.Schedule.CalendarView
+        Return UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1")
+    End Function
+
+    ''' <summary>Double-clicks the first meeting on the calendar, which opens it in FormPDFDialog.</summary>
+    Private Shared Sub OpenAMeeting(m As FormMeeting)
+        UiRunner.DoubleClickAppointment(Calendar(m))
+    End Sub
+
     Private Shared Function Members(dialog As FormPDFDialog) As String()
         Return dialog.ListBox_Member.Items.Cast(Of Object).Select(Function(m) m.ToString()).ToArray()
     End Function
@@ -116,15 +126,15 @@ Public Class MeetingJobsTests
             Dim expected = Lines(server.Post("restevent.php?s=" & month & "/01&e=" & month & "/31"))
             Dim shown, legend As String(), bold As Boolean, later As String() = Nothing
             RunProgram(Sub(m)
-                           shown = UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1").CalendarModel.Appointments.Cast(Of DevComponents.Schedule.Model.Appointment).Select(Function(a) a.Subject).ToArray()
+                           shown = Calendar(m).CalendarModel.Appointments.Cast(Of DevComponents.Schedule.Model.Appointment).Select(Function(a) a.Subject).ToArray()
                            legend = m.ListViewEx1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
                            bold = UiRunner.Find(Of DevComponents.Editors.DateTimeAdv.MonthCalendarAdv)(m, "MonthCalendarAdv1").GetDay(Today).IsBold
                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_Month").PerformClick()
-                           Assert.Equal(DevComponents.DotNetBar.Schedule.eCalendarView.Month, UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1").SelectedView)
+                           Assert.Equal(DevComponents.DotNetBar.Schedule.eCalendarView.Month, Calendar(m).SelectedView)
                            UiRunner.Find(Of DevComponents.DotNetBar.Controls.CheckBoxX)(m, "CheckBoxX_24h").Checked = True
-                           Assert.False(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1").ShowOnlyWorkDayHours)
+                           Assert.False(Calendar(m).ShowOnlyWorkDayHours)
                            UiRunner.Find(Of DevComponents.Editors.DateTimeAdv.MonthCalendarAdv)(m, "MonthCalendarAdv1").DisplayMonth = nextMonth
-                           later = UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1").CalendarModel.Appointments.Cast(Of DevComponents.Schedule.Model.Appointment).Select(Function(a) a.Subject).ToArray()
+                           later = Calendar(m).CalendarModel.Appointments.Cast(Of DevComponents.Schedule.Model.Appointment).Select(Function(a) a.Subject).ToArray()
                        End Sub)
             Assert.Equal(expected.Select(Function(l) l.Split(","c)(4)), shown)
             Assert.Equal(expected.Select(Function(l) l.Split(","c)(5)).Distinct(), legend)
@@ -140,7 +150,7 @@ Public Class MeetingJobsTests
         Using server As New ServerRun
             server.Settings("admin", "admin123")
             Dim number As String = Nothing, people As String() = Nothing, documents As String() = Nothing
-            Dim ui = RunProgram(Sub(m) UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1")),
+            Dim ui = RunProgram(Sub(m) OpenAMeeting(m),
                                 Function(f)
                                     Dim dialog = DirectCast(f, FormPDFDialog)
                                     number = dialog.TextBoxX_CourseId.Text
@@ -286,7 +296,7 @@ Public Class MeetingJobsTests
             Dim minutes As String = IO.Path.Combine(server.Target, "minutes.pdf")
             IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), minutes, True)
             Dim result As DialogResult
-            Dim ui = RunProgram(Sub(m) UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1")),
+            Dim ui = RunProgram(Sub(m) OpenAMeeting(m),
                                 Function(f)
                                     Dim dialog = DirectCast(f, FormPDFDialog)
                                     dialog.TextBoxX_FileName.Text = minutes
@@ -311,7 +321,7 @@ Public Class MeetingJobsTests
             Dim broken As String = IO.Path.Combine(server.Target, "broken.pdf")
             IO.File.WriteAllText(broken, "not a PDF")
             Dim stillOpen As Boolean
-            Dim ui = RunProgram(Sub(m) UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1")),
+            Dim ui = RunProgram(Sub(m) OpenAMeeting(m),
                                 Function(f)
                                     Dim dialog = DirectCast(f, FormPDFDialog)
                                     dialog.TextBoxX_FileName.Text = broken
@@ -332,7 +342,7 @@ Public Class MeetingJobsTests
         Using server As New ServerRun
             server.Settings("admin", "admin123")
             Dim found As String() = Nothing
-            RunProgram(Sub(m) UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1")),
+            RunProgram(Sub(m) OpenAMeeting(m),
                        Function(f)
                            If TypeOf f Is FormUsers Then
                                Dim users = DirectCast(f, FormUsers)
@@ -364,7 +374,7 @@ Public Class MeetingJobsTests
             Dim plan As String = IO.Path.Combine(server.Target, "plan.xdw")
             IO.File.WriteAllText(plan, "xdw")
             Dim listed As Integer = -1
-            Dim ui = RunProgram(Sub(m) UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(m, "CalendarView1")),
+            Dim ui = RunProgram(Sub(m) OpenAMeeting(m),
                                 Function(f)
                                     Dim dialog = DirectCast(f, FormPDFDialog)
                                     dialog.TextBoxX_FileName.Text = plan

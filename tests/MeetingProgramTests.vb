@@ -35,34 +35,30 @@ Public Class MeetingProgramTests
     <Fact>
     Public Sub FirstStartOpensOptionsAndSavedSettingsOpenTheMeetingForm()
         Using server As New ServerRun
-            FirstStartThenSecondStart()
+            Dim first As New UiRunner
+            first.Run(AddressOf StartProgram, FillOptions("admin", "admin123"))
+            Assert.Equal({"FormOption"}, first.Forms)
+            Assert.Empty(first.Messages)
+
+            Using key = Registry.CurrentUser.OpenSubKey(keyname)
+                Assert.Equal("admin", key.GetValue("User"))
+                Assert.NotEqual("admin123", key.GetValue("Pass"))
+                Assert.Equal("admin123", Common.DecryptString(CStr(key.GetValue("Pass")), "23iStudy45"))
+                Assert.Equal(target & "\", key.GetValue("Target"))
+                Assert.Equal("0", key.GetValue("AutoSearch"))
+            End Using
+
+            ' The saved user logs in to the saved server, and the calendar holds today's meetings.
+            Dim meetings As Integer = -1
+            Dim second As New UiRunner
+            second.Run(AddressOf StartProgram, Function(f)
+                                                   meetings = UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1").CalendarModel.Appointments.Count
+                                                   Return False
+                                               End Function)
+            Assert.Equal({"FormMeeting"}, second.Forms)
+            Assert.Empty(second.Messages)
+            Assert.True(meetings >= 2)
         End Using
-    End Sub
-
-    Private Sub FirstStartThenSecondStart()
-        Dim first As New UiRunner
-        first.Run(AddressOf StartProgram, FillOptions("admin", "admin123"))
-        Assert.Equal({"FormOption"}, first.Forms)
-        Assert.Empty(first.Messages)
-
-        Using key = Registry.CurrentUser.OpenSubKey(keyname)
-            Assert.Equal("admin", key.GetValue("User"))
-            Assert.NotEqual("admin123", key.GetValue("Pass"))
-            Assert.Equal("admin123", Common.DecryptString(CStr(key.GetValue("Pass")), "23iStudy45"))
-            Assert.Equal(target & "\", key.GetValue("Target"))
-            Assert.Equal("0", key.GetValue("AutoSearch"))
-        End Using
-
-        ' The saved user logs in to the saved server, and the calendar holds today's meetings.
-        Dim meetings As Integer = -1
-        Dim second As New UiRunner
-        second.Run(AddressOf StartProgram, Function(f)
-                                               meetings = UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1").CalendarModel.Appointments.Count
-                                               Return False
-                                           End Function)
-        Assert.Equal({"FormMeeting"}, second.Forms)
-        Assert.Empty(second.Messages)
-        Assert.True(meetings >= 2)
     End Sub
 
     <Fact>

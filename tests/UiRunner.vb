@@ -36,7 +36,7 @@ Public Class UiRunner
     Public Sub Run(start As Action, Optional onForm As Func(Of Form, Boolean) = Nothing)
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEventSlim
-        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim before As New List(Of Form)
         Dim opened As Boolean = False
         Dim idle As EventHandler =
             Sub(s, e)
@@ -73,7 +73,8 @@ Public Class UiRunner
                 If opened AndAlso open.All(Function(f) f.IsDisposed) AndAlso New StackTrace().GetFrames().Count(Function(frame) frame.GetMethod().Name = "RunLoop") = 1 Then Throw New LoopLeftRunning()
             End Sub
         work.Add(Sub()
-                     seen.AddRange(Application.OpenForms.Cast(Of Form))
+                     before.AddRange(Application.OpenForms.Cast(Of Form))
+                     seen.AddRange(before)
                      AddHandler Application.Idle, idle
                      Try
                          start()

@@ -69,7 +69,9 @@ Public Class MeetingServer
             Throw
         End Try
         running = True
-        For Each loopBody As ThreadStart In New ThreadStart() {AddressOf AcceptLoop, AddressOf UdpLoop, AddressOf SsdpLoop}
+        Dim udpClient As UdpClient = udp, ssdpClient As UdpClient = ssdp
+        For Each loopBody As ThreadStart In New ThreadStart() {AddressOf AcceptLoop,
+                Sub() ReceiveLoop(udpClient, AddressOf Broadcast), Sub() ReceiveLoop(ssdpClient, AddressOf Search)}
             Dim thread As New Thread(loopBody) With {.IsBackground = True}
             threads.Add(thread)
             thread.Start()
@@ -285,41 +287,37 @@ Public Class MeetingServer
         End Using
     End Function
 
-    Private Sub UdpLoop()
-        Dim own As UdpClient = udp
+    ''' <summary>Hands each datagram the client receives, with its sender, to handle until the server stops.</summary>
+    Private Sub ReceiveLoop(own As UdpClient, handle As Action(Of UdpClient, Byte(), IPEndPoint))
         While running
             Try
                 Dim from As New IPEndPoint(IPAddress.Any, 0)
                 Dim payload As Byte() = own.Receive(from)
-                SyncLock gate
-                    AppendLine("broadcasts.log", Encoding.ASCII.GetString(payload))
-                End SyncLock
+                handle(own, payload, from)
             Catch ex As Exception
                 If Not running Then Exit While
             End Try
         End While
     End Sub
 
-    Private Sub SsdpLoop()
-        Dim own As UdpClient = ssdp
-        While running
-            Try
-                Dim from As New IPEndPoint(IPAddress.Any, 0)
-                Dim message As String = Encoding.ASCII.GetString(own.Receive(from))
-                Dim target As String = SsdpHeader(message, "ST")
-                If Not message.StartsWith("M-SEARCH", StringComparison.OrdinalIgnoreCase) OrElse
-                    (Not target.Equals("upnp:rootdevice", StringComparison.OrdinalIgnoreCase) AndAlso
-                     Not target.Equals("ssdp:all", StringComparison.OrdinalIgnoreCase)) Then Continue While
-                For index As Integer = 1 To store.Devices.Count
-                    Dim answer As Byte() = Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "CACHE-CONTROL: max-age=1800" & vbCrLf &
-                        "EXT:" & vbCrLf & "ST: upnp:rootdevice" & vbCrLf & "USN: uuid:" & DeviceUuid(index) & "::upnp:rootdevice" & vbCrLf &
-                        "LOCATION: http://127.0.0.1:" & httpPort & "/upnp/device" & index & ".xml" & vbCrLf & vbCrLf)
-                    own.Send(answer, answer.Length, from)
-                Next
-            Catch ex As Exception
-                If Not running Then Exit While
-            End Try
-        End While
+    Private Sub Broadcast(own As UdpClient, payload As Byte(), from As IPEndPoint)
+        SyncLock gate
+            AppendLine("broadcasts.log", Encoding.ASCII.GetString(payload))
+        End SyncLock
+    End Sub
+
+    Private Sub Search(own As UdpClient, payload As Byte(), from As IPEndPoint)
+        Dim message As String = Encoding.ASCII.GetString(payload)
+        Dim target As String = SsdpHeader(message, "ST")
+        If Not message.StartsWith("M-SEARCH", StringComparison.OrdinalIgnoreCase) OrElse
+            (Not target.Equals("upnp:rootdevice", StringComparison.OrdinalIgnoreCase) AndAlso
+             Not target.Equals("ssdp:all", StringComparison.OrdinalIgnoreCase)) Then Return
+        For index As Integer = 1 To store.Devices.Count
+            Dim answer As Byte() = Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "CACHE-CONTROL: max-age=1800" & vbCrLf &
+                "EXT:" & vbCrLf & "ST: upnp:rootdevice" & vbCrLf & "USN: uuid:" & DeviceUuid(index) & "::upnp:rootdevice" & vbCrLf &
+                "LOCATION: http://127.0.0.1:" & httpPort & "/upnp/device" & index & ".xml" & vbCrLf & vbCrLf)
+            own.Send(answer, answer.Length, from)
+        Next
     End Sub
 
     Private Shared Function SsdpHeader(message As String, name As String) As String
