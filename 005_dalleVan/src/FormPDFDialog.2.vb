@@ -14,7 +14,7 @@ Partial Public Class FormPDFDialog
     ''' <summary>
     ''' This path names no hive, so it resolves under whichever root key it is opened from.
     ''' </summary>
-    Dim keyname As String = "SOFTWARE\Contoso Works\telnoNor Viewer Studio"
+    Dim keyname As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
     ''' <summary>
     ''' VB array bounds are upper indexes, so (100) gives 101 slots, 0 to 100; an index above 100
     ''' throws IndexOutOfRangeException. Room names and ids have equal bounds so one index can

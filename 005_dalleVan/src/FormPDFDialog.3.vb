@@ -28,7 +28,7 @@ Partial Public Class FormPDFDialog
             server_pass = regkey.GetValue("Pass", "")
             ' An empty stored password is sent as an empty string without being decrypted.
             If server_pass <> "" Then
-                server_pass = DecryptString(server_pass, "YOUR_DECRYPTION_KEY")
+                server_pass = DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
         End If

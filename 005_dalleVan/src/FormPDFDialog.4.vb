@@ -33,7 +33,7 @@ Partial Public Class FormPDFDialog
             server_pass = regkey.GetValue("Pass", "")
             ' An empty stored password means none was saved, so it is not decrypted.
             If server_pass <> "" Then
-                server_pass = DecryptString(server_pass, "ENCRYPTION_KEY_PLACEHOLDER")
+                server_pass = DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
 
@@ -71,7 +71,7 @@ Partial Public Class FormPDFDialog
             ' therefore come after this line.
             CheckBoxX_newCourse.Checked = True
             If event_roomid <> "" Then
-                Dim items As Integer = ComboBoxEx_Room.Items.IndexOf(event_id)
+                Dim items As Integer = ComboBoxEx_Room.Items.IndexOf(event_roomid)
                 If items >= 0 Then
                     ComboBoxEx_Room.SelectedIndex = items
                 End If
@@ -198,7 +198,7 @@ Partial Public Class FormPDFDialog
                     userinfo = line.Split(New Char() {","c})
                     ' A trailing newline leaves an empty last line with one field, which this
                     ' check skips.
-                    If userinfo.Count >= 2 Then
+                    If userinfo.Count >= 7 Then
                         Dim shopname As String
                         shopname = userinfo(0).Replace(" ", "")
                         shopname = shopname.Replace("　", "")
@@ -311,7 +311,7 @@ Partial Public Class FormPDFDialog
                 lines = cour.Split(New Char() {ControlChars.Lf})
                 For Each line As String In lines
                     userinfo = line.Split(New Char() {","c})
-                    If userinfo.Count >= 2 Then
+                    If userinfo.Count >= 7 Then
                         tbl_user_max = tbl_user_max + 1
                         tbl_username(tbl_user_max) = userinfo(0)
                         ' Field 0 is the user name and field 6 the user ID, as in getUsers.
@@ -416,6 +416,7 @@ Partial Public Class FormPDFDialog
             ' New-course mode reloads the rooms from the server each time the box is checked. Room
             ' lines are "id,name".
             ComboBoxEx_Room.Items.Clear()
+            tbl_room_max = 0
 
 
             Dim lines() As String
@@ -553,11 +554,11 @@ Partial Public Class FormPDFDialog
     ''' blocks the entry.
     ''' </summary>
     Private Sub TextBoxX_StartEnd_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxX_Start.Leave, TextBoxX_End.Leave
-        If DateTimeInput1.Text <> "" And TextBoxX_Start.Text <> "" And TextBoxX_Start.Text <> "" And ComboBoxEx_Room.SelectedIndex <> -1 Then
+        If DateTimeInput1.Text <> "" And TextBoxX_Start.Text <> "" And TextBoxX_End.Text <> "" And ComboBoxEx_Room.SelectedIndex <> -1 Then
             Dim item As DevComponents.DotNetBar.ComboBoxItem
             item = ComboBoxEx_Room.Items(ComboBoxEx_Room.SelectedIndex)
             Dim roombook As String
-            roombook = tbl_roomid(item.Tag)
+            roombook = tbl_roomname(item.Tag)
             Dim st1 As String
             st1 = TextBoxX_Start.Text
             ' Four-digit input such as "0930" becomes "09:30". Other input is compared exactly as
@@ -572,7 +573,7 @@ Partial Public Class FormPDFDialog
             End If
             Dim i As Integer
             For i = 1 To frm.tbl_max
-                ' A clash needs the same room ID and the same date text as an existing course.
+                ' A clash needs the same room name (the meeting list holds names) and the same date text as an existing course.
                 ' Indexes run from 1 to frm.tbl_max.
                 If roombook = frm.tbl_courseroom(i) And DateTimeInput1.Text = frm.tbl_coursedate(i) Then
                     If st1 = frm.tbl_coursestart(i) Then

@@ -51,6 +51,7 @@ Partial Public Class FormPDFDialog
         ' The list is cleared before the reload, so if the reload fails or returns nothing the
         ' list stays empty.
         ListBox_Doc.Items.Clear()
+        tbl_doc_max = 0
 
         Dim url2 As String = Me.server_Url & "/restdoc.php"
         Dim collection2 As NameValueCollection = New NameValueCollection()

@@ -220,12 +220,3 @@ Partial Class Ribbon1
     Friend WithEvents Button_Help As Microsoft.Office.Tools.Ribbon.RibbonButton
 End Class
 
-Partial Class ThisRibbonCollection
-
-    <System.Diagnostics.DebuggerNonUserCode()> _
-    Friend ReadOnly Property Ribbon1() As dalleVan.Ribbon1
-        Get
-            Return Me.GetRibbon(Of dalleVan.Ribbon1)()
-        End Get
-    End Property
-End Class

@@ -19,7 +19,7 @@ Partial Public Class Ribbon1
     Private Sub Ribbon1_Load(ByVal sender As System.Object, ByVal e As RibbonUIEventArgs) Handles MyBase.Load
 
         Dim regKey As Microsoft.Win32.RegistryKey
-        regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\System Technology-i Co.,Ltd.\telnoNor Viewer Studio", False)
+        regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio", False)
         If Not (regKey Is Nothing) Then
             ThisAddIn.oLocale = regKey.GetValue("Locale", "")
             regKey.Close()
@@ -91,7 +91,7 @@ Partial Public Class Ribbon1
     End Sub
 
     Private Sub Button_PDFSave_Click(ByVal sender As Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles ButtonItem_PDFSave.Click
-        Dim rKeyString As String = "SOFTWARE\System Technology i\telnoNor Viewer Studio"
+        Dim rKeyString As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
         Dim rKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(rKeyString)
         If Not (rKey Is Nothing) Then
             If CStr(rKey.GetValue("Target", "")) = "" Then
@@ -493,6 +493,8 @@ Partial Public Class Ribbon1
 
     Private Sub DropDown_Room_SelectionChanged(ByVal sender As Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonControlEventArgs) Handles DropDown_Room.SelectionChanged
         If ThisAddIn.localmsg = True Then
+            ' The client bound on connect holds the port until it is closed.
+            Globals.ThisAddIn.broadcast.Close()
             Globals.ThisAddIn.broadcast = New System.Net.Sockets.UdpClient(ThisAddIn.vnc_port_admin)
         End If
         Dim r = Globals.Ribbons.Ribbon1.DropDown_Room.SelectedItem

@@ -48,6 +48,8 @@ Partial Public NotInheritable Class ThisAddIn
     Public Shared saveFilename As String
     Public Shared myControlL As UserControlList
     Public Shared myControlO As UserControlOption
+    Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
+    Public Shared myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
 
     Public broadcast As UdpClient = Nothing
     Public Shared server_URL As String
@@ -226,6 +228,8 @@ Partial Public NotInheritable Class ThisAddIn
         If documentID <> "" Then
             If (System.IO.File.Exists(oS)) = True Then
 
+                ' Preview opens saveFilename, so it names the PDF found here.
+                saveFilename = oPDFFilename
                 Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
             End If
 
@@ -258,7 +262,7 @@ Partial Public NotInheritable Class ThisAddIn
         Dim regkeyName As String
         Dim regkey As RegistryKey
 
-        regkeyName = "SOFTWARE\Example Vendor\telnoNor Viewer Studio"
+        regkeyName = "SOFTWARE\PririLix\telnoNor Viewer Studio"
 
 
         ' Only version "15.0" is supported. Any other version hides the tab and skips all
@@ -277,7 +281,7 @@ Partial Public NotInheritable Class ThisAddIn
         Dim regkeyL As RegistryKey
         ' The machine-wide settings live under a different vendor subkey than the per-user key in
         ' regkeyName.
-        regkeyL = Registry.LocalMachine.OpenSubKey("SOFTWARE\Example Vendor Corp\telnoNor Viewer Studio", False)
+        regkeyL = Registry.LocalMachine.OpenSubKey("SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio", False)
         If regkeyL IsNot Nothing Then
             oiStudyPath = regkeyL.GetValue("Path", "")
             internal_key = regkeyL.GetValue("Key", "")
@@ -301,7 +305,7 @@ Partial Public NotInheritable Class ThisAddIn
             ' The stored password is decrypted only when it is non-empty. An empty value gives an
             ' empty password without calling DecryptString.
             If CStr(regkey.GetValue("Pass", "")) <> "" Then
-                s = DecryptString(regkey.GetValue("Pass", ""), "YOUR_PASSWORD_KEY")
+                s = DecryptString(regkey.GetValue("Pass", ""), "23iStudy45")
                 oPassword = s
             Else
                 oPassword = ""
@@ -513,7 +517,7 @@ Partial Public NotInheritable Class ThisAddIn
     End Sub
 
     Public Sub sendBroadcastMessage(ByVal message_type As String, ByVal annotation_str As String)
-        Dim LocalHostAddr As String = "255.255.255.255"
+        Dim LocalHostAddr As String = If(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\PririLix\telnoNor Viewer Studio", "BroadcastAddress", Nothing), "255.255.255.255")
 
         ' The payload is "type,annotation,room,group", for example "note,abc,#room1," when g_group
         ' is empty. ASCII encoding turns non-ASCII characters into "?".

@@ -53,6 +53,7 @@ Partial Class UserControlList
         Me.HelpProvider1.SetHelpNavigator(Me.TreeView1, CType(resources.GetObject("TreeView1.HelpNavigator"), System.Windows.Forms.HelpNavigator))
         Me.HelpProvider1.SetHelpString(Me.TreeView1, resources.GetString("TreeView1.HelpString"))
         Me.TreeView1.Name = "TreeView1"
+        Me.TreeView1.CheckBoxes = True
         Me.HelpProvider1.SetShowHelp(Me.TreeView1, CType(resources.GetObject("TreeView1.ShowHelp"), Boolean))
         '
         'UserControlList

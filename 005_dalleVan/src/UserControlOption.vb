@@ -41,7 +41,7 @@ Public Class UserControlOption
             ' An empty stored value skips decryption and leaves the box empty.
             If Not CStr(regkey.GetValue("Pass", "")) = "" Then
                 Dim dec As String
-                dec = Common.DecryptString(CStr(regkey.GetValue("Pass", "")), "ENCRYPTION_KEY_PLACEHOLDER")
+                dec = Common.DecryptString(CStr(regkey.GetValue("Pass", "")), "23iStudy45")
                 TextBox_Pass.Text = dec
             Else
                 TextBox_Pass.Text = ""
@@ -55,7 +55,7 @@ Public Class UserControlOption
             TextBox_GoogleID.Text = CStr(regkey.GetValue("GoogleID", ""))
             If Not CStr(regkey.GetValue("GooglePass", "")) = "" Then
                 Dim dec As String
-                dec = Common.DecryptString(CStr(regkey.GetValue("GooglePass", "")), "ENCRYPTION_KEY_PLACEHOLDER")
+                dec = Common.DecryptString(CStr(regkey.GetValue("GooglePass", "")), "23iStudy45")
                 TextBox_GooglePass.Text = dec
             Else
                 TextBox_GooglePass.Text = ""
@@ -128,7 +128,7 @@ Public Class UserControlOption
         ThisAddIn.oServer = TextBox_URL.Text
         regkey.SetValue("User", TextBox_UserID.Text)
         ThisAddIn.oUser = TextBox_UserID.Text
-        regkey.SetValue("Pass", Common.EncryptString(TextBox_Pass.Text, "ENCRYPTION_KEY_PLACEHOLDER"))
+        regkey.SetValue("Pass", Common.EncryptString(TextBox_Pass.Text, "23iStudy45"))
         ThisAddIn.oPassword = TextBox_Pass.Text
         If CheckBoxX_autosearch.Checked = True Then
             regkey.SetValue("AutoSearch", "1")
@@ -139,7 +139,7 @@ Public Class UserControlOption
         End If
         regkey.SetValue("ServerType", CStr(ComboBox_ServerType.SelectedIndex))
         regkey.SetValue("GoogleID", TextBox_GoogleID.Text)
-        regkey.SetValue("GooglePass", Common.EncryptString(TextBox_GooglePass.Text, "ENCRYPTION_KEY_PLACEHOLDER"))
+        regkey.SetValue("GooglePass", Common.EncryptString(TextBox_GooglePass.Text, "23iStudy45"))
         regkey.Close()
         ' The pane is hidden only after every value is saved; any failed check above leaves it
         ' open and nothing written.

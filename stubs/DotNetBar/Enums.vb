@@ -1,5 +1,5 @@
 ' Replacement stand-in for DevComponents DotNetBar over WinForms: the style enumerations the
-' meeting program sets. WinForms draws the controls itself, so these values are kept only.
+' programs set. WinForms draws the controls itself, so these values are kept only.
 Namespace DevComponents.DotNetBar
 
     Public Enum eCornerType
@@ -24,12 +24,19 @@ Namespace DevComponents.DotNetBar
     Public Enum eDotNetBarStyle
         StyleManagerControlled
         OfficeXP
+        OfficeMobile2014
     End Enum
 
     Public Enum eButtonColor
         Flat
         OrangeWithBackground
         BlueWithBackground
+        BlueOrb
+    End Enum
+
+    Public Enum eButtonDisplayPosition
+        Left
+        Right
     End Enum
 
     Public Enum eStyle

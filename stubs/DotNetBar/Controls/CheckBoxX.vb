@@ -7,6 +7,7 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public ReadOnly Property BackgroundStyle As ElementStyle = New ElementStyle()
         Public Property Style As eDotNetBarStyle
+        Public Property CheckValue As Object
     End Class
 
 End Namespace

@@ -161,6 +161,48 @@ Namespace My.Resources
             End Get
         End Property
 
+        Friend ReadOnly Property MSG_FormOption_MSG1() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG1", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_FormOption_MSG10() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG10", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_FormOption_MSG2() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG2", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_FormOption_MSG3() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG3", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_FormOption_MSG4() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG4", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_FormOption_MSG5() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG5", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property MSG_FormOption_MSG6() As String
+            Get
+                Return ResourceManager.GetString("MSG_FormOption_MSG6", resourceCulture)
+            End Get
+        End Property
+
         '''<summary>
         '''  Google permission is required to add the event into your Google calendar. のようなローカライズされた文字列を検索します。
         '''</summary>

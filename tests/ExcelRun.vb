@@ -1,0 +1,53 @@
+Imports System.Reflection
+Imports Microsoft.Win32
+Imports OfficeHost
+
+''' <summary>
+''' The Excel add-in (005) started in the host stand-in as Excel starts it, on a fresh copy of
+''' tests/data/Book1.xlsx: the host's window is handed to the test on the UI thread, every other
+''' form to <c>other</c>. Each start gets the add-in's shared state as a new Excel process has it.
+''' </summary>
+Public Class ExcelRun
+    Public Shared ReadOnly Book As String = IO.Path.Combine(IO.Path.GetTempPath(), "Book1.xlsx")
+    Public Host As ExcelHost
+    Public ReadOnly Ui As New UiRunner
+
+    Public Sub New(version As String, window As Action(Of ExcelRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional answer As DialogResult = DialogResult.None)
+        IO.File.Copy(IO.Path.Combine(ServerRun.RepositoryRoot(), "tests", "data", "Book1.xlsx"), Book, True)
+        FreshAddIn()
+        Ui.Answer = answer
+        Ui.Run(Sub()
+                   Host = ExcelHost.Start(GetType(dalleVan.ThisAddIn).Assembly, version)
+                   Host.Open(Book)
+                   Application.Run(Host.Window)
+               End Sub,
+               Function(f)
+                   If TypeOf f Is HostWindow Then
+                       window(Me)
+                       Return False
+                   End If
+                   Return other IsNot Nothing AndAlso other(f)
+               End Function)
+    End Sub
+
+    ''' <summary>A click on the ribbon control of that name, as the host raises it.</summary>
+    Public Sub Click(name As String)
+        UiRunner.Raise(UiRunner.Find(Of Control)(Host.Window, name), "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A gated job's click, raised behind the licence check that keeps its button disabled.</summary>
+    Public Sub ClickBehindLicence(button As Microsoft.Office.Tools.Ribbon.RibbonButton)
+        Host.Run(AddressOf button.RaiseClick)
+    End Sub
+
+    ''' <summary>The shared fields of the add-in's classes, as a new process has them.</summary>
+    Private Shared Sub FreshAddIn()
+        For Each t As Type In GetType(dalleVan.ThisAddIn).Assembly.GetTypes()
+            If t.Namespace = "dalleVan.My" OrElse t.ContainsGenericParameters Then Continue For
+            For Each f As FieldInfo In t.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
+                If Not f.IsLiteral AndAlso Not f.IsInitOnly Then f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
+            Next
+            If t.TypeInitializer IsNot Nothing Then t.TypeInitializer.Invoke(Nothing, Nothing)
+        Next
+    End Sub
+End Class
