@@ -506,7 +506,10 @@ Partial Public Class Ribbon1
     Private Sub GetSlideShow_Screen(ByVal Wn As Microsoft.Office.Interop.Excel.Window)
         Dim bmp2 As Bitmap
         bmp2 = Common.CaptureWindow(Globals.ThisAddIn.Application.Hwnd)
-        bmp2.Save(ThisAddIn.oTargetPath & "slideshow.jpg")
+        ' libgdiplus takes a path as it is, backslashes included, so the image goes through a stream.
+        Using file As New FileStream(ThisAddIn.oTargetPath & "slideshow.jpg", FileMode.Create)
+            bmp2.Save(file, ImageFormat.Png)
+        End Using
         bmp2.Dispose()
         Dim upfilename = Globals.ThisAddIn.uploadFileToServer(ThisAddIn.oTargetPath & "slideshow.jpg")
         Globals.ThisAddIn.sendBroadcastMessage("annotation-showfile", upfilename)

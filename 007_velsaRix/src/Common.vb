@@ -17,8 +17,9 @@ Module Common
     Public Licence_1 As Boolean
     Public Licence_2 As Boolean
     Public istudypath As String
-    <DllImport("USER32.DLL", EntryPoint:="SetFocus", CharSet:=CharSet.Auto)>
+    ' Mono has no user32 SetFocus: the control of that window takes the focus.
     Public Function SetFocus(ByVal hwnd As IntPtr) As Boolean
+        Return Control.FromHandle(hwnd).Focus()
     End Function
     <DllImport("user32.dll", EntryPoint:="FindWindow", CharSet:=CharSet.Auto)>
     Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
@@ -73,23 +74,16 @@ Module Common
         Return bmp
     End Function
     Public Function CaptureWindow(ByVal hWnd As IntPtr) As Bitmap
-        'ウィンドウのデバイスコンテキストを取得
-        Dim srcHdc As IntPtr = GetWindowDC(hWnd)
-        'ウィンドウの大きさを取得
-        Dim rect As New RECT
-        GetWindowRect(hWnd, rect)
-        Dim cgx As Integer = rect.right - rect.left
-        Dim cgy As Integer = rect.bottom - rect.top
+        ' Mono has no user32 window DC: the window's area is copied from the screen.
+        Dim rect As Rectangle = Control.FromHandle(hWnd).Bounds
+        Dim cgx As Integer = rect.Width
+        Dim cgy As Integer = rect.Height
         'Bitmapの作成
         Dim bmp As New Bitmap(cgx, cgy)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        Dim destHdc As IntPtr = g.GetHdc()
         'ウィンドウをコピーする
-        BitBlt(destHdc, 0, 0, bmp.Width, bmp.Height, srcHdc, 0, 0, &H40CC0020)
-        g.ReleaseHdc(destHdc)
+        g.CopyFromScreen(rect.Location, Point.Empty, rect.Size)
         g.Dispose()
-        'デバイスコンテキストを解放する
-        ReleaseDC(hWnd, srcHdc)
         Return bmp
     End Function
     Public Sub setHelpFile(ByRef HelpProvider1 As HelpProvider)
