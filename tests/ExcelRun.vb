@@ -1,5 +1,5 @@
 Imports System.Reflection
-Imports Microsoft.Win32
+Imports Excel = Microsoft.Office.Interop.Excel
 Imports OfficeHost
 
 ''' <summary>
@@ -12,10 +12,16 @@ Public Class ExcelRun
     Public Host As ExcelHost
     Public ReadOnly Ui As New UiRunner
 
-    Public Sub New(version As String, window As Action(Of ExcelRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional answer As DialogResult = DialogResult.None)
+    ''' <param name="prepare">changes the workbook (through Excel's objects) before the start</param>
+    Public Sub New(version As String, window As Action(Of ExcelRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional prepare As Action(Of Excel.Workbook) = Nothing)
         IO.File.Copy(IO.Path.Combine(ServerRun.RepositoryRoot(), "tests", "data", "Book1.xlsx"), Book, True)
+        If prepare IsNot Nothing Then
+            Dim workbook As Excel.Workbook = New Excel.Application(version).Workbooks.Open(Book)
+            prepare(workbook)
+            workbook.Save()
+            workbook.Close()
+        End If
         FreshAddIn()
-        Ui.Answer = answer
         Ui.Run(Sub()
                    Host = ExcelHost.Start(GetType(dalleVan.ThisAddIn).Assembly, version)
                    Host.Open(Book)
@@ -33,6 +39,11 @@ Public Class ExcelRun
     ''' <summary>A click on the ribbon control of that name, as the host raises it.</summary>
     Public Sub Click(name As String)
         UiRunner.Raise(UiRunner.Find(Of Control)(Host.Window, name), "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>A custom document property added to the workbook, as the add-in adds them.</summary>
+    Public Shared Sub AddProperty(workbook As Excel.Workbook, name As String, value As String)
+        CType(workbook.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties).Add(Name:=name, LinkToContent:=False, Type:=Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, Value:=value)
     End Sub
 
     ''' <summary>A gated job's click, raised behind the licence check that keeps its button disabled.</summary>

@@ -46,6 +46,7 @@ Public Class ServerRun
             key.SetValue("Server", serverUrl)
             key.SetValue("AutoSearch", If(serverUrl = "", "1", "0"))
             key.SetValue("SsdpAddress", "127.0.0.1:" & SsdpPort)
+            key.SetValue("BroadcastAddress", "127.0.0.1")
             key.SetValue("GoogleID", "admin@example.com")
             key.SetValue("GooglePass", Common.EncryptString("admin123", "23iStudy45"))
         End Using

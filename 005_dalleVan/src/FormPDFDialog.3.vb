@@ -617,8 +617,6 @@ Partial Public Class FormPDFDialog
                 ' documents.
                 postData += "Content-Disposition: form-data; name=""func""" + vbCrLf + vbCrLf + "1" + vbCrLf
                 postData += "--" + boundary + vbCrLf
-                postData += "Content-Disposition: form-data; name=""docname[]""" + vbCrLf + vbCrLf + TextBoxX_DocName.Text + vbCrLf
-                postData += "--" + boundary + vbCrLf
                 postData += "Content-Disposition: form-data; name=""eventid""" + vbCrLf + vbCrLf + course_id + vbCrLf
                 postData += "--" + boundary + vbCrLf
                 postData += "Content-Disposition: form-data; name=""eventname""" + vbCrLf + vbCrLf + TextBoxX_CourseName.Text + vbCrLf

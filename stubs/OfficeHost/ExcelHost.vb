@@ -58,6 +58,7 @@ Public Class ExcelHost
             LastError = ex
             Console.Error.WriteLine("add-in: " & ex.ToString())
         End Try
+        If Window IsNot Nothing AndAlso Not Window.IsDisposed Then Window.ShowState()
     End Sub
 
     Public Sub Open(path As String)

@@ -97,7 +97,7 @@ Public Class HostWindow
     End Function
 
     ''' <summary>Shows each ribbon object's state on its control, and the status bar text.</summary>
-    Private Sub ShowState()
+    Friend Sub ShowState()
         For Each pair In shown
             Dim view As Control = pair.Key
             Dim item As RibbonComponent = pair.Value

@@ -1,0 +1,316 @@
+Imports Microsoft.Office.Core
+Imports Microsoft.Win32
+Imports Xunit
+Imports dalleVan
+
+''' <summary>
+''' The Excel 2013 add-in's jobs, each run in the host stand-in as Excel runs the add-in, against the
+''' meeting server stand-in. The licence stays closed: a job it gates is raised behind the check.
+''' </summary>
+Public Class ExcelAddInTests
+    Private Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel-install")
+
+    Private Shared Function Ribbon() As Ribbon1
+        Return Globals.Ribbons.Ribbon1
+    End Function
+
+    ''' <summary>The install folder in HKLM Path, as the installer writes it (closing backslash), with other machine values.</summary>
+    Private Shared Sub Install(ParamArray values As String())
+        IO.Directory.CreateDirectory(installFolder)
+        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
+            key.SetValue("Path", installFolder & "\")
+            For i As Integer = 0 To values.Length - 1 Step 2
+                key.SetValue(values(i), values(i + 1))
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>A PDF made earlier for the workbook under that meeting number.</summary>
+    Private Shared Sub MadePdf(server As ServerRun, meeting As String)
+        IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, meeting))
+        IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, meeting, "Book1.pdf"), True)
+    End Sub
+
+    Private Shared Function Lines(text As String) As String()
+        Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ' Job 1: in Excel 2013 the start reads the settings and keeps the licence gate closed; an OEM
+    ' "@meeting" start asks the resource library for its titles, and reports that it is missing.
+    <Fact>
+    Public Sub StartIn2013ReadsTheSettingsBehindAClosedLicence()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Install("OEM", "@meeting")
+            Dim gate As Boolean() = Nothing
+            Dim run As New ExcelRun("15.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().ButtonItem_PDFSave.Enabled, Ribbon().Button_SlideList.Enabled, Ribbon().ButtonItem_Send.Enabled, Ribbon().Button_SyncSlideShow.Enabled})
+            Assert.Equal({True, False, False, False, True}, gate)
+            Assert.False(Common.Licence_1)
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Assert.Single(run.Ui.Messages, Function(m) m.StartsWith("Err:"))
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
+
+    ' The version gate: another Excel hides the tab and reads no settings.
+    <Fact>
+    Public Sub AnotherExcelVersionHidesTheTabAndReadsNoSettings()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim shown As Boolean = True
+            Dim run As New ExcelRun("14.0", Sub(r) shown = UiRunner.Find(Of Control)(r.Host.Window, "Button_SyncSlideShow").Visible)
+            Assert.False(shown)
+            Assert.False(Ribbon().telnoNorViewerTab1.Visible)
+            Assert.Null(ThisAddIn.oServer)
+        End Using
+    End Sub
+
+    ' Job 2: the ribbon's load applies its labels; at 100 % the icons stay the designer's.
+    <Fact>
+    Public Sub RibbonLoadAppliesTheLabels()
+        Dim labels As String() = Nothing
+        Dim run As New ExcelRun("15.0", Sub(r) labels = {"ButtonItem_PDFSave", "Button_SyncSlideShow", "Button_Help"}.Select(Function(n) UiRunner.Find(Of Control)(r.Host.Window, n).Text).ToArray())
+        Assert.Equal({"Upload PDF", "Connect", "Help"}, labels)
+        Assert.Equal(100, ThisAddIn.oDPIX)
+    End Sub
+
+    ' Job 3: a workbook whose PDF was made shows the groups with Preview on; closing the last
+    ' workbook hides them and the sheet list.
+    <Fact>
+    Public Sub OpeningAWorkbookShowsItsGroupsAndClosingTheLastHidesThem()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            MadePdf(server, "5")
+            Dim opened As Boolean() = Nothing, closed As Boolean() = Nothing
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        opened = {Ribbon().Group_Action.Visible, Ribbon().Group_Edit.Visible, Ribbon().Button_Preview.Enabled}
+                                        r.ClickBehindLicence(Ribbon().Button_SlideList)
+                                        r.Host.CloseWorkbook()
+                                        closed = {Ribbon().Group_Action.Visible, Ribbon().Group_Edit.Visible, ThisAddIn.myTaskPaneL.Visible}
+                                    End Sub,
+                                    prepare:=Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_PDFDailog_DocID, "5"))
+            Assert.Equal({True, True, True}, opened)
+            Assert.Equal({False, False, False}, closed)
+        End Using
+    End Sub
+
+    ' Job 4: the sheet list shows the sheets with content; an unticked sheet is kept in the workbook.
+    <Fact>
+    Public Sub TheSheetListKeepsAnUntickedSheetInTheWorkbook()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim sheets As String() = Nothing, kept As String = Nothing
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.ClickBehindLicence(Ribbon().Button_SlideList)
+                                        Dim tree = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1")
+                                        sheets = tree.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+                                        tree.Nodes(1).Checked = False
+                                        kept = CType(r.Host.Application.ActiveWorkbook.CustomDocumentProperties, DocumentProperties).Item(dalleVan.My.Resources.MSG_USERLIST_MSG2).Value
+                                    End Sub)
+            Assert.Equal({"Sales", "Notes"}, sheets)
+            Assert.Equal("Notes", kept)
+        End Using
+    End Sub
+
+    ' Job 5: the options pane refuses a server address without a path, then saves the settings
+    ' (the password encrypted) and closes.
+    <Fact>
+    Public Sub TheOptionsPaneChecksAndSavesTheSettings()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim loaded As String = Nothing, paneOpen As Boolean = True
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.Click("Button_Setting")
+                                        Dim pane = ThisAddIn.myControlO
+                                        loaded = pane.TextBox_UserID.Text
+                                        pane.TextBox_URL.Text = "http://127.0.0.1:18080/"
+                                        pane.Button_Ok.PerformClick()
+                                        pane.TextBox_URL.Text = ServerRun.Url
+                                        pane.TextBox_UserID.Text = "user1"
+                                        pane.TextBox_Pass.Text = "user1pass"
+                                        pane.Button_Ok.PerformClick()
+                                        paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
+                                    End Sub)
+            Assert.Equal("admin", loaded)
+            Assert.Equal({dalleVan.My.Resources.MSG_OPTION_ERROR4}, run.Ui.Messages)
+            Assert.False(paneOpen)
+            Using key = Registry.CurrentUser.OpenSubKey(ServerRun.keyname)
+                Assert.Equal("user1", key.GetValue("User"))
+                Assert.Equal("user1pass", Common.DecryptString(key.GetValue("Pass"), "23iStudy45"))
+            End Using
+            Assert.Equal("user1", ThisAddIn.oUser)
+        End Using
+    End Sub
+
+    ' Job 6: the PDF of the sheets is made, with a bookmark for each sheet not left out, registered
+    ' to the meeting chosen in the calendar, and shown.
+    <Fact>
+    Public Sub UploadPdfRegistersTheSheetsToAMeeting()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim meeting As String = Nothing, written As String = Nothing, pages As Integer, bookmarks As String() = Nothing
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                        Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                        pages = view.PdfDocument1.PageCount
+                                        bookmarks = view.PdfDocument1.Outline.Select(Function(o) o.Title).ToArray()
+                                        view.Close()
+                                        written = CType(r.Host.Application.ActiveWorkbook.CustomDocumentProperties, DocumentProperties).Item(dalleVan.My.Resources.MSG_PDFDailog_DocID).Value
+                                    End Sub,
+                                    Function(f)
+                                        If TypeOf f Is FormMeeting Then
+                                            UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
+                                            Return True
+                                        End If
+                                        If TypeOf f Is FormPDFView Then Return True
+                                        Dim dialog = DirectCast(f, FormPDFDialog)
+                                        meeting = dialog.event_id
+                                        dialog.ButtonX1.PerformClick()
+                                        Return True
+                                    End Function,
+                                    Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_USERLIST_MSG2, "Notes"))
+            Assert.Equal({"HostWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
+            Assert.Equal(2, pages)
+            Assert.Equal({"Sales"}, bookmarks)
+            Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Book1.pdf,Quarterly review,"))
+            Assert.Equal(meeting, written)
+        End Using
+    End Sub
+
+    ' A new meeting whose number is taken is warned of as it is typed, and refused by the server
+    ' (E003): the dialog stays open.
+    <Fact>
+    Public Sub ANewMeetingWithATakenNumberIsRefused()
+        Using server As New ServerRun(Function(seed) seed.Replace("version=3", "version=3" & vbLf & "numbers=manual"))
+            server.Settings("admin", "admin123")
+            Dim stillOpen As Boolean
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
+                                    Function(f)
+                                        If TypeOf f Is FormMeeting Then
+                                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
+                                            Return False
+                                        End If
+                                        If TypeOf f Is FormUsers Then
+                                            Dim users = DirectCast(f, FormUsers)
+                                            users.ListBox_Member.SelectedIndex = 2
+                                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(users, "ButtonX1").PerformClick()
+                                            Return True
+                                        End If
+                                        Dim dialog = DirectCast(f, FormPDFDialog)
+                                        dialog.TextBoxX_CourseId2.Text = "1"
+                                        UiRunner.Raise(dialog.TextBoxX_CourseId2, "OnLeave", EventArgs.Empty)
+                                        dialog.TextBoxX_CourseName2.Text = "Second planning"
+                                        dialog.TextBoxX_Start.Text = "1800"
+                                        dialog.TextBoxX_End.Text = "1900"
+                                        dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                        dialog.ButtonX3.PerformClick()
+                                        dialog.ButtonX1.PerformClick()
+                                        stillOpen = dialog.Visible
+                                        Return False
+                                    End Function)
+            Assert.Equal({dalleVan.My.Resources.MSG_PDFDailog_MSG23, dalleVan.My.Resources.MSG_PDFDailog_MSG17}, run.Ui.Messages)
+            Assert.True(stillOpen)
+            Assert.Equal("Weekly planning", Lines(server.Post("restevent.php")).First(Function(l) l.StartsWith("1,")).Split(","c)(4))
+        End Using
+    End Sub
+
+    ' Job 7: Preview opens the PDF made for the workbook in the viewer, with its page count.
+    <Fact>
+    Public Sub PreviewShowsThePdfMadeForTheWorkbook()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            MadePdf(server, "5")
+            Dim shown As String = Nothing, pages As Integer
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.ClickBehindLicence(Ribbon().Button_Preview)
+                                        Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                        shown = view.PdfDocument1.FilePath
+                                        pages = view.PdfDocument1.PageCount
+                                        view.Close()
+                                    End Sub,
+                                    prepare:=Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_PDFDailog_DocID, "5"))
+            Assert.Equal(server.Target & "\5\Book1.pdf", shown)
+            Assert.Equal(1, pages)
+        End Using
+    End Sub
+
+    ' Job 8: the licence server refuses an activation; its answer is shown and the licence stays closed.
+    <Fact>
+    Public Sub TheLicenceServerRefusesAnActivation()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Install()
+            IO.File.WriteAllText(IO.Path.Combine(installFolder, "LicenceURL.cfg"), "url=http://127.0.0.1:" & ServerRun.HttpPort & "/licence.php" & vbCrLf)
+            Dim answer As String = Nothing, mac As String = Nothing
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r) r.Click("Button_Licence"),
+                                    Function(f)
+                                        Dim licence = DirectCast(f, LicForm)
+                                        licence.TextBoxX_Serial.Text = "ABCD-1234"
+                                        licence.TextBoxX_EMail.Text = "user@example.com"
+                                        licence.Button3.PerformClick()
+                                        answer = licence.Label_Errmsg.Text
+                                        licence.Button4.PerformClick()
+                                        mac = licence.TextBoxX_MacAddr.Text
+                                        Return False
+                                    End Function)
+            Assert.Equal("This licence server does not issue licences.", answer)
+            Assert.Equal(Common.getMacAddr(), mac)
+            Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
+            Assert.False(Ribbon().Button_Licence.Checked)
+        End Using
+    End Sub
+
+    ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    <Fact>
+    Public Sub HelpStartsTheHelpFile()
+        Install()
+        Dim opened As String = IO.Path.Combine(installFolder, "opened")
+        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
+        IO.File.Delete(opened)
+        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
+        Dim run As New ExcelRun("15.0", Sub(r) r.Click("Button_Help"))
+        For i As Integer = 1 To 50
+            If IO.File.Exists(opened) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.True(IO.File.Exists(opened))
+        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+    End Sub
+
+    ' Job 10: connect (autoconfig, login, rooms), choose a room and group, send the screen (relay,
+    ' UDP broadcast and message server), then disconnect.
+    <Fact>
+    Public Sub TheScreenIsSentToTheChosenRoom()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim rooms As String() = Nothing
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.Click("Button_SyncSlideShow")
+                                        rooms = Ribbon().DropDown_Room.Items.Select(Function(i) i.Label).ToArray()
+                                        Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
+                                        group.Text = "G1"
+                                        UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
+                                        Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
+                                        list.SelectedIndex = 1
+                                        UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                        r.Click("ButtonItem_Send")
+                                        r.Click("Button_SyncSlideShow")
+                                    End Sub)
+            Assert.Equal({"Room A", "Room B", "Hall"}, rooms)
+            Dim sent = IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log"))
+            Assert.Equal({"annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1", "annotation-showend,,r2,G1"}, sent)
+            Assert.True(IO.File.Exists(IO.Path.Combine(server.Data, "relay", "r2", "slideshow.jpg")))
+            Assert.Equal(2, IO.File.ReadAllLines(IO.Path.Combine(server.Data, "messages.log")).Length)
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
+End Class
