@@ -16,9 +16,9 @@ Public Class HostWindow
     Private ReadOnly rightDock As New Panel With {.Dock = DockStyle.Right, .Width = 300, .Visible = False}
     Private ReadOnly sheets As New TabControl With {.Dock = DockStyle.Fill}
     Private ReadOnly statusText As New ToolStripStatusLabel
-    Private ReadOnly refresh As New Timer With {.Interval = 200}
+    Private ReadOnly stateTimer As New Timer With {.Interval = 200}
     ''' <summary>Each drawn control and the ribbon object it shows.</summary>
-    Private ReadOnly shown As New Dictionary(Of Control, RibbonComponent)
+    Private ReadOnly drawn As New Dictionary(Of Control, RibbonComponent)
 
     Public Sub New(host As ExcelHost)
         Me.host = host
@@ -38,13 +38,13 @@ Public Class HostWindow
         Controls.Add(ribbonBar)
         Controls.Add(menu)
         Controls.Add(status)
-        AddHandler refresh.Tick, Sub() ShowState()
+        AddHandler stateTimer.Tick, Sub() ShowState()
         AddHandler sheets.SelectedIndexChanged, Sub() If sheets.SelectedTab IsNot Nothing Then CType(sheets.SelectedTab.Tag, Excel.Worksheet).Activate()
         For Each panes As CustomTaskPaneCollection In host.Factory.TaskPaneCollections
             AddHandler panes.PaneAdded, Sub(pane, e) AddHandler CType(pane, CustomTaskPane).VisibleChanged, AddressOf PaneVisibleChanged
         Next
         host.Application.Hwnd = CInt(Handle)
-        refresh.Start()
+        stateTimer.Start()
     End Sub
 
     Private Sub OpenClicked(sender As Object, e As EventArgs)
@@ -61,7 +61,7 @@ Public Class HostWindow
                     Dim box As New GroupBox With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Tag = ribbonTab}
                     Dim row As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Location = New Point(3, 16), .WrapContents = False}
                     box.Controls.Add(row)
-                    shown(box) = group
+                    drawn(box) = group
                     For Each item In group.Items
                         row.Controls.Add(MakeControl(item))
                     Next
@@ -92,13 +92,13 @@ Public Class HostWindow
             made = New Label With {.Width = 2, .Height = 48, .BorderStyle = BorderStyle.Fixed3D}
         End If
         made.Name = item.Name
-        shown(made) = item
+        drawn(made) = item
         Return made
     End Function
 
     ''' <summary>Shows each ribbon object's state on its control, and the status bar text.</summary>
     Friend Sub ShowState()
-        For Each pair In shown
+        For Each pair In drawn
             Dim view As Control = pair.Key
             Dim item As RibbonComponent = pair.Value
             If TypeOf view Is GroupBox Then
