@@ -219,6 +219,41 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
+    ' A new meeting in a booked room at a booked time is warned of once both times are in.
+    <Fact>
+    Public Sub AClashInTheSameRoomIsWarned()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Dim run As ExcelRun
+            Try
+                run = New ExcelRun("15.0",
+                                   Sub(r)
+                                       ' The date box shows the short date that the server's dates are written in.
+                                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+                                       r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                   End Sub,
+                                   Function(f)
+                                       If TypeOf f Is FormMeeting Then
+                                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
+                                           Return False
+                                       End If
+                                       Dim dialog = DirectCast(f, FormPDFDialog)
+                                       dialog.DateTimeInput1.Value = Today
+                                       dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                       dialog.TextBoxX_Start.Text = "10:30"
+                                       UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
+                                       dialog.TextBoxX_End.Text = "11:30"
+                                       UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
+                                       Return False
+                                   End Function)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Equal({dalleVan.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
+        End Using
+    End Sub
+
     ' Job 7: Preview opens the PDF made for the workbook in the viewer, with its page count.
     <Fact>
     Public Sub PreviewShowsThePdfMadeForTheWorkbook()
