@@ -92,12 +92,7 @@ Namespace Microsoft.Office.Core
         ''' <summary>The property with this name (a String) or at this 1-based position.</summary>
         Default Public ReadOnly Property Item(Index As Object) As DocumentProperty
             Get
-                If TypeOf Index Is String Then
-                    Dim found = _items.Find(Function(p) String.Equals(p.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
-                    If found Is Nothing Then Throw New ArgumentException("No document property is named """ & CStr(Index) & """.", NameOf(Index))
-                    Return found
-                End If
-                Return _items(CInt(Index) - 1)
+                Return NamedItems.Find(_items, Index, Function(p) p.Name, "document property")
             End Get
         End Property
 
@@ -148,6 +143,19 @@ Namespace Microsoft.Office.Core
             End Select
         End Function
     End Class
+
+    ''' <summary>The lookup Office's collections share: by name (case-insensitive) or 1-based position.</summary>
+    Friend Module NamedItems
+        ''' <summary>The item named Index (a String) or at that 1-based position; a missing name throws.</summary>
+        Friend Function Find(Of T)(items As List(Of T), Index As Object, name As Func(Of T, String), what As String) As T
+            If TypeOf Index Is String Then
+                Dim found = items.Find(Function(i) String.Equals(name(i), CStr(Index), StringComparison.OrdinalIgnoreCase))
+                If found Is Nothing Then Throw New ArgumentException("No " & what & " is named """ & CStr(Index) & """.", NameOf(Index))
+                Return found
+            End If
+            Return items(CInt(Index) - 1)
+        End Function
+    End Module
 
     ''' <summary>A file dialog; only the folder picker is stood in, by a WinForms FolderBrowserDialog.</summary>
     Public Class FileDialog

@@ -103,12 +103,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>The workbook at this 1-based position, or with this name.</summary>
         Default Public ReadOnly Property Item(Index As Object) As Workbook
             Get
-                If TypeOf Index Is String Then
-                    Dim found = _list.Find(Function(w) String.Equals(w.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
-                    If found Is Nothing Then Throw New ArgumentException("No open workbook is named """ & CStr(Index) & """.", NameOf(Index))
-                    Return found
-                End If
-                Return _list(CInt(Index) - 1)
+                Return NamedItems.Find(_list, Index, Function(w) w.Name, "open workbook")
             End Get
         End Property
 

@@ -111,12 +111,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>The worksheet at this 1-based position, or with this name.</summary>
         Default Public ReadOnly Property Item(Index As Object) As Worksheet
             Get
-                If TypeOf Index Is String Then
-                    Dim found = _list.Find(Function(s) String.Equals(s.Name, CStr(Index), StringComparison.OrdinalIgnoreCase))
-                    If found Is Nothing Then Throw New ArgumentException("No sheet is named """ & CStr(Index) & """.", NameOf(Index))
-                    Return found
-                End If
-                Return _list(CInt(Index) - 1)
+                Return NamedItems.Find(_list, Index, Function(s) s.Name, "sheet")
             End Get
         End Property
 

@@ -1,6 +1,6 @@
 ' Plain stand-in of the Excel object model (Microsoft.Office.Interop.Excel / Microsoft.Office.Core),
 ' namespace Microsoft.Office.Interop.Excel: Worksheet (its cells as read from the .xlsx, Activate,
-' ExportAsFixedFormat writing a PDF of the cell texts) and Range (a cell or block of cells: Value, Text,
+' ExportAsFixedFormat writing a PDF of the cell texts; cells are read only) and Range (a cell or block of cells: Value, Text,
 ' Row, Column, Item, SpecialCells for the last cell).
 Imports System.Globalization
 Imports System.IO
@@ -18,18 +18,13 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>The last used row and column, worked out when first asked for (0 until then).</summary>
         Private _lastRow, _lastColumn As Integer
 
-        Friend Sub New(book As Workbook, name As String, index As Integer, partId As String)
+        Friend Sub New(book As Workbook, name As String, index As Integer)
             Me.Book = book
             Me.Name = name
             Me.Index = index
-            Me.PartId = partId
         End Sub
 
         Friend ReadOnly Property Book As Workbook
-        ''' <summary>The relationship id of the sheet's part in the file.</summary>
-        Friend ReadOnly Property PartId As String
-        ''' <summary>The keys of the cells written through the object model since the last save.</summary>
-        Friend ReadOnly Property ChangedCells As New HashSet(Of Long)
 
         ''' <summary>The sheet's name (its tab).</summary>
         Public ReadOnly Property Name As String
@@ -93,22 +88,6 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>Keeps a value read from the file.</summary>
         Friend Sub LoadValue(row As Integer, column As Integer, value As Object)
             _cells(Key(row, column)) = value
-        End Sub
-
-        ''' <summary>Writes a value through the object model: kept for Save, the workbook is changed.</summary>
-        Friend Sub SetValue(row As Integer, column As Integer, value As Object)
-            Dim d As Double
-            If TypeOf value Is Date Then
-                value = CDate(value).ToOADate()
-            ElseIf TypeOf value Is String AndAlso Double.TryParse(CStr(value), NumberStyles.Float, CultureInfo.CurrentCulture, d) Then
-                value = d
-            ElseIf value IsNot Nothing AndAlso Not TypeOf value Is String AndAlso Not TypeOf value Is Boolean Then
-                value = System.Convert.ToDouble(value, CultureInfo.InvariantCulture)
-            End If
-            If value Is Nothing Then _cells.Remove(Key(row, column)) Else _cells(Key(row, column)) = value
-            _lastRow = 0
-            ChangedCells.Add(Key(row, column))
-            Book.MarkChanged()
         End Sub
 
         ''' <summary>The last used row and column (1, 1 for an empty sheet).</summary>
@@ -175,16 +154,12 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>The cell's value: Nothing when empty, Double for a number, String for text,
-        ''' Boolean for TRUE/FALSE. Writing it changes the workbook. Single cells only.</summary>
-        Public Property Value As Object
+        ''' Boolean for TRUE/FALSE. Single cells only.</summary>
+        Public ReadOnly Property Value As Object
             Get
                 CheckSingle()
                 Return _sheet.GetValue(Row, Column)
             End Get
-            Set(value As Object)
-                CheckSingle()
-                _sheet.SetValue(Row, Column, value)
-            End Set
         End Property
 
         ''' <summary>The text shown for the cell ("" when empty), in the General format.</summary>
@@ -205,7 +180,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Private Sub CheckSingle()
-            If _rowCount <> 1 OrElse _columnCount <> 1 Then Throw New NotSupportedException("Only single cells are read or written here.")
+            If _rowCount <> 1 OrElse _columnCount <> 1 Then Throw New NotSupportedException("Only single cells are read here.")
         End Sub
     End Class
 

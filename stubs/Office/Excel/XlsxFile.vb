@@ -2,7 +2,7 @@
 ' reading a workbook from its .xlsx file and saving it back, through DocumentFormat.OpenXml. Read: the
 ' sheets in workbook.xml order with their cells (shared and inline strings, numbers, booleans, cached
 ' formula results), the active tab, the custom file properties (docProps/custom.xml) and the core Title.
-' Saved: the cells written through the object model, the custom properties and the Title.
+' Saved: the custom properties and the Title.
 Imports System.Globalization
 Imports System.IO
 Imports DocumentFormat.OpenXml
@@ -29,7 +29,7 @@ Namespace Microsoft.Office.Interop.Excel
                 For Each entry In wbPart.Workbook.Sheets.Elements(Of S.Sheet)()
                     Dim part = TryCast(wbPart.GetPartById(entry.Id.Value), WorksheetPart)
                     If part Is Nothing Then Continue For ' a chart sheet
-                    Dim sheet As New Worksheet(book, entry.Name.Value, book.Sheets.Count + 1, entry.Id.Value)
+                    Dim sheet As New Worksheet(book, entry.Name.Value, book.Sheets.Count + 1)
                     ReadCells(part, sst, sheet)
                     book.AddSheet(sheet)
                 Next
@@ -106,32 +106,9 @@ Namespace Microsoft.Office.Interop.Excel
             Return n
         End Function
 
-        Private Function ColumnName(column As Integer) As String
-            Dim name = ""
-            While column > 0
-                name = ChrW(AscW("A"c) + (column - 1) Mod 26) & name
-                column = (column - 1) \ 26
-            End While
-            Return name
-        End Function
-
-        ''' <summary>Writes the changed cells, the custom properties and the Title to the file.</summary>
+        ''' <summary>Writes the custom properties and the Title to the file.</summary>
         Friend Sub Save(book As Workbook)
             Using doc = SpreadsheetDocument.Open(book.FullName, True)
-                Dim wbPart = doc.WorkbookPart
-                For Each sheet As Worksheet In book.Sheets
-                    If sheet.ChangedCells.Count = 0 Then Continue For
-                    Dim data = DirectCast(wbPart.GetPartById(sheet.PartId), WorksheetPart).Worksheet.GetFirstChild(Of S.SheetData)()
-                    For Each k In sheet.ChangedCells
-                        Dim cell = FindOrAddCell(data, Worksheet.RowOf(k), Worksheet.ColumnOf(k))
-                        If cell.CellFormula IsNot Nothing AndAlso wbPart.CalculationChainPart IsNot Nothing Then
-                            wbPart.DeletePart(wbPart.CalculationChainPart) ' Excel rebuilds it
-                        End If
-                        WriteCell(cell, sheet.GetValue(Worksheet.RowOf(k), Worksheet.ColumnOf(k)))
-                    Next
-                    sheet.ChangedCells.Clear()
-                Next
-
                 If book.CustomDocumentProperties.Count > 0 OrElse doc.CustomFilePropertiesPart IsNot Nothing Then
                     Dim part = If(doc.CustomFilePropertiesPart, doc.AddCustomFilePropertiesPart())
                     Dim props As New Properties()
@@ -160,39 +137,6 @@ Namespace Microsoft.Office.Interop.Excel
                 Case Else : Return New VTLPWSTR(CStr(p.Value))
             End Select
         End Function
-
-        ''' <summary>The cell at row and column, added in order with its row when missing.</summary>
-        Private Function FindOrAddCell(data As S.SheetData, row As Integer, column As Integer) As S.Cell
-            Dim rowElement = data.Elements(Of S.Row)().FirstOrDefault(Function(x) x.RowIndex.Value >= row)
-            If rowElement Is Nothing OrElse rowElement.RowIndex.Value <> row Then
-                Dim added As New S.Row() With {.RowIndex = CUInt(row)}
-                If rowElement Is Nothing Then data.AppendChild(added) Else data.InsertBefore(added, rowElement)
-                rowElement = added
-            End If
-            Dim cell = rowElement.Elements(Of S.Cell)().FirstOrDefault(Function(x) ColumnNumber(x.CellReference.Value) >= column)
-            If cell Is Nothing OrElse ColumnNumber(cell.CellReference.Value) <> column Then
-                Dim added As New S.Cell() With {.CellReference = ColumnName(column) & row}
-                If cell Is Nothing Then rowElement.AppendChild(added) Else rowElement.InsertBefore(added, cell)
-                cell = added
-            End If
-            Return cell
-        End Function
-
-        Private Sub WriteCell(cell As S.Cell, value As Object)
-            cell.CellFormula = Nothing
-            cell.CellValue = Nothing
-            cell.InlineString = Nothing
-            cell.DataType = Nothing
-            If TypeOf value Is Boolean Then
-                cell.DataType = S.CellValues.Boolean
-                cell.CellValue = New S.CellValue(If(CBool(value), "1", "0"))
-            ElseIf TypeOf value Is Double Then
-                cell.CellValue = New S.CellValue(CDbl(value).ToString("R", Inv))
-            ElseIf value IsNot Nothing Then
-                cell.DataType = S.CellValues.InlineString
-                cell.InlineString = New S.InlineString(New S.Text(CStr(value)) With {.Space = SpaceProcessingModeValues.Preserve})
-            End If
-        End Sub
     End Module
 
 End Namespace
