@@ -1,5 +1,5 @@
 ' Host stand-in (the host's part, no more): Excel's one window. The ribbon's tabs, groups and controls
-' are drawn from the add-in's ribbon objects (a click raises their events, a timer shows their state),
+' are drawn from the add-in's ribbon objects (a click raises their events, and their state is shown after each event the host raises),
 ' the task panes dock at their side, the active workbook's sheets show their cell texts, and the
 ' status bar shows Application.StatusBar.
 Imports Microsoft.Office.Core
@@ -16,7 +16,6 @@ Public Class HostWindow
     Private ReadOnly rightDock As New Panel With {.Dock = DockStyle.Right, .Width = 300, .Visible = False}
     Private ReadOnly sheets As New TabControl With {.Dock = DockStyle.Fill}
     Private ReadOnly statusText As New ToolStripStatusLabel
-    Private ReadOnly stateTimer As New Timer With {.Interval = 200}
     ''' <summary>Each drawn control and the ribbon object it shows.</summary>
     Private ReadOnly drawn As New Dictionary(Of Control, RibbonComponent)
 
@@ -38,13 +37,11 @@ Public Class HostWindow
         Controls.Add(ribbonBar)
         Controls.Add(menu)
         Controls.Add(status)
-        AddHandler stateTimer.Tick, Sub() ShowState()
         AddHandler sheets.SelectedIndexChanged, Sub() If sheets.SelectedTab IsNot Nothing Then CType(sheets.SelectedTab.Tag, Excel.Worksheet).Activate()
         For Each panes As CustomTaskPaneCollection In host.Factory.TaskPaneCollections
             AddHandler panes.PaneAdded, Sub(pane, e) AddHandler CType(pane, CustomTaskPane).VisibleChanged, AddressOf PaneVisibleChanged
         Next
         host.Application.Hwnd = CInt(Handle)
-        stateTimer.Start()
     End Sub
 
     Private Sub OpenClicked(sender As Object, e As EventArgs)
