@@ -95,7 +95,8 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 4: the sheet list shows the sheets with content; an unticked sheet is kept in the workbook.
+    ' Job 4: the sheet list shows the sheets with content (Notes starts with a number); an unticked sheet
+    ' is kept in the workbook.
     <Fact>
     Public Sub TheSheetListKeepsAnUntickedSheetInTheWorkbook()
         Using server As New ServerRun
@@ -224,32 +225,21 @@ Public Class ExcelAddInTests
     Public Sub AClashInTheSameRoomIsWarned()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-            Dim run As ExcelRun
-            Try
-                run = New ExcelRun("15.0",
-                                   Sub(r)
-                                       ' The date box shows the short date that the server's dates are written in.
-                                       Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
-                                       r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
-                                   End Sub,
-                                   Function(f)
-                                       If TypeOf f Is FormMeeting Then
-                                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
-                                           Return False
-                                       End If
-                                       Dim dialog = DirectCast(f, FormPDFDialog)
-                                       dialog.DateTimeInput1.Value = Today
-                                       dialog.ComboBoxEx_Room.SelectedIndex = 0
-                                       dialog.TextBoxX_Start.Text = "10:30"
-                                       UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
-                                       dialog.TextBoxX_End.Text = "11:30"
-                                       UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
-                                       Return False
-                                   End Function)
-            Finally
-                Threading.Thread.CurrentThread.CurrentCulture = culture
-            End Try
+            Dim run As New ExcelRun("15.0", Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
+                                    Function(f)
+                                        If TypeOf f Is FormMeeting Then
+                                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
+                                            Return False
+                                        End If
+                                        Dim dialog = DirectCast(f, FormPDFDialog)
+                                        dialog.DateTimeInput1.Value = Today
+                                        dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                        dialog.TextBoxX_Start.Text = "10:30"
+                                        UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
+                                        dialog.TextBoxX_End.Text = "11:30"
+                                        UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
+                                        Return False
+                                    End Function)
             Assert.Equal({dalleVan.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
         End Using
     End Sub

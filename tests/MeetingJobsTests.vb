@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Threading
 Imports Microsoft.Win32
 Imports Xunit
 Imports velsaRix
@@ -104,7 +103,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 4: a wrong password is refused with the program's own message, and nothing is listed.
+    ' Job 4: a wrong password is refused with the program's own message, nothing is listed, and the program ends.
     <Fact>
     Public Sub ARefusedLoginShowsTheMessage()
         Using server As New ServerRun
@@ -225,27 +224,17 @@ Public Class MeetingJobsTests
     Public Sub AClashInTheSameRoomIsWarned()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim culture As CultureInfo = Thread.CurrentThread.CurrentCulture
-            Dim ui As UiRunner
-            Try
-                ui = RunProgram(Sub(m)
-                                    ' The date box shows the short date that the server's dates are written in.
-                                    Thread.CurrentThread.CurrentCulture = New CultureInfo("ja-JP")
-                                    UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_add").PerformClick()
-                                End Sub,
-                                Function(f)
-                                    Dim dialog = DirectCast(f, FormPDFDialog)
-                                    dialog.DateTimeInput1.Value = Today
-                                    dialog.ComboBoxEx_Room.SelectedIndex = 0
-                                    dialog.TextBoxX_Start.Text = "10:30"
-                                    UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
-                                    dialog.TextBoxX_End.Text = "11:30"
-                                    UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
-                                    Return False
-                                End Function)
-            Finally
-                Thread.CurrentThread.CurrentCulture = culture
-            End Try
+            Dim ui As UiRunner = RunProgram(Sub(m) UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_add").PerformClick(),
+                                            Function(f)
+                                                Dim dialog = DirectCast(f, FormPDFDialog)
+                                                dialog.DateTimeInput1.Value = Today
+                                                dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                                dialog.TextBoxX_Start.Text = "10:30"
+                                                UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
+                                                dialog.TextBoxX_End.Text = "11:30"
+                                                UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
+                                                Return False
+                                            End Function)
             Assert.Equal({velsaRix.My.Resources.MSG_PDFDailog_MSG24}, ui.Messages)
         End Using
     End Sub

@@ -37,7 +37,6 @@ Public Class UiRunner
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEventSlim
         Dim before As New List(Of Form)
-        Dim opened As Boolean = False
         Dim idle As EventHandler =
             Sub(s, e)
                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
@@ -66,11 +65,6 @@ Public Class UiRunner
                                                         End Try
                                                     End Sub))
                 Next
-                ' Under Mono a main form closed inside its Load (a refused login) is disposed but its
-                ' Application.Run goes on waiting; with no form of the run left, the loop is unwound.
-                Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form).Except(before).ToList()
-                If open.Count > 0 Then opened = True
-                If opened AndAlso open.All(Function(f) f.IsDisposed) AndAlso New StackTrace().GetFrames().Count(Function(frame) frame.GetMethod().Name = "RunLoop") = 1 Then Throw New LoopLeftRunning()
             End Sub
         work.Add(Sub()
                      before.AddRange(Application.OpenForms.Cast(Of Form))
@@ -78,7 +72,6 @@ Public Class UiRunner
                      AddHandler Application.Idle, idle
                      Try
                          start()
-                     Catch ex As Exception When TypeOf ex.GetBaseException() Is LoopLeftRunning
                      Catch ex As Exception
                          failure = ex
                      Finally
@@ -111,10 +104,6 @@ Public Class UiRunner
         Next
         Throw New InvalidOperationException("no appointment on the calendar")
     End Sub
-
-    Private Class LoopLeftRunning
-        Inherits Exception
-    End Class
 
     Private Shared Function IsLoaded(f As Form) As Boolean
         Return CBool(GetType(Form).GetField("is_loaded", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))

@@ -89,9 +89,8 @@ Public Class UserControlList
                         Dim srange As Microsoft.Office.Interop.Excel.Range
                         srange = aSheet.Cells(j, k)
                         If srange IsNot Nothing Then
-                            ' An empty cell's Value is Nothing, which VB compares as equal to "",
-                            ' so blank cells never set the flag.
-                            If srange.Value() <> "" Then
+                            ' An empty cell's Text is "", so blank cells never set the flag.
+                            If srange.Text <> "" Then
                                 flg = True
                                 Exit For
                             End If

@@ -1,5 +1,6 @@
 ' Replacement stand-in for DevComponents DotNetBar over WinForms: DateTimeInput is a WinForms
-' DateTimePicker in short date format (Value, Text and the drop-down calendar come from it).
+' DateTimePicker in short date format unless the form's resources set another (Value, Text and the
+' drop-down calendar come from it).
 ' The buttons and the MonthCalendar settings the designer sets are kept only: the picker has its own
 ' drop-down button (Alt+Down opens it) and its own calendar.
 Imports System.ComponentModel

@@ -6,13 +6,30 @@ Namespace DevComponents.DotNetBar.Metro
         Inherits Form
 
         Private loaded As Boolean
+        Private loading As Boolean
+        Private closeAsked As Boolean
 
         ' Under Mono a modal box shown inside Load lets the form's own show message through, which
         ' raises Load again inside the first; Windows raises it once a form.
         Protected Overrides Sub OnLoad(e As EventArgs)
             If loaded Then Return
             loaded = True
+            loading = True
             MyBase.OnLoad(e)
+            loading = False
+            If closeAsked Then Close()
+        End Sub
+
+        ' Under Mono a form closed inside its Load, with a message box shown after the close, leaves its
+        ' Application.Run waiting with no window: the box's loop takes the quit that the close posted,
+        ' where Windows hands it on. So a close asked for in Load is done once Load has ended.
+        Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+            If loading Then
+                closeAsked = True
+                e.Cancel = True
+                Return
+            End If
+            MyBase.OnFormClosing(e)
         End Sub
 
         ' Under Mono, ShowInTaskbar changed on a form whose window exists recreates the window and
