@@ -8,14 +8,14 @@ Imports dalleVan
 ''' meeting server stand-in. The licence stays closed: a job it gates is raised behind the check.
 ''' </summary>
 Public Class ExcelAddInTests
-    Private Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel-install")
+    Friend Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel-install")
 
     Private Shared Function Ribbon() As Ribbon1
         Return Globals.Ribbons.Ribbon1
     End Function
 
     ''' <summary>The install folder in HKLM Path, as the installer writes it (closing backslash), with other machine values.</summary>
-    Private Shared Sub Install(ParamArray values As String())
+    Friend Shared Sub Install(ParamArray values As String())
         IO.Directory.CreateDirectory(installFolder)
         Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
             key.SetValue("Path", installFolder & "\")
@@ -26,12 +26,12 @@ Public Class ExcelAddInTests
     End Sub
 
     ''' <summary>A PDF made earlier for the workbook under that meeting number.</summary>
-    Private Shared Sub MadePdf(server As ServerRun, meeting As String)
+    Friend Shared Sub MadePdf(server As ServerRun, meeting As String)
         IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, meeting))
         IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, meeting, "Book1.pdf"), True)
     End Sub
 
-    Private Shared Function Lines(text As String) As String()
+    Friend Shared Function Lines(text As String) As String()
         Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 

@@ -3,9 +3,9 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Imports OfficeHost
 
 ''' <summary>
-''' The Excel add-in (005) started in the host stand-in as Excel starts it, on a fresh copy of
-''' tests/data/Book1.xlsx: the host's window is handed to the test on the UI thread, every other
-''' form to <c>other</c>. Each start gets the add-in's shared state as a new Excel process has it.
+''' An Excel add-in (005 unless another is given) started in the host stand-in as Excel starts it,
+''' on a fresh copy of tests/data/Book1.xlsx: the host's window is handed to the test on the UI
+''' thread, every other form to <c>other</c>. Each start gets the add-in's shared state as a new Excel process has it.
 ''' </summary>
 Public Class ExcelRun
     Public Shared ReadOnly Book As String = IO.Path.Combine(IO.Path.GetTempPath(), "Book1.xlsx")
@@ -13,7 +13,8 @@ Public Class ExcelRun
     Public ReadOnly Ui As New UiRunner
 
     ''' <param name="prepare">changes the workbook (through Excel's objects) before the start</param>
-    Public Sub New(version As String, window As Action(Of ExcelRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional prepare As Action(Of Excel.Workbook) = Nothing)
+    Public Sub New(version As String, window As Action(Of ExcelRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional prepare As Action(Of Excel.Workbook) = Nothing, Optional addIn As Assembly = Nothing)
+        addIn = If(addIn, GetType(dalleVan.ThisAddIn).Assembly)
         IO.File.Copy(IO.Path.Combine(ServerRun.RepositoryRoot(), "tests", "data", "Book1.xlsx"), Book, True)
         If prepare IsNot Nothing Then
             Dim workbook As Excel.Workbook = New Excel.Application(version).Workbooks.Open(Book)
@@ -21,9 +22,9 @@ Public Class ExcelRun
             workbook.Save()
             workbook.Close()
         End If
-        FreshAddIn()
+        FreshAddIn(addIn)
         Ui.Run(Sub()
-                   Host = ExcelHost.Start(GetType(dalleVan.ThisAddIn).Assembly, version)
+                   Host = ExcelHost.Start(addIn, version)
                    Host.Open(Book)
                    Application.Run(Host.Window)
                End Sub,
@@ -52,9 +53,9 @@ Public Class ExcelRun
     End Sub
 
     ''' <summary>The shared fields of the add-in's classes, as a new process has them.</summary>
-    Private Shared Sub FreshAddIn()
-        For Each t As Type In GetType(dalleVan.ThisAddIn).Assembly.GetTypes()
-            If t.Namespace = "dalleVan.My" OrElse t.ContainsGenericParameters Then Continue For
+    Private Shared Sub FreshAddIn(addIn As Assembly)
+        For Each t As Type In addIn.GetTypes()
+            If t.Namespace = t.Assembly.GetName().Name & ".My" OrElse t.ContainsGenericParameters Then Continue For
             For Each f As FieldInfo In t.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
                 If Not f.IsLiteral AndAlso Not f.IsInitOnly Then f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
             Next

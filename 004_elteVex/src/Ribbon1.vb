@@ -247,7 +247,7 @@ Public Class Ribbon1
 
     Private Sub Ribbon1_Load(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonUIEventArgs) Handles MyBase.Load
         Dim key As Microsoft.Win32.RegistryKey
-        key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Sample Systems Co.,Ltd.\telnoNor Viewer Studio", False)
+        key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio", False)
         If key IsNot Nothing Then
             ThisAddIn.oLocale = CStr(key.GetValue("Locale", ""))
             key.Close()
@@ -337,7 +337,7 @@ Public Class Ribbon1
         Dim reg As Microsoft.Win32.RegistryKey
         Dim RegPath As String
 
-        RegPath = "SOFTWARE\Sample Systems\telnoNor Viewer Studio"
+        RegPath = "SOFTWARE\PririLix\telnoNor Viewer Studio"
         reg = Registry.CurrentUser.OpenSubKey(RegPath)
         If reg IsNot Nothing Then
             Target_current = CStr(reg.GetValue("Target", ""))
@@ -365,7 +365,7 @@ Public Class Ribbon1
             Dim finder As UPNPLib.UPnPDeviceFinder
             uid = New System.Guid("E2085F28-FEB7-404A-B8E7-E659BDEAAA02")
 
-            finder = System.Activator.CreateInstance(System.Type.GetTypeFromCLSID(uid))
+            finder = New UPNPLib.UPnPDeviceFinder()
 
             Dim telnoNor_name As String
             telnoNor_name = "telnoNor E-Server "
@@ -512,7 +512,7 @@ Public Class Ribbon1
                 Dim finder As UPNPLib.UPnPDeviceFinder
                 uid = New System.Guid("E2085F28-FEB7-404A-B8E7-E659BDEAAA02")
 
-                finder = System.Activator.CreateInstance(System.Type.GetTypeFromCLSID(uid))
+                finder = New UPNPLib.UPnPDeviceFinder()
 
                 Dim telnoNor_name As String
                 telnoNor_name = "telnoNor E-Server "
@@ -829,6 +829,8 @@ Public Class Ribbon1
         Dim selectedItem As Microsoft.Office.Tools.Ribbon.RibbonDropDownItem
 
         If ThisAddIn.localmsg Then
+            ' The client bound on connect holds the port until it is closed.
+            Globals.ThisAddIn.broadcast.Close()
             Globals.ThisAddIn.broadcast = New System.Net.Sockets.UdpClient(ThisAddIn.vnc_port_admin)
         End If
 
@@ -841,7 +843,10 @@ Public Class Ribbon1
 
     Private Sub GetSlideShow_Screen(ByVal Wn As Microsoft.Office.Interop.Excel.Window)
         Dim resultImage As System.Drawing.Bitmap = Common.CaptureWindow(Globals.ThisAddIn.Application.Hwnd)
-        resultImage.Save(ThisAddIn.oTargetPath + "slideshow.jpg")
+        ' libgdiplus takes a path as it is, backslashes included, so the image goes through a stream.
+        Using file As New FileStream(ThisAddIn.oTargetPath + "slideshow.jpg", FileMode.Create)
+            resultImage.Save(file, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
         resultImage.Dispose()
         Dim resultFilename As String = Globals.ThisAddIn.uploadFileToServer(ThisAddIn.oTargetPath + "slideshow.jpg")
         Globals.ThisAddIn.sendBroadcastMessage("annotation-showfile", resultFilename)

@@ -34,6 +34,34 @@ Partial Public NotInheritable Class ThisAddIn
     Public Shared my_room As String = "#room1"
     Public Shared g_group As String = ""
 
+    ' The settings and state that Ribbon1, the panes and the forms read and write.
+    Public Shared oiStudyPath As String
+    Public Shared oBackColor As Color
+    Public Shared oLocale As String
+    Public Shared oVersion As String
+    Public Shared oTargetPath As String
+    Public Shared oTitle As String
+    Public Shared oTabTitle As String
+    Public Shared oServer As String
+    Public Shared oUser As String
+    Public Shared oPassword As String
+    Public Shared g_iesUserID As String
+    Public Shared oOfficeInvoke As Boolean
+    Public Shared oOEM As String
+    Public Shared oDPIX As Integer
+    Public Shared autoSearch As Boolean
+    Public Shared saveFilename As String
+    Public Shared myControlL As UserControlList
+    Public Shared myControlO As UserControlOption
+    Public Shared myTaskPaneL As CustomTaskPane
+    Public Shared myTaskPaneO As CustomTaskPane
+    Public Shared server_URL As String
+    Public Shared serverRelayURL As String
+    Public Shared localmsg As Boolean
+    Public Shared msgserver As Boolean
+    Public Shared serverMessage_URL As String
+    Public Shared serverMessgae_Interval As Integer
+
     'タスク ペインを保持
     Friend WithEvents myTaskPaneL_event As CustomTaskPane
     Friend WithEvents myTaskPaneO_event As CustomTaskPane
@@ -185,6 +213,8 @@ Partial Public NotInheritable Class ThisAddIn
         If v_docid <> "" Then
             If System.IO.File.Exists(oTargetPath & v_docid & "\" & v_filename) Then
                 ' This only enables Preview; nothing here disables it again.
+                ' Preview opens saveFilename, so it names the PDF found here.
+                saveFilename = v_filename
                 Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
             End If
         End If
@@ -210,7 +240,7 @@ Partial Public NotInheritable Class ThisAddIn
     End Sub
 
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Startup
-        Dim oRegKey As String = "SOFTWARE\System Technology i\telnoNor Viewer Studio"
+        Dim oRegKey As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
         Dim sInitialDirectory As String
 
         ' Only Excel 2010 ("14.0") gets the add-in. On other versions the tab is hidden and no
@@ -229,7 +259,7 @@ Partial Public NotInheritable Class ThisAddIn
         internal_key = ""
         oOEM = ""
         ' Machine settings come from a different key path than the per-user settings in oRegKey.
-        Dim regkey As Microsoft.Win32.RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\System Melveno Co.,Ltd.\telnoNor Viewer Studio", False)
+        Dim regkey As Microsoft.Win32.RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio", False)
         If regkey IsNot Nothing Then
             oiStudyPath = regkey.GetValue("Path", "")
             internal_key = regkey.GetValue("Key", "")
@@ -249,7 +279,7 @@ Partial Public NotInheritable Class ThisAddIn
             If CStr(userkey.GetValue("Pass", "")) <> "" Then
                 Dim v_pass As String
                 v_pass = userkey.GetValue("Pass", "")
-                v_pass = DecryptString(v_pass, "<PASSWORD_ENCRYPTION_KEY>")
+                v_pass = DecryptString(v_pass, "23iStudy45")
                 oPassword = v_pass
             Else
                 oPassword = ""
@@ -426,7 +456,7 @@ Partial Public NotInheritable Class ThisAddIn
     Public Sub sendBroadcastMessage(ByVal message_type As String, ByVal annotation_str As String)
         ' The limited broadcast address reaches every host on the local segment and is not
         ' forwarded by routers.
-        Dim host As String = "255.255.255.255"
+        Dim host As String = If(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\PririLix\telnoNor Viewer Studio", "BroadcastAddress", Nothing), "255.255.255.255")
         Dim enc As System.Text.Encoding = System.Text.Encoding.ASCII
         ' The payload is type,annotation,room,group joined by commas. For example
         ' "draw,x1,#room1,". ASCII encoding replaces non-ASCII characters with "?".

@@ -74,8 +74,8 @@ Module Common
         Return bmp
     End Function
     Public Function CaptureWindow(ByVal hWnd As IntPtr) As Bitmap
-        ' Mono has no user32 window DC: the window's area is copied from the screen.
-        Dim rect As Rectangle = Control.FromHandle(hWnd).Bounds
+        ' Mono has no user32 window DC: the window's area is copied from the screen, as far as it lies on it.
+        Dim rect As Rectangle = Rectangle.Intersect(Control.FromHandle(hWnd).Bounds, Screen.FromHandle(hWnd).Bounds)
         Dim cgx As Integer = rect.Width
         Dim cgy As Integer = rect.Height
         'Bitmapの作成
