@@ -122,17 +122,7 @@ Public Class Excel2010AddInTests
                                         Application.OpenForms.OfType(Of FormPDFView)().Single().Close()
                                         written = CType(r.Host.Application.ActiveWorkbook.CustomDocumentProperties, DocumentProperties).Item(elteVex.My.Resources.MSG_PDFDailog_DocID).Value
                                     End Sub,
-                                    Function(f)
-                                        If TypeOf f Is FormMeeting Then
-                                            UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                                            Return True
-                                        End If
-                                        If TypeOf f Is FormPDFView Then Return True
-                                        Dim dialog = DirectCast(f, FormPDFDialog)
-                                        meeting = dialog.event_id
-                                        dialog.ButtonX1.PerformClick()
-                                        Return True
-                                    End Function, addIn:=addIn)
+                                    ExcelAddInTests.UploadToTheFirstMeeting(Sub(m) meeting = m), addIn:=addIn)
             Assert.Equal({"HostWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
             Assert.Contains(ExcelAddInTests.Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Book1.pdf,"))
             Assert.Equal(meeting, written)
@@ -148,22 +138,10 @@ Public Class Excel2010AddInTests
         Assert.False(Ribbon().Button_Licence.Checked)
     End Sub
 
-    ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    ' Job 9: Help starts the help file of the install folder.
     <Fact>
     Public Sub HelpStartsTheHelpFile()
-        ExcelAddInTests.Install()
-        Dim opened As String = IO.Path.Combine(ExcelAddInTests.installFolder, "opened")
-        Dim helpFile As String = IO.Path.Combine(ExcelAddInTests.installFolder, "telnoNorViewerStudioSE_Meeting.chm")
-        IO.File.Delete(opened)
-        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
-        Dim run As New ExcelRun("14.0", Sub(r) r.Click("Button_Help"), addIn:=addIn)
-        For i As Integer = 1 To 50
-            If IO.File.Exists(opened) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.True(IO.File.Exists(opened))
-        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+        Assert.True(ExcelAddInTests.HelpFileRuns(addIn))
     End Sub
 
     ' Job 10: connect, change the room (the connect's socket is let go first), send the screen to
@@ -172,21 +150,9 @@ Public Class Excel2010AddInTests
     Public Sub TheScreenIsSentToTheChosenRoom()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim run As New ExcelRun("14.0",
-                                    Sub(r)
-                                        r.Click("Button_SyncSlideShow")
-                                        Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
-                                        group.Text = "G1"
-                                        UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
-                                        Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
-                                        list.SelectedIndex = 1
-                                        UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
-                                        r.Click("ButtonItem_Send")
-                                        r.Click("Button_SyncSlideShow")
-                                    End Sub, addIn:=addIn)
+            Dim run As New ExcelRun("14.0", Sub(r) ExcelAddInTests.SendTheScreenToTheSecondRoom(r), addIn:=addIn)
             Assert.Null(run.Host.LastError)
-            Dim sent = IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log"))
-            Assert.Equal({"annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1", "annotation-showend,,r2,G1"}, sent)
+            Assert.Equal(ExcelAddInTests.SentToTheSecondRoom, IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log")))
         End Using
     End Sub
 End Class

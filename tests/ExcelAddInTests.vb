@@ -31,6 +31,55 @@ Public Class ExcelAddInTests
         IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, meeting, "Book1.pdf"), True)
     End Sub
 
+    ''' <summary>FormMeeting opens the first meeting on its calendar, whose number goes to <paramref name="chosen"/>, and the dialog uploads to it.</summary>
+    Friend Shared Function UploadToTheFirstMeeting(chosen As Action(Of String)) As Func(Of Form, Boolean)
+        Return Function(f As Object)
+                   Select Case f.GetType().Name
+                       Case "FormMeeting"
+                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
+                       Case "FormPDFDialog"
+                           chosen(f.event_id)
+                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX1").PerformClick()
+                   End Select
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Help clicked in the add-in (005 unless another is given) starts the install folder's help file, here a stand-in that notes it ran.</summary>
+    Friend Shared Function HelpFileRuns(addIn As Reflection.Assembly) As Boolean
+        Install()
+        Dim opened As String = IO.Path.Combine(installFolder, "opened")
+        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
+        IO.File.Delete(opened)
+        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
+        Dim run As New ExcelRun(If(addIn Is Nothing, "15.0", "14.0"), Sub(r) r.Click("Button_Help"), addIn:=addIn)
+        For i As Integer = 1 To 50
+            If IO.File.Exists(opened) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+        Return IO.File.Exists(opened)
+    End Function
+
+    ''' <summary>Connect, group G1 and the second room chosen, the screen sent, disconnect, on the host's ribbon; the rooms offered are returned.</summary>
+    Friend Shared Function SendTheScreenToTheSecondRoom(r As ExcelRun) As String()
+        r.Click("Button_SyncSlideShow")
+        Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
+        group.Text = "G1"
+        UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
+        Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
+        Dim rooms As String() = list.Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()
+        list.SelectedIndex = 1
+        UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
+        r.Click("ButtonItem_Send")
+        r.Click("Button_SyncSlideShow")
+        Return rooms
+    End Function
+
+    ''' <summary>What the UDP listener gets from that: the screen's address, then the show's end.</summary>
+    Friend Shared ReadOnly SentToTheSecondRoom As String() = {"annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1", "annotation-showend,,r2,G1"}
+
     Friend Shared Function Lines(text As String) As String()
         Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
@@ -162,17 +211,7 @@ Public Class ExcelAddInTests
                                         view.Close()
                                         written = CType(r.Host.Application.ActiveWorkbook.CustomDocumentProperties, DocumentProperties).Item(dalleVan.My.Resources.MSG_PDFDailog_DocID).Value
                                     End Sub,
-                                    Function(f)
-                                        If TypeOf f Is FormMeeting Then
-                                            UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                                            Return True
-                                        End If
-                                        If TypeOf f Is FormPDFView Then Return True
-                                        Dim dialog = DirectCast(f, FormPDFDialog)
-                                        meeting = dialog.event_id
-                                        dialog.ButtonX1.PerformClick()
-                                        Return True
-                                    End Function,
+                                    UploadToTheFirstMeeting(Sub(m) meeting = m),
                                     Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_USERLIST_MSG2, "Notes"))
             Assert.Equal({"HostWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
             Assert.Equal(2, pages)
@@ -295,19 +334,7 @@ Public Class ExcelAddInTests
     ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
-        Install()
-        Dim opened As String = IO.Path.Combine(installFolder, "opened")
-        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
-        IO.File.Delete(opened)
-        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
-        Dim run As New ExcelRun("15.0", Sub(r) r.Click("Button_Help"))
-        For i As Integer = 1 To 50
-            If IO.File.Exists(opened) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.True(IO.File.Exists(opened))
-        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+        Assert.True(HelpFileRuns(Nothing))
     End Sub
 
     ' Job 10: connect (autoconfig, login, rooms), choose a room and group, send the screen (relay,
@@ -318,21 +345,9 @@ Public Class ExcelAddInTests
             server.Settings("admin", "admin123")
             Dim rooms As String() = Nothing
             Dim run As New ExcelRun("15.0",
-                                    Sub(r)
-                                        r.Click("Button_SyncSlideShow")
-                                        rooms = Ribbon().DropDown_Room.Items.Select(Function(i) i.Label).ToArray()
-                                        Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
-                                        group.Text = "G1"
-                                        UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
-                                        Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
-                                        list.SelectedIndex = 1
-                                        UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
-                                        r.Click("ButtonItem_Send")
-                                        r.Click("Button_SyncSlideShow")
-                                    End Sub)
+                                    Sub(r) rooms = SendTheScreenToTheSecondRoom(r))
             Assert.Equal({"Room A", "Room B", "Hall"}, rooms)
-            Dim sent = IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log"))
-            Assert.Equal({"annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1", "annotation-showend,,r2,G1"}, sent)
+            Assert.Equal(SentToTheSecondRoom, IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log")))
             Assert.True(IO.File.Exists(IO.Path.Combine(server.Data, "relay", "r2", "slideshow.jpg")))
             Assert.Equal(2, IO.File.ReadAllLines(IO.Path.Combine(server.Data, "messages.log")).Length)
             Assert.Null(run.Host.LastError)
