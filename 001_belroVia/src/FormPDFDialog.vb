@@ -54,11 +54,11 @@ Public Class FormPDFDialog
         regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyname)
         If Not regkey Is Nothing Then
             target_path = regkey.GetValue("Target", "")
-            server_Url = regkey.GetValue("Server", "")
+            server_Url = ThisAddIn.oServer
             server_user = regkey.GetValue("User", "sampleuser")
             server_pass = regkey.GetValue("Pass", "")
             If server_pass <> "" Then
-                server_pass = Common.DecryptString(server_pass, "<DECRYPTION_KEY>")
+                server_pass = Common.DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
         End If
@@ -264,6 +264,7 @@ Public Class FormPDFDialog
             Me.Cursor = Cursors.Default
             CircularProgress1.Visible = False
             CircularProgress1.IsRunning = False
+            ThisAddIn.exeute_run = False
             Exit Sub
         End If
         'ブックマーク抽出
@@ -431,7 +432,7 @@ Public Class FormPDFDialog
             End If
             If level = 3 Then
                 bookmark13 = CreateBookmark(DisArray(loop1), New PDFRgbColor(Drawing.Color.Black), PDFBookmarkDisplayStyle.Normal, pdfDocument.Pages(start - 1))
-                bookmark12.Bookmarks.Add(bookmark13)
+                If bookmark12 Is Nothing Then pdfDocument.Bookmarks.Add(bookmark13) Else bookmark12.Bookmarks.Add(bookmark13)
                 bookmark13.Expanded = True
             End If
             If level = 4 Then
@@ -562,6 +563,7 @@ Public Class FormPDFDialog
                     Me.Cursor = Cursors.Default
                     CircularProgress1.Visible = False
                     CircularProgress1.IsRunning = False
+                    ThisAddIn.exeute_run = False
                     Exit Sub
                 End If
             End If
@@ -569,7 +571,7 @@ Public Class FormPDFDialog
         Catch ex As Exception
             MsgBox(My.Resources.MSG_PDFDailog_MSG19 & ex.Message)
         End Try
-        Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
+        Globals.Ribbons.Ribbon1.Button_Preview.Enabled = Common.Licence_1
         If CheckBoxX_Preview.Checked = True Then
             Globals.Ribbons.Ribbon1.Button_Preview_Click(Globals.Ribbons.Ribbon1.Button_Preview, Nothing)
         End If
@@ -617,6 +619,9 @@ Public Class FormPDFDialog
     Private Sub FormPDFDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.DialogResult = System.Windows.Forms.DialogResult.None
         Common.setHelpFile(HelpProvider1)
+        ' The bookmarks follow the style the heading list shows (its first entry: the three-level tree).
+        ComboBoxEx1.Items.AddRange({My.Resources.MSG_USERLIST_STYLE9, My.Resources.MSG_USERLIST_STYLE10, My.Resources.MSG_USERLIST_STYLE11})
+        ComboBoxEx1.SelectedIndex = If(ThisAddIn.myControlL Is Nothing, 0, Math.Max(0, ThisAddIn.myControlL.ComboBoxEx1.SelectedIndex))
         server_Url = ThisAddIn.oServer
         Dim n As Integer
         regkey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyname)
@@ -625,7 +630,7 @@ Public Class FormPDFDialog
             server_user = regkey.GetValue("User", "sampleuser")
             server_pass = regkey.GetValue("Pass", "")
             If server_pass <> "" Then
-                server_pass = Common.DecryptString(server_pass, "<DECRYPTION_KEY>")
+                server_pass = Common.DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
         End If
@@ -652,7 +657,7 @@ Public Class FormPDFDialog
             CheckBoxX_newCourse.Checked = True
             If event_roomid <> "" Then
                 Dim n2 As Integer
-                n2 = ComboBoxEx_Room.Items.IndexOf(event_id)
+                n2 = Array.IndexOf(tbl_roomid, event_roomid, 1, tbl_room_max) - 1
                 If n2 >= 0 Then
                     ComboBoxEx_Room.SelectedIndex = n2
                 End If
@@ -736,7 +741,7 @@ Public Class FormPDFDialog
                 Dim loop1 As Integer
                 For loop1 = 0 To line.Count - 1
                     tab = line(loop1).Split(",")
-                    If tab.Count >= 2 Then
+                    If tab.Count >= 7 Then
                         Dim s1 As String
                         s1 = tab(0).Replace(" ", "")
                         s1 = s1.Replace("　", "")
@@ -823,7 +828,7 @@ Public Class FormPDFDialog
                 Dim loop1 As Integer
                 For loop1 = 0 To line.Count - 1
                     tab = line(loop1).Split(",")
-                    If tab.Count >= 2 Then
+                    If tab.Count >= 7 Then
                         tbl_user_max = tbl_user_max + 1
                         tbl_username(tbl_user_max) = tab(0)
                         tbl_userid(tbl_user_max) = tab(6)
@@ -977,11 +982,11 @@ Public Class FormPDFDialog
     Private Sub TextBoxX_StartEnd_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxX_Start.Leave, TextBoxX_End.Leave
         Dim s1 As String
         Dim s2 As String
-        If DateTimeInput1.Text <> "" And TextBoxX_Start.Text <> "" And TextBoxX_Start.Text <> "" And ComboBoxEx_Room.SelectedIndex <> -1 Then
+        If DateTimeInput1.Text <> "" And TextBoxX_Start.Text <> "" And TextBoxX_End.Text <> "" And ComboBoxEx_Room.SelectedIndex <> -1 Then
             Dim item As DevComponents.DotNetBar.ComboBoxItem
             item = CType(ComboBoxEx_Room.Items(ComboBoxEx_Room.SelectedIndex), DevComponents.DotNetBar.ComboBoxItem)
             Dim room As String
-            room = tbl_roomid(CInt(item.Tag))
+            room = tbl_roomname(CInt(item.Tag))
             s1 = TextBoxX_Start.Text
             If TextBoxX_Start.Text.Length = 4 Then
                 s1 = TextBoxX_Start.Text.Substring(0, 2) & ":" & TextBoxX_Start.Text.Substring(2, 2)
@@ -1052,6 +1057,7 @@ Public Class FormPDFDialog
         End Try
         '再表示
         ListBox_Doc.Items.Clear()
+        tbl_doc_max = 0
         Dim loginurl As String = server_Url & "/restdoc.php"
         Dim loginParams As New Specialized.NameValueCollection()
         Try
@@ -1103,5 +1109,29 @@ Public Class FormPDFDialog
 
     Private Sub Label_Help_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label_Help.Click
         System.Windows.Forms.Help.ShowHelp(Me, HelpProvider1.HelpNamespace, HelpNavigator.TopicId, "1022")
+    End Sub
+
+    ''' <summary>
+    ''' A linked meeting, or a provider who is not one of the meeting's providers, may not rename
+    ''' the meeting nor add members.
+    ''' </summary>
+    Private Sub FormPDFDialog_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+        If link_id <> "" Then
+            TextBoxX_CourseName.ReadOnly = True
+            ButtonX3.Visible = False
+        End If
+        If frm.server_roles = "provider" Then
+            Dim flag As Boolean = False
+            For i As Integer = 1 To tbl_provider_max
+                If tbl_providerid(i) = frm.server_userid Then
+                    flag = True
+                    Exit For
+                End If
+            Next i
+            If flag = False Then
+                TextBoxX_CourseName.ReadOnly = True
+                ButtonX3.Visible = False
+            End If
+        End If
     End Sub
 End Class

@@ -5,7 +5,7 @@ Imports System.Runtime.InteropServices
 
 Public Class Ribbon1
     Private Sub Ribbon1_Load(ByVal sender As System.Object, ByVal e As Microsoft.Office.Tools.Ribbon.RibbonUIEventArgs) Handles MyClass.Load
-        Dim resources As ComponentModel.ComponentResourceManager = New ComponentModel.ComponentResourceManager(GetType(Ribbon1))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Ribbon1))
         ' Reapplies the designer resources with the current thread's UI culture, so the tab, group
         ' and button captions follow the language that culture selects.
         resources.ApplyResources(Me.telnoNorViewerTab1, "telnoNorViewerTab1", Threading.Thread.CurrentThread.CurrentUICulture)
@@ -102,9 +102,9 @@ Public Class Ribbon1
         ' saves skip the network search.
         If ThisAddIn.autoconfig = False And ThisAddIn.autoSearch = True Then
             Dim oGUID As New Guid("E2085F28-FEB7-404A-B8E7-E659BDEAAA02")
-            Dim UPnPFinder As UPNPLib.UPnPDeviceFinder = Activator.CreateInstance(Type.GetTypeFromCLSID(oGUID))
+            Dim UPnPFinder As UPNPLib.UPnPDeviceFinder = New UPNPLib.UPnPDeviceFinder()
             Dim oServerID As String = "telnoNor E-Server "
-            If (ThisAddIn.oOEM = "zalvonix") Then
+            If (ThisAddIn.oOEM = "@meeting") Then
                 oServerID = "zalvonix Organizer "
             End If
 

@@ -24,6 +24,23 @@ Partial Public NotInheritable Class ThisAddIn
 
     Public Shared internal_key As String = ""
     Public Shared autoconfig As Boolean = False
+    Public Shared oBackColor As System.Drawing.Color
+    Public Shared oVersion As String
+    Public Shared oTargetPath As String = ""
+    Public Shared oTitle As String
+    Public Shared oTabTitle As String
+    Public Shared oiStudyPath As String = ""
+    Public Shared exeute_run As Boolean
+    Public Shared oServer As String = ""
+    Public Shared oUser As String
+    Public Shared oPassword As String
+    Public Shared oOfficeInvoke As Boolean
+    Public Shared oLocale As String = ""
+    Public Shared oOEM As String = ""
+    Public Shared oDPIX As Integer
+    Public Shared autoSearch As Boolean
+    Public Shared saveFilename As String
+    Private myMax_Count As Integer
 
     ''' <summary>
     ''' Each table holds indices 0 to 20. Slot 0 stays unused because the window loops start at 1
@@ -39,13 +56,13 @@ Partial Public NotInheritable Class ThisAddIn
     ''' </summary>
     Private tbl_myWindow(20) As String
 
-    Private myControlL As UserControlList
-    Private myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
+    Public Shared myControlL As UserControlList
+    Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
 
     Friend WithEvents myTaskPaneL_event As CustomTaskPane
 
-    Private myControlO As UserControlOption
-    Private myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
+    Public Shared myControlO As UserControlOption
+    Public Shared myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
 
     Friend WithEvents myTaskPaneO_event As CustomTaskPane
 
@@ -201,7 +218,7 @@ Partial Public NotInheritable Class ThisAddIn
         If iTheme = 3 Then oBackColor = Color.FromArgb(235, 235, 235)
     End Sub
 
-    Private Sub Application_NewDocument(ByVal Doc As Word.Document)
+    Private Sub Application_NewDocument(ByVal Doc As Word.Document) Handles Application.NewDocument
         On Error GoTo L0
 
         Dim FlagWindow As Boolean = False
@@ -251,7 +268,7 @@ L0:
     End Sub
 
     Private Sub Application_WindowActivate(ByVal Doc As Word.Document, _
-                                           ByVal Wn As Word.Window)
+                                           ByVal Wn As Word.Window) Handles Application.WindowActivate
         ' While exeute_run is set, activation leaves the current pane references and the ribbon
         ' check state as they are.
         If exeute_run Then
@@ -282,7 +299,7 @@ L0:
 
     End Sub
 
-    Private Sub Application_DocumentOpen(ByVal Doc As Word.Document)
+    Private Sub Application_DocumentOpen(ByVal Doc As Word.Document) Handles Application.DocumentOpen
 
         Dim FlagWindow As Boolean = False
 
@@ -335,15 +352,17 @@ L0:
         ' it needs its own trailing backslash.
         Dim sFilepdf As String = Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActiveDocument.FullName) & ".pdf"
 
-        ' This path only ever enables Preview. Startup is where it gets disabled.
+        ' This path only ever enables Preview, as far as the licence allows. Startup is where it gets disabled.
         If sDoc_id <> "" AndAlso File.Exists(oTargetPath & sDoc_id & "\" & sFilepdf) Then
-            Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
+            ' Preview opens saveFilename, so it names the PDF found here.
+            saveFilename = sFilepdf
+            Globals.Ribbons.Ribbon1.Button_Preview.Enabled = Common.Licence_1
         End If
 
-        Globals.Ribbons.Ribbon1.ButtonItem_PDFSave.Enabled = True
+        Globals.Ribbons.Ribbon1.ButtonItem_PDFSave.Enabled = Common.Licence_1
     End Sub
 
-    Private Sub AppWord_DocumentBeforeClose(ByVal Doc As Word.Document, ByRef cancel As Boolean)
+    Private Sub AppWord_DocumentBeforeClose(ByVal Doc As Word.Document, ByRef cancel As Boolean) Handles Application.DocumentBeforeClose
         On Error GoTo L0
 
         For n As Integer = 1 To myMax_Count
@@ -383,7 +402,7 @@ L0:
 
     Private Sub AppWord_DocumentBeforeSave(ByVal Doc As Word.Document, _
                                            ByRef SaveAsUI As Boolean, _
-                                           ByRef Cancel As Boolean)
+                                           ByRef Cancel As Boolean) Handles Application.DocumentBeforeSave
         ' Refreshes the heading list before the save, for the pane of the most recently activated
         ' window, and only if that pane is visible.
         If Not myTaskPaneL Is Nothing AndAlso myTaskPaneL.Visible Then
@@ -395,7 +414,7 @@ L0:
                                   ByVal e As System.EventArgs) _
     Handles Me.Startup
 
-        Dim oRegPath As String = "SOFTWARE\Northwind Labs\telnoNor Viewer Studio"
+        Dim oRegPath As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
 
         ' Only Word 14.0 gets the add-in. Any other version hides the first ribbon tab and skips
         ' everything below, so no settings or licence state are loaded.
@@ -419,7 +438,7 @@ L0:
             ' The stored password is decrypted only when a value is present. An empty or missing
             ' value gives an empty password.
             If (CStr(Lkey.GetValue("Pass", "")) <> "") Then
-                Dim decrypt_pass As String = Common.DecryptString(Lkey.GetValue("Pass", ""), "DECRYPTION_KEY_PLACEHOLDER")
+                Dim decrypt_pass As String = Common.DecryptString(Lkey.GetValue("Pass", ""), "23iStudy45")
                 oPassword = decrypt_pass
             Else
                 oPassword = ""
@@ -438,7 +457,7 @@ L0:
         ' skips the licence bypass and the resource DLL.
         internal_key = "" : oOEM = ""
         Lkey = Nothing
-        Lkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Northwind Labs Co.,Ltd.\telnoNor Viewer Studio", False)
+        Lkey = Registry.LocalMachine.OpenSubKey("SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio", False)
         If Not Lkey Is Nothing Then
             oiStudyPath = Lkey.GetValue("Path", "")
             internal_key = Lkey.GetValue("Key", "")

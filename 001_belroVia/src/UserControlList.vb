@@ -32,6 +32,25 @@ Public Class UserControlList
     '目次数
     Private wd_Max As Integer
 
+    ''' <summary>
+    ''' Joins the panel to Word and to the help file, offers the heading styles (the first entry,
+    ''' MSG_USERLIST_STYLE9, stands for the three-level tree) and builds the list of the chosen one.
+    ''' </summary>
+    Public Sub LoadItems()
+        WordApp = Globals.ThisAddIn.Application
+        Call Common.setHelpFile(HelpProvider1)
+        If ComboBoxEx1.Items.Count = 0 Then
+            ComboBoxEx1.Items.Add(My.Resources.MSG_USERLIST_STYLE9)
+            ComboBoxEx1.Items.Add(My.Resources.MSG_USERLIST_STYLE10)
+            ComboBoxEx1.Items.Add(My.Resources.MSG_USERLIST_STYLE11)
+        End If
+        If ComboBoxEx1.SelectedIndex < 0 Then
+            ComboBoxEx1.SelectedIndex = 0
+        Else
+            ComboBoxEx1_SelectedIndexChanged(ComboBoxEx1, EventArgs.Empty)
+        End If
+    End Sub
+
     Private Sub UserControlList_HelpRequested(ByVal sender As System.Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         Call Windows.Forms.Help.ShowHelp(Me, HelpProvider1.HelpNamespace, Windows.Forms.HelpNavigator.TopicId, "1021")
     End Sub
@@ -141,7 +160,7 @@ Public Class UserControlList
                     Next i
 
                     buf_count1 = buf_count1 + 1
-                    buf_maxlvl1(buf_count1) = New TreeNode
+                    buf_maxlvl1(buf_count1) = New TreeNode With {.Checked = Hit}
                     buf_maxlvl1(buf_count1).Text = wd_Topic(buf_currlvl1)
                     ' The Tag holds the shared index, so a clicked node leads back to its
                     ' paragraph through wd_Para.
@@ -170,7 +189,7 @@ Public Class UserControlList
                     Next i
 
                     buf_count1 = buf_count1 + 1
-                    buf_maxlvl1(buf_count1) = New TreeNode
+                    buf_maxlvl1(buf_count1) = New TreeNode With {.Checked = Hit}
                     buf_maxlvl1(buf_count1).Text = wd_Topic(buf_currlvl1)
                     buf_maxlvl1(buf_count1).Tag = buf_currlvl1
                     wd_ItemID(buf_currlvl1) = buf_maxlvl1(buf_count1)
@@ -196,7 +215,7 @@ Public Class UserControlList
                     Next i
 
                     buf_currlvl2 = buf_currlvl2 + 1
-                    buf_maxlvl2(buf_currlvl2) = New TreeNode
+                    buf_maxlvl2(buf_currlvl2) = New TreeNode With {.Checked = Hit}
                     buf_maxlvl2(buf_currlvl2).Text = wd_Topic(buf_currlvl1)
                     buf_maxlvl2(buf_currlvl2).Tag = buf_currlvl1
                     ' A level-2 node belongs to the latest level-1 node seen before it.
@@ -224,7 +243,7 @@ Public Class UserControlList
                     Next i
 
                     buf_currlvl3 = buf_currlvl3 + 1
-                    buf_maxlvl3(buf_currlvl3) = New TreeNode
+                    buf_maxlvl3(buf_currlvl3) = New TreeNode With {.Checked = Hit}
                     buf_maxlvl3(buf_currlvl3).Text = wd_Topic(buf_currlvl1)
                     buf_maxlvl3(buf_currlvl3).Tag = buf_currlvl1
                     ' A level-3 node belongs to the latest level-2 node seen before it.
@@ -244,7 +263,7 @@ Public Class UserControlList
             For buf_maxlvl3_cnt = 1 To buf_currlvl3
                 ' Levels are joined from the bottom up, so children are already attached when
                 ' GetNodeCount decides whether to expand the parent.
-                buf_maxlvl2(buf_parent2(buf_maxlvl3_cnt)).Nodes.Add(buf_maxlvl3(buf_maxlvl3_cnt))
+                If buf_parent2(buf_maxlvl3_cnt) > 0 Then buf_maxlvl2(buf_parent2(buf_maxlvl3_cnt)).Nodes.Add(buf_maxlvl3(buf_maxlvl3_cnt))
                 If buf_maxlvl3(buf_maxlvl3_cnt).GetNodeCount(True) <> 0 Then
                     '小項目があれば "展開"
                     buf_maxlvl3(buf_maxlvl3_cnt).Expand()
@@ -255,7 +274,7 @@ Public Class UserControlList
         'Level3が作成されていても、level2が無ければTreeViewに追加しない
         If buf_currlvl2 > 0 Then
             For buf_maxlvl2_cnt = 1 To buf_currlvl2
-                buf_maxlvl1(buf_parent1(buf_maxlvl2_cnt)).Nodes.Add(buf_maxlvl2(buf_maxlvl2_cnt))
+                If buf_parent1(buf_maxlvl2_cnt) > 0 Then buf_maxlvl1(buf_parent1(buf_maxlvl2_cnt)).Nodes.Add(buf_maxlvl2(buf_maxlvl2_cnt))
                 If buf_maxlvl2(buf_maxlvl2_cnt).GetNodeCount(True) <> 0 Then
                     '小項目があれば "展開"
                     buf_maxlvl2(buf_maxlvl2_cnt).Expand()
@@ -285,7 +304,7 @@ Public Class UserControlList
         Dim pa_Nodisp_buf As String = ""
         ' Gathers the text of every unchecked node down to four levels deep, joined by LF with no
         ' trailing LF. For example, unchecked "1 Intro" and "2 Scope" give "1 Intro" LF "2 Scope".
-        For Each n1 As Node In TreeView1.Nodes
+        For Each n1 As TreeNode In TreeView1.Nodes
             If n1.Checked = False Then
                 If pa_Nodisp_buf <> "" Then
                     pa_Nodisp_buf = pa_Nodisp_buf & vbLf
@@ -293,7 +312,7 @@ Public Class UserControlList
                 pa_Nodisp_buf = pa_Nodisp_buf & n1.Text
             End If
 
-            For Each n2 As Node In n1.Nodes
+            For Each n2 As TreeNode In n1.Nodes
                 If n2.Checked = False Then
                     If pa_Nodisp_buf <> "" Then
                         pa_Nodisp_buf = pa_Nodisp_buf & vbLf
@@ -301,7 +320,7 @@ Public Class UserControlList
                     pa_Nodisp_buf = pa_Nodisp_buf & n2.Text
                 End If
 
-                For Each n3 As Node In n2.Nodes
+                For Each n3 As TreeNode In n2.Nodes
                     If n3.Checked = False Then
                         If pa_Nodisp_buf <> "" Then
                             pa_Nodisp_buf = pa_Nodisp_buf & vbLf
@@ -309,7 +328,7 @@ Public Class UserControlList
                         pa_Nodisp_buf = pa_Nodisp_buf & n3.Text
                     End If
 
-                    For Each n4 As Node In n3.Nodes
+                    For Each n4 As TreeNode In n3.Nodes
                         If n4.Checked = False Then
                             If pa_Nodisp_buf <> "" Then
                                 pa_Nodisp_buf = pa_Nodisp_buf & vbLf
@@ -324,10 +343,10 @@ Public Class UserControlList
         Try
             ' Setting a property that does not exist throws, so the catch adds it as a string
             ' property not linked to content.
-            CType(Globals.ThisAddIn.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(My.Resources.MSG_USERLIST_MSG2).Value = pa_Nodisp_buf
+            CType(Globals.ThisAddIn.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)("しおり非表示").Value = pa_Nodisp_buf
         Catch ex As Exception
-            CType(Globals.ThisAddIn.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties).Add(My.Resources.MSG_USERLIST_MSG2, False, MsoDocProperties.msoPropertyTypeString, pa_Nodisp_buf)
-            CType(Globals.ThisAddIn.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(My.Resources.MSG_USERLIST_MSG2).Value = pa_Nodisp_buf
+            CType(Globals.ThisAddIn.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties).Add("しおり非表示", False, MsoDocProperties.msoPropertyTypeString, pa_Nodisp_buf)
+            CType(Globals.ThisAddIn.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)("しおり非表示").Value = pa_Nodisp_buf
         End Try
     End Sub
 
@@ -369,7 +388,7 @@ Public Class UserControlList
         Call Windows.Forms.Help.ShowHelp(Me, HelpProvider1.HelpNamespace, Windows.Forms.HelpNavigator.TopicId, "1021")
     End Sub
 
-    Private Sub AdvTree1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AdvTree1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TreeView1.Click
         Dim j As Integer
         ' Tag holds the shared heading index set during the scan.
         j = TreeView1.SelectedNode.Tag

@@ -21,6 +21,10 @@ Namespace Microsoft.Office.Tools
             Return panes
         End Function
 
+        Public Function CreateSmartTagCollection(host As Object, hostCookie As String, identifier As String, cookie As String, container As Object) As SmartTagCollection
+            Return New SmartTagCollection
+        End Function
+
         ''' <summary>The collections made, so that the host can dock their panes.</summary>
         Public ReadOnly Property TaskPaneCollections As New List(Of CustomTaskPaneCollection)
     End Class
@@ -121,10 +125,6 @@ Namespace Microsoft.Office.Tools.Excel
     ''' <summary>The factory Excel hands an add-in.</summary>
     Public Class ApplicationFactory
         Inherits Microsoft.Office.Tools.Factory
-
-        Public Function CreateSmartTagCollection(host As Object, hostCookie As String, identifier As String, cookie As String, container As Object) As Microsoft.Office.Tools.SmartTagCollection
-            Return New Microsoft.Office.Tools.SmartTagCollection
-        End Function
     End Class
 
 End Namespace

@@ -13,8 +13,9 @@ Namespace Microsoft.Office.Tools
         ''' <summary>Raised for the host when a pane is added.</summary>
         Public Event PaneAdded As EventHandler
 
-        Public Function Add(control As UserControl, title As String) As CustomTaskPane
-            Dim pane As New CustomTaskPane(control, title)
+        ''' <param name="window">The document window the pane belongs to (Word); Nothing for the application's.</param>
+        Public Function Add(control As UserControl, title As String, Optional window As Object = Nothing) As CustomTaskPane
+            Dim pane As New CustomTaskPane(control, title) With {.Window = window}
             panes.Add(pane)
             RaiseEvent PaneAdded(pane, EventArgs.Empty)
             Return pane
@@ -57,6 +58,8 @@ Namespace Microsoft.Office.Tools
 
         Public ReadOnly Property Control As UserControl
         Public ReadOnly Property Title As String
+        ''' <summary>The document window the pane belongs to, Nothing for the application's.</summary>
+        Public Property Window As Object
         Public Property DockPosition As MsoCTPDockPosition = MsoCTPDockPosition.msoCTPDockPositionRight
         Public Property DockPositionRestrict As MsoCTPDockPositionRestrict
         Public Property Width As Integer = 300
