@@ -1,6 +1,6 @@
-' Host stand-in (the host's part, no more): starts an Excel add-in as Excel would.
-' OfficeHost.exe <add-in.dll> [workbook.xlsx]; the Excel version it reports is the ExcelVersion setting
-' of OfficeHost.exe.config.
+' Host stand-in (the host's part, no more): starts an Excel add-in as Excel would, or a Word add-in as
+' Word would (WordHost.vb). OfficeHost.exe <add-in.dll> [workbook.xlsx | document.docx]; the version it
+' reports is the ExcelVersion / WordVersion setting of OfficeHost.exe.config.
 Imports System.Configuration
 Imports System.IO
 Imports System.Reflection
@@ -13,8 +13,11 @@ Module Program
             Console.Error.WriteLine("usage: OfficeHost.exe <add-in.dll> [workbook.xlsx]")
             Return 1
         End If
+        ' The add-in's ThisAddIn asks for its host's factory: a Word add-in gets Word.
+        Dim addIn As Assembly = Assembly.LoadFrom(Path.GetFullPath(args(0)))
+        If WordHost.AsksForWord(addIn) Then Return WordHost.Main(addIn, If(args.Length > 1, Path.GetFullPath(args(1)), Nothing))
         Dim version As String = If(ConfigurationManager.AppSettings("ExcelVersion"), "15.0")
-        Dim host As ExcelHost = ExcelHost.Start(Assembly.LoadFrom(Path.GetFullPath(args(0))), version)
+        Dim host As ExcelHost = ExcelHost.Start(addIn, version)
         If args.Length > 1 Then host.Open(Path.GetFullPath(args(1)))
         Application.Run(host.Window)
         Return 0

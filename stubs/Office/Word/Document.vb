@@ -158,14 +158,13 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
 
         Friend ReadOnly Property Document As Document
-        ''' <summary>The text without the paragraph mark.</summary>
+        ''' <summary>The text without the paragraph mark; page breaks in it are form feeds (FF).</summary>
         Friend ReadOnly Property Text As String
         ''' <summary>The outermost table first, when the paragraph is in a table.</summary>
         Friend ReadOnly Property TableList As New List(Of Table)
         Friend Property ShapeCount As Integer
-        ''' <summary>A page break comes before the paragraph's text / after it.</summary>
-        Friend Property BreakBefore As Boolean
-        Friend Property BreakAfter As Boolean
+        ''' <summary>The paragraph starts a new page (its pageBreakBefore property).</summary>
+        Friend Property PageBreakBefore As Boolean
         ''' <summary>The heading level (1-9) from the style's outline level, 0 for body text.</summary>
         Friend Property OutlineLevel As Integer
 
@@ -196,10 +195,10 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
 
         ''' <summary>The text with the paragraph mark (CR), or CR and the end-of-cell mark (BEL) for the
-        ''' last paragraph of a table cell; page breaks show as form feeds (FF).</summary>
+        ''' last paragraph of a table cell.</summary>
         Public ReadOnly Property Text As String
             Get
-                Dim t = If(_para.BreakBefore, ChrW(12), "") & _para.Text & If(_para.BreakAfter, ChrW(12), "") & vbCr
+                Dim t = _para.Text & vbCr
                 If _para.TableList.Count > 0 AndAlso _para.TableList.Last().IsCellEnd(_para) Then t &= ChrW(7)
                 Return t
             End Get

@@ -2,7 +2,8 @@
 ' Document.ExportAsFixedFormat writes, drawn with PDFsharp, and the page each paragraph lands on
 ' (Range.Information(wdActiveEndPageNumber)), from the same layout. Each paragraph is its list number
 ' and text, wrapped to the width of an A4 page with Word's default margins; headings (outline levels
-' 1-3) are larger and bold, table paragraphs indented; a paragraph's page breaks start a new page.
+' 1-3) are larger and bold, table paragraphs indented; a page break, or a paragraph set to start a
+' page, starts a new page.
 ' Fonts come from the Excel stand-in's SystemFontResolver: text with CJK characters uses its CJK face.
 Imports PdfSharp
 Imports PdfSharp.Drawing
@@ -35,7 +36,7 @@ Namespace Microsoft.Office.Interop.Word
             startPage()
             For i = 0 To doc.ParagraphList.Count - 1
                 Dim para = doc.ParagraphList(i)
-                If para.BreakBefore AndAlso y > Margin Then
+                If para.PageBreakBefore AndAlso y > Margin Then
                     page += 1 : y = Margin : startPage()
                 End If
                 Dim size = If(para.OutlineLevel = 1, 16.0, If(para.OutlineLevel = 2, 14.0, If(para.OutlineLevel = 3, 12.0, 10.5)))
@@ -46,18 +47,22 @@ Namespace Microsoft.Office.Interop.Word
                                       If(para.OutlineLevel >= 1 AndAlso para.OutlineLevel <= 3, XFontStyleEx.Bold, XFontStyleEx.Regular), options)
                 Dim indent = If(para.TableList.Count > 0, 18.0 * para.TableList.Count, 0.0)
                 Dim lineHeight = font.GetHeight() * 1.15
-                For Each line In Wrap(text, font, measure, PageWidth - 2 * Margin - indent)
-                    If y + lineHeight > PageHeight - Margin Then
+                Dim segments = text.Split(ChrW(12))
+                For k = 0 To segments.Length - 1
+                    If k > 0 Then
                         page += 1 : y = Margin : startPage()
                     End If
-                    If gfx IsNot Nothing Then gfx.DrawString(line, font, XBrushes.Black, New XPoint(Margin + indent, y), XStringFormats.TopLeft)
-                    y += lineHeight
+                    If k > 0 AndAlso segments(k) = "" Then Continue For
+                    For Each line In Wrap(segments(k), font, measure, PageWidth - 2 * Margin - indent)
+                        If y + lineHeight > PageHeight - Margin Then
+                            page += 1 : y = Margin : startPage()
+                        End If
+                        If gfx IsNot Nothing Then gfx.DrawString(line, font, XBrushes.Black, New XPoint(Margin + indent, y), XStringFormats.TopLeft)
+                        y += lineHeight
+                    Next
                 Next
                 y += If(para.OutlineLevel >= 1 AndAlso para.OutlineLevel <= 3, size * 0.6, 6.0)
                 pages(i) = page
-                If para.BreakAfter Then
-                    page += 1 : y = Margin : startPage()
-                End If
             Next
             If gfx IsNot Nothing Then gfx.Dispose()
             Return pages

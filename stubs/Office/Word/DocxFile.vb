@@ -67,8 +67,7 @@ Namespace Microsoft.Office.Interop.Word
                     If p.ParagraphProperties?.OutlineLevel IsNot Nothing Then outline = p.ParagraphProperties.OutlineLevel.Val.Value
                     para.OutlineLevel = If(outline >= 0 AndAlso outline < 9, outline + 1, 0)
                     If numId > 0 Then Number(doc.Numbering, para, numId, System.Math.Max(ilvl, 0))
-                    para.BreakBefore = p.ParagraphProperties?.PageBreakBefore IsNot Nothing OrElse PageBreak(p, True)
-                    para.BreakAfter = Not para.BreakBefore AndAlso PageBreak(p, False)
+                    para.PageBreakBefore = p.ParagraphProperties?.PageBreakBefore IsNot Nothing
                     para.ShapeCount = p.Descendants(Of DocumentFormat.OpenXml.Drawing.Wordprocessing.Inline)().Count()
                     For Each t In p.Ancestors(Of W.Table)().Reverse()
                         If Not tables.ContainsKey(t) Then tables(t) = New Table()
@@ -105,8 +104,8 @@ Namespace Microsoft.Office.Interop.Word
             Return If(name <> "" AndAlso Char.IsLower(name(0)), Char.ToUpperInvariant(name(0)) & name.Substring(1), name)
         End Function
 
-        ''' <summary>The paragraph's text: its runs' texts, tabs and line breaks (VT), not field codes
-        ''' nor deleted text.</summary>
+        ''' <summary>The paragraph's text: its runs' texts, tabs, line breaks (VT) and page breaks (FF),
+        ''' not field codes nor deleted text.</summary>
         Private Function ParagraphText(p As W.Paragraph) As String
             Dim sb As New Text.StringBuilder
             For Each e In p.Descendants()
@@ -115,24 +114,12 @@ Namespace Microsoft.Office.Interop.Word
                     sb.Append(e.InnerText)
                 ElseIf TypeOf e Is W.TabChar Then
                     sb.Append(vbTab)
-                ElseIf TypeOf e Is W.Break AndAlso CType(e, W.Break).Type Is Nothing Then
-                    sb.Append(ChrW(11))
+                ElseIf TypeOf e Is W.Break Then
+                    Dim type = CType(e, W.Break).Type
+                    sb.Append(If(type IsNot Nothing AndAlso type.Value = W.BreakValues.Page, ChrW(12), ChrW(11)))
                 End If
             Next
             Return sb.ToString()
-        End Function
-
-        ''' <summary>Whether a page break comes before the first text (before=True) or after it.</summary>
-        Private Function PageBreak(p As W.Paragraph, before As Boolean) As Boolean
-            Dim seenText = False
-            For Each e In p.Descendants()
-                If TypeOf e Is W.Text AndAlso e.InnerText <> "" Then seenText = True
-                If TypeOf e Is W.Break AndAlso CType(e, W.Break).Type IsNot Nothing AndAlso CType(e, W.Break).Type.Value = W.BreakValues.Page Then
-                    If before AndAlso Not seenText Then Return True
-                    If Not before AndAlso seenText Then Return True
-                End If
-            Next
-            Return False
         End Function
 
         Private Sub AddToCell(table As Table, p As W.Paragraph, para As Paragraph)

@@ -1,0 +1,361 @@
+Imports Microsoft.Office.Core
+Imports Microsoft.Win32
+Imports Xunit
+Imports belroVia
+
+''' <summary>
+''' The Word 2010 add-in's jobs, each run in the host stand-in as Word runs the add-in, against the
+''' meeting server stand-in. The licence stays closed: a job it gates is raised behind the check.
+''' </summary>
+Public Class WordAddInTests
+    Private Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "word-install")
+    Private Shared ReadOnly addIn As Reflection.Assembly = GetType(ThisAddIn).Assembly
+    Private Const Hidden As String = "しおり非表示"
+
+    Private Shared Function Ribbon() As Ribbon1
+        Return Globals.Ribbons.Ribbon1
+    End Function
+
+    ''' <summary>The install folder in HKLM Path, as the installer writes it (closing backslash), with other machine values.</summary>
+    Private Shared Sub Install(ParamArray values As String())
+        IO.Directory.CreateDirectory(installFolder)
+        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
+            key.SetValue("Path", installFolder & "\")
+            For i As Integer = 0 To values.Length - 1 Step 2
+                key.SetValue(values(i), values(i + 1))
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>A PDF made earlier for the document under that meeting number.</summary>
+    Private Shared Sub MadePdf(server As ServerRun, meeting As String)
+        IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, meeting))
+        IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, meeting, "Report.pdf"), True)
+    End Sub
+
+    ''' <summary>The heading list's nodes in order, each behind a dash a level, unticked ones in brackets.</summary>
+    Private Shared Function Headings() As String()
+        Dim tree = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1")
+        Dim all As New List(Of String)
+        Dim walk As Action(Of TreeNodeCollection, String) =
+            Sub(nodes, dashes)
+                For Each n As TreeNode In nodes
+                    all.Add(dashes & If(n.Checked, n.Text, "(" & n.Text & ")"))
+                    walk(n.Nodes, dashes & "-")
+                Next
+            End Sub
+        walk(tree.Nodes, "")
+        Return all.ToArray()
+    End Function
+
+    ''' <summary>A PDF outline as "title@page" (counted from 0), children behind a dash a level.</summary>
+    Private Shared Function Outline(items As IEnumerable(Of O2S.Components.PDFView4NET.PDFOutlineItem), Optional dashes As String = "") As String()
+        Return items.SelectMany(Function(o) {dashes & o.Title & "@" & o.PageNumber}.Concat(Outline(o.Items, dashes & "-"))).ToArray()
+    End Function
+
+    Private Shared Function Lines(text As String) As String()
+        Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
+    ' Job 1: in Word 2010 the start reads the settings and keeps the licence gate closed; an OEM
+    ' "@meeting" start asks the resource library for its titles, and reports that it is missing.
+    <Fact>
+    Public Sub StartIn2010ReadsTheSettingsBehindAClosedLicence()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Install("OEM", "@meeting")
+            Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Office\14.0\Common").SetValue("Theme", 1)
+            Dim gate As Boolean() = Nothing
+            Dim run As New WordRun(addIn, "14.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().Button_HeaddingList.Enabled, Ribbon().ButtonItem_PDFSave.Enabled, Ribbon().Button_Preview.Enabled, Ribbon().Button_Setting.Enabled})
+            Assert.Equal({True, False, False, False, True}, gate)
+            Assert.False(Common.Licence_1)
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\Microsoft\Office\14.0", False)
+            Assert.Equal(Color.FromArgb(213, 228, 242), ThisAddIn.oBackColor)
+            Assert.Single(run.Ui.Messages, Function(m) m.StartsWith("Err:"))
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
+
+    ' The version gate: another Word hides the tab and reads no settings.
+    <Fact>
+    Public Sub AnotherWordVersionHidesTheTabAndReadsNoSettings()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim shown As Boolean = True
+            Dim run As New WordRun(addIn, "15.0", Sub(r) shown = UiRunner.Find(Of Control)(r.Host.Window, "Button_Help").Visible)
+            Assert.False(shown)
+            Assert.False(Ribbon().telnoNorViewerTab1.Visible)
+            Assert.Equal("", ThisAddIn.oTargetPath)
+        End Using
+    End Sub
+
+    ' Job 2: the ribbon's load applies its labels; at 100 % the icons stay the designer's.
+    <Fact>
+    Public Sub RibbonLoadAppliesTheLabels()
+        Dim labels As String() = Nothing
+        Dim run As New WordRun(addIn, "14.0", Sub(r) labels = {"Button_HeaddingList", "ButtonItem_PDFSave", "Button_Help"}.Select(Function(n) UiRunner.Find(Of Control)(r.Host.Window, n).Text).ToArray())
+        Assert.Equal({"Heading list", "Upload PDF", "Help"}, labels)
+        Assert.Equal(100, ThisAddIn.oDPIX)
+    End Sub
+
+    ' Job 3: each document window gets its own panes, found again when the window is activated and
+    ' disposed when its document closes; a document whose PDF was made names it for Preview, which
+    ' the closed licence keeps disabled.
+    <Fact>
+    Public Sub EachWindowHasItsOwnPanes()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            MadePdf(server, "5")
+            Dim found As Object() = Nothing
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       Dim report = r.Host.Application.ActiveDocument
+                                       Dim first = ThisAddIn.myControlL
+                                       Dim firstPane As Boolean = ThisAddIn.myTaskPaneL.Window Is report.ActiveWindow
+                                       r.Host.NewDocument()
+                                       Dim second = ThisAddIn.myControlL
+                                       Dim secondPane As Boolean = ThisAddIn.myTaskPaneL.Window Is r.Host.Application.ActiveWindow
+                                       r.Host.Activate(report)
+                                       Dim back As Boolean = ThisAddIn.myControlL Is first
+                                       r.Host.CloseDocument()
+                                       found = {firstPane, secondPane, first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.myControlL Is second, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
+                                   End Sub,
+                                   prepare:=Sub(d) WordRun.AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
+            Assert.Equal(New Object() {True, True, True, True, True, False, True, "Report.pdf", False}, found)
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
+
+    ' Job 4: the heading list shows the three heading levels with their numbers; an unticked heading
+    ' is kept in the document; a click selects its paragraph; saving builds the list again.
+    <Fact>
+    Public Sub TheHeadingListKeepsAnUntickedHeadingAndSelectsAClickedOne()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim shown As String() = Nothing, kept As String = Nothing, selected As String = Nothing, rebuilt As Boolean
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().Button_HeaddingList)
+                                       shown = Headings()
+                                       Dim tree = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1")
+                                       tree.Nodes(0).Nodes(0).Checked = False
+                                       kept = CType(r.Host.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(Hidden).Value
+                                       tree.SelectedNode = tree.Nodes(1)
+                                       UiRunner.Raise(tree, "OnClick", EventArgs.Empty)
+                                       selected = r.Host.Application.Selection.Text
+                                       Dim before = tree.Nodes(0)
+                                       r.Host.Save()
+                                       rebuilt = tree.Nodes(0) IsNot before AndAlso Not tree.Nodes(0).Nodes(0).Checked
+                                   End Sub)
+            Assert.Equal({"1. Introduction", "-1.1 Scope", "--1.1.1 Sites", "2. Results", "-2.1 Figures"}, shown)
+            Assert.Equal("1.1 Scope", kept)
+            Assert.Equal("Results" & vbCr, selected)
+            Assert.True(rebuilt)
+        End Using
+    End Sub
+
+    ' A style other than the tree's lists that style's headings flat; headings left out earlier
+    ' are read from the document again, unticked.
+    <Fact>
+    Public Sub AnotherStyleListsItsHeadingsAndHiddenOnesAreReadAgain()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim tree As String() = Nothing, flat As String() = Nothing
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().Button_HeaddingList)
+                                       tree = Headings()
+                                       ThisAddIn.myControlL.ComboBoxEx1.SelectedIndex = 1
+                                       flat = Headings()
+                                   End Sub,
+                                   prepare:=Sub(d) WordRun.AddProperty(d, Hidden, "2.1 Figures"))
+            Assert.Equal({"1. Introduction", "-1.1 Scope", "--1.1.1 Sites", "2. Results", "-(2.1 Figures)"}, tree)
+            Assert.Equal({"1.1 Scope", "(2.1 Figures)"}, flat)
+        End Using
+    End Sub
+
+    ' Headings below a level that has not come yet have no parent: the list and the PDF leave them
+    ' at the top instead of failing.
+    <Fact>
+    Public Sub HeadingsWithoutAParentAreNoFailure()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim shown As String() = Nothing, bookmarks As String() = Nothing
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().Button_HeaddingList)
+                                       shown = Headings()
+                                       r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                       bookmarks = Outline(view.PdfDocument1.Outline)
+                                       view.Close()
+                                   End Sub,
+                                   Function(f)
+                                       If TypeOf f Is FormMeeting Then
+                                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
+                                           Return True
+                                       End If
+                                       If TypeOf f Is FormPDFView Then Return True
+                                       DirectCast(f, FormPDFDialog).ButtonX1.PerformClick()
+                                       Return True
+                                   End Function, file:="Orphans.docx")
+            Assert.Equal({"1. Main"}, shown)
+            Assert.Equal({"1.1.1 Note@0", "1.1 Preface@0", "-1.1.1 Detail@0", "1. Main@0"}, bookmarks)
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
+
+    ' Job 5: the options pane refuses a server address without a path, then saves the settings
+    ' (the password encrypted) and closes.
+    <Fact>
+    Public Sub TheOptionsPaneChecksAndSavesTheSettings()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim loaded As String = Nothing, paneOpen As Boolean = True
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.Click("Button_Setting")
+                                       Dim pane = ThisAddIn.myControlO
+                                       loaded = pane.TextBox_UserID.Text
+                                       pane.TextBox_URL.Text = "http://127.0.0.1:18080/"
+                                       pane.Button_Ok.PerformClick()
+                                       pane.TextBox_URL.Text = ServerRun.Url
+                                       pane.TextBox_UserID.Text = "user1"
+                                       pane.TextBox_Pass.Text = "user1pass"
+                                       pane.Button_Ok.PerformClick()
+                                       paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
+                                   End Sub)
+            Assert.Equal("admin", loaded)
+            Assert.Equal({belroVia.My.Resources.MSG_OPTION_ERROR4}, run.Ui.Messages)
+            Assert.False(paneOpen)
+            Using key = Registry.CurrentUser.OpenSubKey(ServerRun.keyname)
+                Assert.Equal("user1pass", Common.DecryptString(key.GetValue("Pass"), "23iStudy45"))
+            End Using
+            Assert.Equal("user1", ThisAddIn.oUser)
+        End Using
+    End Sub
+
+    ' Job 6: the PDF of the document is made, with bookmarks for the headings not left out at their
+    ' pages, registered to the meeting chosen in the calendar, and shown; the meeting's number is
+    ' written into the document.
+    <Fact>
+    Public Sub UploadPdfRegistersTheDocumentToAMeeting()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim meeting As String = Nothing, written As String = Nothing, pages As Integer, bookmarks As String() = Nothing
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                       pages = view.PdfDocument1.PageCount
+                                       bookmarks = Outline(view.PdfDocument1.Outline)
+                                       view.Close()
+                                       written = CType(r.Host.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(belroVia.My.Resources.MSG_PDFDailog_DocID).Value
+                                   End Sub,
+                                   Function(f)
+                                       If TypeOf f Is FormMeeting Then
+                                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
+                                           Return True
+                                       End If
+                                       If TypeOf f Is FormPDFView Then Return True
+                                       Dim dialog = DirectCast(f, FormPDFDialog)
+                                       meeting = dialog.event_id
+                                       dialog.ButtonX1.PerformClick()
+                                       Return True
+                                   End Function,
+                                   Sub(d) WordRun.AddProperty(d, Hidden, "1.1.1 Sites"))
+            Assert.Equal({"WordWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
+            Assert.Equal(2, pages)
+            Assert.Equal({"1. Introduction@0", "-1.1 Scope@0", "2. Results@1", "-2.1 Figures@1"}, bookmarks)
+            Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Report.pdf,Quarterly report,"))
+            Assert.Equal(meeting, written)
+            Assert.False(ThisAddIn.exeute_run)
+        End Using
+    End Sub
+
+    ' A new meeting in a booked room at a booked time is warned of once both times are in.
+    <Fact>
+    Public Sub AClashInTheSameRoomIsWarned()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim run As New WordRun(addIn, "14.0", Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
+                                   Function(f)
+                                       If TypeOf f Is FormMeeting Then
+                                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
+                                           Return False
+                                       End If
+                                       Dim dialog = DirectCast(f, FormPDFDialog)
+                                       dialog.DateTimeInput1.Value = Today
+                                       dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                       dialog.TextBoxX_Start.Text = "10:30"
+                                       UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
+                                       dialog.TextBoxX_End.Text = "11:30"
+                                       UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
+                                       Return False
+                                   End Function)
+            Assert.Equal({belroVia.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
+        End Using
+    End Sub
+
+    ' Job 7: Preview opens the PDF made for the document in the viewer.
+    <Fact>
+    Public Sub PreviewShowsThePdfMadeForTheDocument()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            MadePdf(server, "5")
+            Dim shown As String = Nothing
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().Button_Preview)
+                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                       shown = view.PdfDocument1.FilePath
+                                       view.Close()
+                                   End Sub,
+                                   prepare:=Sub(d) WordRun.AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
+            Assert.Equal(server.Target & "\5\Report.pdf", shown)
+        End Using
+    End Sub
+
+    ' Job 8: the licence server refuses an activation; its answer is shown and the licence stays closed.
+    <Fact>
+    Public Sub TheLicenceServerRefusesAnActivation()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Install()
+            IO.File.WriteAllText(IO.Path.Combine(installFolder, "LicenceURL.cfg"), "url=http://127.0.0.1:" & ServerRun.HttpPort & "/licence.php" & vbCrLf)
+            Dim answer As String = Nothing
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r) r.Click("Button_Licence"),
+                                   Function(f)
+                                       Dim licence = DirectCast(f, LicForm)
+                                       licence.TextBoxX_Serial.Text = "ABCD-1234"
+                                       licence.TextBoxX_EMail.Text = "user@example.com"
+                                       licence.Button3.PerformClick()
+                                       answer = licence.Label_Errmsg.Text
+                                       Return False
+                                   End Function)
+            Assert.Equal("This licence server does not issue licences.", answer)
+            Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
+            Assert.False(Ribbon().Button_Licence.Checked)
+        End Using
+    End Sub
+
+    ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    <Fact>
+    Public Sub HelpStartsTheHelpFile()
+        Install()
+        Dim opened As String = IO.Path.Combine(installFolder, "opened")
+        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
+        IO.File.Delete(opened)
+        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
+        Dim run As New WordRun(addIn, "14.0", Sub(r) r.Click("Button_Help"))
+        For i As Integer = 1 To 50
+            If IO.File.Exists(opened) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.True(IO.File.Exists(opened))
+        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+    End Sub
+End Class
