@@ -13,10 +13,11 @@ Public Class WordRun
     Public ReadOnly Document As String
 
     ''' <param name="prepare">changes the document (through Word's objects) before the start</param>
+    ''' <param name="file">the document opened, or Nothing: Word starts with its blank document</param>
     Public Sub New(addIn As Assembly, version As String, window As Action(Of WordRun), Optional other As Func(Of Form, Boolean) = Nothing,
                    Optional prepare As Action(Of Word.Document) = Nothing, Optional file As String = "Report.docx")
-        Document = IO.Path.Combine(IO.Path.GetTempPath(), file)
-        IO.File.Copy(IO.Path.Combine(ServerRun.RepositoryRoot(), "tests", "data", file), Document, True)
+        Document = IO.Path.Combine(IO.Path.GetTempPath(), If(file, "Report.docx"))
+        IO.File.Copy(IO.Path.Combine(ServerRun.RepositoryRoot(), "tests", "data", If(file, "Report.docx")), Document, True)
         If prepare IsNot Nothing Then
             Dim doc As Word.Document = New Word.Application(version).Documents.Open(Document)
             prepare(doc)
@@ -25,8 +26,8 @@ Public Class WordRun
         End If
         FreshAddIn(addIn)
         Ui.Run(Sub()
-                   Host = WordHost.Start(addIn, version)
-                   Host.Open(Document)
+                   Host = WordHost.Start(addIn, version, file Is Nothing)
+                   If file IsNot Nothing Then Host.Open(Document)
                    Application.Run(Host.Window)
                End Sub,
                Function(f)

@@ -31,6 +31,8 @@ Partial Public NotInheritable Class ThisAddIn
   Public Shared saveFilename As String
   Public Shared myControlL As UserControlList
   Public Shared myControlO As UserControlOption
+  Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
+  Public Shared myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
   Public Shared internal_key As String = ""
   Public Shared autoconfig As Boolean = False
   ''' <summary>
@@ -52,7 +54,7 @@ Partial Public NotInheritable Class ThisAddIn
   Private tbl_myWindow(20) As String
   Private myMax_Count As Integer
 
-  Private Sub Application_NewDocument(ByVal Doc As Microsoft.Office.Interop.Word.Document)
+  Private Sub Application_NewDocument(ByVal Doc As Microsoft.Office.Interop.Word.Document) Handles Application.NewDocument
     On Error GoTo Err_Handler
 
     Dim myFind As Boolean
@@ -103,7 +105,7 @@ Err_Handler:
     MsgBox(String.Format("Err {0} {1} {2}", Err.Description, Err.Erl, Err.Source))
   End Sub
 
-  Private Sub Application_WindowActivate(Doc As Microsoft.Office.Interop.Word.Document, Wn As Microsoft.Office.Interop.Word.Window)
+  Private Sub Application_WindowActivate(Doc As Microsoft.Office.Interop.Word.Document, Wn As Microsoft.Office.Interop.Word.Window) Handles Application.WindowActivate
     ' While exeute_run is set, activation leaves the shared pane fields unchanged.
     If exeute_run Then Exit Sub
 
@@ -133,7 +135,7 @@ Err_Handler:
 
   End Sub
 
-  Private Sub Application_DocumentOpen(Doc As Microsoft.Office.Interop.Word.Document)
+  Private Sub Application_DocumentOpen(Doc As Microsoft.Office.Interop.Word.Document) Handles Application.DocumentOpen
     Dim myFind As Boolean
     myFind = False
 
@@ -199,32 +201,35 @@ Err_Handler:
     ' separator is added after oTargetPath, so the stored path must end with one. Example:
     ' "C:\out\" with id "42" and "Report.docx" gives "C:\out\42\Report.pdf".
     If sdoc_id <> "" AndAlso IO.File.Exists(oTargetPath & sdoc_id & "\" & spdfFilename) Then
-      Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
+      ' Preview opens saveFilename, so it names the PDF found here; the licence decides as in Ribon_Licence.
+      saveFilename = spdfFilename
+      Globals.Ribbons.Ribbon1.Button_Preview.Enabled = Licence_1
     End If
-    Globals.Ribbons.Ribbon1.ButtonItem_PDFSave.Enabled = True
+    Globals.Ribbons.Ribbon1.ButtonItem_PDFSave.Enabled = Licence_1
     'Word 2013
   End Sub
 
-  Private Sub AppWord_DocumentBeforeClose(Doc As Microsoft.Office.Interop.Word.Document, ByRef cancel As Boolean)
+  Private Sub AppWord_DocumentBeforeClose(Doc As Microsoft.Office.Interop.Word.Document, ByRef cancel As Boolean) Handles Application.DocumentBeforeClose
     On Error GoTo Err_Handler
     For i = 1 To myMax_Count
-      ' Matches by the active window's caption. Each pane is hidden before it is disposed, and
-      ' the caption is then cleared so later lookups skip this slot.
-      If tbl_myWindow(i) = Application.ActiveWindow.Caption Then
+      ' Matches by the closing document's window caption. Each pane (a slot made from the ribbon
+      ' may hold only one) is hidden before it is disposed, and the caption is then cleared so
+      ' later lookups skip this slot.
+      If tbl_myWindow(i) = Doc.ActiveWindow.Caption Then
 
-        If tbl_myTaskPaneL(i).Visible = True Then
+        If tbl_myTaskPaneL(i)?.Visible Then
           tbl_myTaskPaneL(i).Visible = False
         End If
 
-        tbl_myTaskPaneL(i).Dispose()
-        tbl_myControlL(i).Dispose()
+        tbl_myTaskPaneL(i)?.Dispose()
+        tbl_myControlL(i)?.Dispose()
 
-        If tbl_myTaskPaneO(i).Visible = True Then
+        If tbl_myTaskPaneO(i)?.Visible Then
           tbl_myTaskPaneO(i).Visible = False
         End If
 
-        tbl_myTaskPaneO(i).Dispose()
-        tbl_myControlO(i).Dispose()
+        tbl_myTaskPaneO(i)?.Dispose()
+        tbl_myControlO(i)?.Dispose()
 
         tbl_myWindow(i) = ""
 
@@ -244,7 +249,7 @@ Err_Handler:
 
   End Sub
 
-  Private Sub AppWord_DocumentBeforeSave(Doc As Microsoft.Office.Interop.Word.Document, ByRef SaveAsUI As Boolean, ByRef Cancel As Boolean)
+  Private Sub AppWord_DocumentBeforeSave(Doc As Microsoft.Office.Interop.Word.Document, ByRef SaveAsUI As Boolean, ByRef Cancel As Boolean) Handles Application.DocumentBeforeSave
     ' Refreshes the heading list before the save, but only when the active window's list pane is
     ' shown.
     If myTaskPaneL IsNot Nothing Then
@@ -323,7 +328,7 @@ Err_Handler:
       Next
     End If
 
-    oTitle = "telnoNor Viewer Stuido"
+    oTitle = "telnoNor Viewer Studio"
     oTabTitle = "telnoNor Viewer"
 
     ' For this OEM value, titles come from a resource assembly in the install path, called by
@@ -374,6 +379,9 @@ Err_Handler:
   End Sub
 
   Public Sub Initialize_Panel(no As String)
+    ' The active window's slot, or a new one (the loops start at 1) when it has none yet.
+    Dim slot As Integer = Array.IndexOf(tbl_myWindow, Application.ActiveWindow.Caption, 1, myMax_Count)
+    If slot < 0 Then myMax_Count = myMax_Count + 1 : slot = myMax_Count
     If no = "L" Then
 
       myControlL = New UserControlList
@@ -384,11 +392,9 @@ Err_Handler:
       myTaskPaneL_event = myTaskPaneL
       myControlL.BackColor = oBackColor
 
-      ' Writes into the current last slot, myMax_Count, without taking a new one, so it replaces
-      ' whatever that slot held.
-      tbl_myControlL(myMax_Count) = myControlL
-      tbl_myTaskPaneL(myMax_Count) = myTaskPaneL
-      tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+      tbl_myControlL(slot) = myControlL
+      tbl_myTaskPaneL(slot) = myTaskPaneL
+      tbl_myWindow(slot) = Application.ActiveWindow.Caption
 
     End If
 
@@ -400,9 +406,9 @@ Err_Handler:
       myTaskPaneO_event = myTaskPaneO
       myControlO.BackColor = oBackColor
 
-      tbl_myControlO(myMax_Count) = myControlO
-      tbl_myTaskPaneO(myMax_Count) = myTaskPaneO
-      tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+      tbl_myControlO(slot) = myControlO
+      tbl_myTaskPaneO(slot) = myTaskPaneO
+      tbl_myWindow(slot) = Application.ActiveWindow.Caption
 
     End If
 

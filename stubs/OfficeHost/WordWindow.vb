@@ -126,7 +126,8 @@ Public Class WordWindow
         Next
         Dim active = If(open.Count = 0, Nothing, host.Application.ActiveDocument)
         Dim activePage = documents.TabPages.Cast(Of TabPage)().FirstOrDefault(Function(p) p.Tag Is active)
-        If activePage IsNot Nothing Then documents.SelectedTab = activePage
+        If activePage IsNot Nothing AndAlso documents.SelectedTab IsNot activePage Then documents.SelectedTab = activePage
+        If activePage IsNot Nothing Then activePage.Show()
         Text = If(active Is Nothing, "", active.ActiveWindow.Caption & " - ") & "Word " & host.Application.Version
         showing = False
     End Sub

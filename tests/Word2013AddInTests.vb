@@ -1,0 +1,150 @@
+Imports Microsoft.Office.Core
+Imports Xunit
+Imports telnoNorViewerWord2013AddIn
+
+''' <summary>
+''' The Word 2013 add-in (002) in the host stand-in: what its own ThisAddIn decides (the version
+''' gate, the document and window handlers, the panes made from the ribbon), and its jobs through
+''' the classes it links from 001, 005, 006 and 007, which 001's tests cover in depth.
+''' </summary>
+Public Class Word2013AddInTests
+    Private Shared ReadOnly addIn As Reflection.Assembly = GetType(ThisAddIn).Assembly
+
+    Private Shared Function Ribbon() As Ribbon1
+        Return Globals.Ribbons.Ribbon1
+    End Function
+
+    ' Start in Word 2013: the settings are read and the licence gate stays closed; Word 2010 hides the tab.
+    <Fact>
+    Public Sub StartsOnlyInWord2013BehindAClosedLicence()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim gate As Boolean() = Nothing
+            Dim run As New WordRun(addIn, "15.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().Button_HeaddingList.Enabled, Ribbon().ButtonItem_PDFSave.Enabled, Ribbon().Button_Preview.Enabled})
+            Assert.Equal({True, False, False, False}, gate)
+            Assert.Equal({ServerRun.Url, "admin", "admin123", "telnoNor Viewer Studio"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTitle})
+            Dim other As New WordRun(addIn, "14.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible})
+            Assert.Equal({False}, gate)
+            Assert.Null(ThisAddIn.oUser)
+        End Using
+    End Sub
+
+    ' Each window gets its own panes, found again when activated; closing a document in the
+    ' background disposes its panes, not the active window's; the found PDF is named for Preview.
+    <Fact>
+    Public Sub EachWindowHasItsOwnPanesAndAClosingDocumentDisposesItsOwn()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
+            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Report.pdf"), True)
+            Dim found As Object() = Nothing
+            Dim run As New WordRun(addIn, "15.0",
+                                   Sub(r)
+                                       Dim report = r.Host.Application.ActiveDocument
+                                       Dim first = ThisAddIn.myControlL
+                                       r.Host.NewDocument()
+                                       Dim second = ThisAddIn.myControlL
+                                       r.Host.Activate(report)
+                                       Dim back As Boolean = ThisAddIn.myControlL Is first
+                                       r.Host.Activate(r.Host.Application.Documents(2))
+                                       r.Host.Run(Sub() report.Close())
+                                       found = {first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
+                                   End Sub,
+                                   prepare:=Sub(d) WordRun.AddProperty(d, telnoNorViewerWord2013AddIn.My.Resources.MSG_PDFDailog_DocID, "5"))
+            Assert.Equal(New Object() {True, True, True, False, "Report.pdf", False}, found)
+            Assert.Empty(run.Ui.Messages)
+        End Using
+    End Sub
+
+    ' Word's first blank document raises no event: its panes come from the ribbon, in a slot of
+    ' their own that the window loops find again, and they are disposed when it closes.
+    <Fact>
+    Public Sub PanesMadeFromTheRibbonAreFoundAgain()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim found As Object() = Nothing
+            Dim run As New WordRun(addIn, "15.0",
+                                   Sub(r)
+                                       Dim blank = r.Host.Application.ActiveDocument
+                                       r.Click("Button_Setting")
+                                       Dim options = ThisAddIn.myControlO
+                                       r.Host.NewDocument()
+                                       r.Host.Activate(blank)
+                                       Dim back As Boolean = ThisAddIn.myControlO Is options
+                                       r.Host.CloseDocument()
+                                       found = {options IsNot Nothing, back, options.IsDisposed}
+                                   End Sub, file:=Nothing)
+            Assert.Equal(New Object() {True, True, True}, found)
+            Assert.Empty(run.Ui.Messages)
+        End Using
+    End Sub
+
+    ' The heading list and the PDF through 001's classes: the tree of the document's headings, and
+    ' the PDF with their bookmarks registered to the meeting chosen, then shown.
+    <Fact>
+    Public Sub TheHeadingListAndThePdfWorkThroughTheLinkedClasses()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim nodes As Integer, bookmarks As Integer, meeting As String = Nothing
+            Dim run As New WordRun(addIn, "15.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().Button_HeaddingList)
+                                       nodes = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1").GetNodeCount(True)
+                                       r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                       bookmarks = view.PdfDocument1.Outline.Count
+                                       view.Close()
+                                   End Sub,
+                                   Function(f)
+                                       If TypeOf f Is FormMeeting Then
+                                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
+                                           Return True
+                                       End If
+                                       If TypeOf f Is FormPDFView Then Return True
+                                       Dim dialog = DirectCast(f, FormPDFDialog)
+                                       meeting = dialog.event_id
+                                       dialog.ButtonX1.PerformClick()
+                                       Return True
+                                   End Function)
+            Assert.Equal(5, nodes)
+            Assert.Equal(2, bookmarks)
+            Assert.Contains(server.Post("restdoc.php", "eventid", meeting).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(l) l.StartsWith("Report.pdf,"))
+        End Using
+    End Sub
+
+    ' Options, licence and help through the linked classes: the options pane loads the settings,
+    ' the licence dialog opens and leaves the licence closed, Help starts the help file.
+    <Fact>
+    Public Sub OptionsLicenceAndHelpWorkThroughTheLinkedClasses()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "word2013-install")
+            IO.Directory.CreateDirectory(folder)
+            Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
+                key.SetValue("Path", folder & "\")
+            End Using
+            Dim opened As String = IO.Path.Combine(folder, "opened")
+            Dim helpFile As String = IO.Path.Combine(folder, "telnoNorViewerStudioSE_Meeting.chm")
+            IO.File.Delete(opened)
+            IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
+            Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
+            Dim loaded As String = Nothing
+            Dim run As New WordRun(addIn, "15.0",
+                                   Sub(r)
+                                       r.Click("Button_Setting")
+                                       loaded = ThisAddIn.myControlO.TextBox_UserID.Text
+                                       r.Click("Button_Licence")
+                                       r.Click("Button_Help")
+                                   End Sub,
+                                   Function(f) TypeOf f Is LicForm AndAlso False)
+            For i As Integer = 1 To 50
+                If IO.File.Exists(opened) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("admin", loaded)
+            Assert.Contains("LicForm", run.Ui.Forms)
+            Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
+            Assert.True(IO.File.Exists(opened))
+        End Using
+    End Sub
+End Class
