@@ -105,11 +105,11 @@ Namespace Microsoft.Office.Interop.Word
         End Function
 
         ''' <summary>The paragraph's text: its runs' texts, tabs, line breaks (VT) and page breaks (FF),
-        ''' not field codes nor deleted text.</summary>
+        ''' not field codes, deleted text nor the text of its text boxes.</summary>
         Private Function ParagraphText(p As W.Paragraph) As String
             Dim sb As New Text.StringBuilder
             For Each e In p.Descendants()
-                If e.Ancestors(Of W.DeletedRun)().Any() Then Continue For
+                If e.Ancestors(Of W.DeletedRun)().Any() OrElse e.Ancestors(Of W.TextBoxContent)().Any() Then Continue For
                 If TypeOf e Is W.Text Then
                     sb.Append(e.InnerText)
                 ElseIf TypeOf e Is W.TabChar Then
