@@ -57,7 +57,7 @@ Public Class WordRun
     ''' <summary>The shared fields of the add-in's classes, as a new process has them.</summary>
     Private Shared Sub FreshAddIn(addIn As Assembly)
         For Each t As Type In addIn.GetTypes()
-            If t.Namespace.EndsWith(".My") OrElse t.ContainsGenericParameters Then Continue For
+            If (t.Namespace & "").EndsWith(".My") OrElse t.ContainsGenericParameters Then Continue For
             For Each f As FieldInfo In t.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
                 If Not f.IsLiteral AndAlso Not f.IsInitOnly Then f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
             Next
