@@ -69,8 +69,8 @@ Partial Class FormPDFDialog
     Private tbl_membername(2000) As String
     Private tbl_providerid(2000) As String
     Private tbl_providername(2000) As String
-    Private tbl_userid(2000) As String
-    Private tbl_username(2000) As String
+    Friend tbl_userid(2000) As String
+    Friend tbl_username(2000) As String
     Private tbl_doc_file(100) As String
     Private tbl_doc_flag(100) As String
     Private tbl_doc_name(100) As String
@@ -78,8 +78,8 @@ Partial Class FormPDFDialog
     Private server_user As String = ""
     Private server_pass As String = ""
     Private init_sw As Boolean = False
-    Private update_date As String = ""
-    Private link_id As String = ""
+    Friend update_date As String = ""
+    Friend link_id As String = ""
 
     Public Sub New()
         Common.setLocale()

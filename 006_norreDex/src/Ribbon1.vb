@@ -24,6 +24,7 @@ Imports UPNPLib
 Imports Microsoft.Win32
 
 Public Class Ribbon1
+    Private lockThis As New Object
     Private Sub Ribbon1_Load(sender As Object, e As RibbonUIEventArgs)
 
         If ThisAddIn.oLocale <> "" Then

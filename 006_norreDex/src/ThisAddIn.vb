@@ -150,8 +150,29 @@ Partial Public NotInheritable Class ThisAddIn
     Friend WithEvents myTaskPaneO_event As Microsoft.Office.Tools.CustomTaskPane
     Public Shared internal_key As String = ""
     Public Shared autoconfig As Boolean = False
-    Shared vnc_port_admin As Integer = 29001
-    Shared vnc_port As Integer = 29000
+    Public Shared vnc_port_admin As Integer = 29001
+    Public Shared vnc_port As Integer = 29000
+    ' The settings, state and panes the ribbon, the panes and the linked forms read and write.
+    Public Shared oTargetPath As String
+    Public Shared oServer As String
+    Public Shared oUser As String
+    Public Shared oPassword As String
+    Public Shared autoSearch As Boolean
+    Public Shared oiStudyPath As String
+    Public Shared oLocale As String
+    Public Shared oOEM As String
+    Public Shared oDPIX As Integer
+    Public Shared oTitle As String
+    Public Shared oTabTitle As String
+    Public Shared oOfficeInvoke As Boolean
+    Public Shared saveFilename As String
+    Public Shared server_URL As String
+    Public Shared serverRelayURL As String
+    Public Shared serverMessgae_Interval As Integer
+    Public Shared myControlL As UserControlList
+    Public Shared myControlO As UserControlOption
+    Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
+    Public Shared myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
     Private Sub AppPowerPoint_AfterNewPresentation(ByVal Pres As PowerPoint.Presentation)
         Globals.Ribbons.Ribbon1.Group_Link.Visible = Common.Licence_1
         Globals.Ribbons.Ribbon1.Group_Edit.Visible = Common.Licence_1
@@ -168,7 +189,7 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             ' A missing property or any failure reading it leaves doc_id empty, so Preview stays
             ' as it was.
-            If Common.isDocumentProperty(Application.ActivePresentation.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
+            If isDocumentProperty(Application.ActivePresentation.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
                 doc_id = CType(Application.ActivePresentation.CustomDocumentProperties, DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
             End If
         Catch ex As Exception
@@ -305,7 +326,7 @@ Partial Public NotInheritable Class ThisAddIn
         End Try
 
     End Sub
-    Shared oBackColor As Color
+    Public Shared oBackColor As Color
     Public Shared g_iesUserID As String
     ''' <summary>
     ''' Only "L" and "O" do anything. Each call creates and adds a new pane.
@@ -394,9 +415,9 @@ Partial Public NotInheritable Class ThisAddIn
     Dim broadcast As System.Net.Sockets.UdpClient = Nothing
     Dim my_room As String = "#room1"
     Dim g_group As String = ""
-    Dim localmsg As Boolean
-    Dim msgserver As Boolean
-    Dim serverMessage_URL As String
+    Public Shared localmsg As Boolean
+    Public Shared msgserver As Boolean
+    Public Shared serverMessage_URL As String
     Dim g_serverName As String
 
 
@@ -463,7 +484,7 @@ Partial Public NotInheritable Class ThisAddIn
         End If
     End Sub
 
-    Shared oVersion As String
+    Public Shared oVersion As String
     Shared Sub Setting_Show()
 
     End Sub

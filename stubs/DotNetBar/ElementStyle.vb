@@ -20,6 +20,16 @@ Namespace DevComponents.DotNetBar
         Public Property BorderLeftWidth As Integer
         Public Property BorderRight As eStyleBorderType
         Public Property BorderRightWidth As Integer
+        Public Property BackColor2 As Color
+        Public Property BorderColor As Color
+        Public Property CornerDiameter As Integer
+        Public Property Description As String
+        Public Property Name As String
+        Public Property PaddingBottom As Integer
+        Public Property PaddingLeft As Integer
+        Public Property PaddingRight As Integer
+        Public Property PaddingTop As Integer
+        Public Property TextColor As Color
     End Class
 
 End Namespace

@@ -19,6 +19,7 @@ Namespace DevComponents.DotNetBar
         ItemPressedBackground2
         PanelBackground
         PanelBackground2
+        PanelBorder
     End Enum
 
     Public Enum eDotNetBarStyle

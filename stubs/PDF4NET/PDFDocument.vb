@@ -1,6 +1,7 @@
 ' Replacement of O2S PDF4NET (assembly O2S.Components.PDF4NET) over PDFsharp 6.2.4, namespace
 ' O2S.Components.PDF4NET: the document the programs build (empty, or an existing PDF opened for
-' modification), its pages, its bookmarks, and Save, which writes the pages and the outline.
+' modification), its pages (added empty at the page size set, drawn on through their canvas), its
+' bookmarks, and Save, which writes the pages and the outline.
 Imports System.IO
 Imports O2S.Components.PDF4NET.Actions
 Imports O2S.Components.PDF4NET.Graphics
@@ -22,6 +23,25 @@ Namespace O2S.Components.PDF4NET
 
         ''' <summary>The top-level bookmarks, written as the document's outline by Save.</summary>
         Public ReadOnly Property Bookmarks As New PDFBookmarkCollection
+
+        ''' <summary>The size of the pages AddPage adds, in points; PageSize sets both.</summary>
+        Public Property PageWidth As Double = 595
+        Public Property PageHeight As Double = 842
+
+        Public WriteOnly Property PageSize As PDFPageSize
+            Set(value As PDFPageSize)
+                PageWidth = 595
+                PageHeight = 842
+            End Set
+        End Property
+
+        ''' <summary>Adds an empty page of PageWidth by PageHeight at the end.</summary>
+        Public Function AddPage() As PDFPage
+            Dim page = Document.AddPage()
+            page.Width = XUnit.FromPoint(PageWidth)
+            page.Height = XUnit.FromPoint(PageHeight)
+            Return New PDFPage(page)
+        End Function
 
         ''' <summary>An empty document.</summary>
         Public Sub New()
@@ -103,7 +123,19 @@ Namespace O2S.Components.PDF4NET
         Friend Sub New(page As Sharp.PdfPage)
             Me.Page = page
         End Sub
+
+        ''' <summary>What is drawn on the page.</summary>
+        Public ReadOnly Property Canvas As PDFCanvas
+            Get
+                Return New PDFCanvas(Page)
+            End Get
+        End Property
     End Class
+
+    ''' <summary>The page sizes PageSize takes; A4 only is stood in.</summary>
+    Public Enum PDFPageSize
+        A4 = 4
+    End Enum
 
     Public Enum PDFBookmarkDisplayStyle
         Normal = 0
