@@ -27,7 +27,7 @@ Partial Public Class FormPDFDialog
             server_user = regkey.GetValue("User", "ies")
             server_pass = regkey.GetValue("Pass", "")
             If server_pass <> "" Then
-                server_pass = DecryptString(server_pass, "YOUR-ENCRYPTION-KEY")
+                server_pass = DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
         End If
@@ -401,7 +401,7 @@ Partial Public Class FormPDFDialog
         Else
             Try
                 oPresentation = Globals.ThisAddIn.Application.ActivePresentation
-                oPresentation.ExportAsFixedFormat(ThisAddIn.oTargetPath & req_course & "\" & req_filename & ".pdf", 32, optimize, frame, Microsoft.Office.Interop.PowerPoint.PpPrintHandoutOrder.ppPrintHandoutVerticalFirst, pagelevel, hidden, Nothing, 1, "")
+                oPresentation.ExportAsFixedFormat(ThisAddIn.oTargetPath & req_course & "\" & req_filename & ".pdf", Microsoft.Office.Interop.PowerPoint.PpFixedFormatType.ppFixedFormatTypePDF, optimize, frame, Microsoft.Office.Interop.PowerPoint.PpPrintHandoutOrder.ppPrintHandoutVerticalFirst, pagelevel, hidden, Nothing, 1, "")
             Catch ex As Exception
                 MsgBox(My.Resources.MSG_PDFDailog_MSG16)
                 Me.Cursor = Cursors.Default
@@ -478,7 +478,7 @@ Partial Public Class FormPDFDialog
                             plevel = CInt(CLng(oShape.TextFrame.TextRange.Text))
                         End If
                         If osName = "telnoNor-Q-Name" Then
-                            If Mid(oShape.TextFrame.TextRange.Text, 1, 9) = "telnoNor-Q-" Then
+                            If Mid(oShape.TextFrame.TextRange.Text, 1, 11) = "telnoNor-Q-" Then
                                 q_check = True
                             End If
                         End If

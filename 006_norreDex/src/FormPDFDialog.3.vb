@@ -19,8 +19,8 @@ Partial Public Class FormPDFDialog
     End Sub
 
     Private Sub ComboBoxEx_Mode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxEx_Mode.SelectedIndexChanged
-        ' The page layout applies only to the Note mode; other modes disable it.
-        If ComboBoxEx_Mode.SelectedItem.Equals(ComboItem_Note) Then
+        ' The page layout applies only to the Handout mode; other modes disable it.
+        If ComboBoxEx_Mode.SelectedItem.Equals(ComboItem_Handout) Then
             ComboBoxEx_Page.Enabled = True
         Else
             ComboBoxEx_Page.Enabled = False
@@ -51,7 +51,7 @@ Partial Public Class FormPDFDialog
             server_pass = regkey.GetValue("Pass", "")
             ' 復号化
             If server_pass <> "" Then
-                server_pass = Common.DecryptString(server_pass, "YOUR_DECRYPTION_KEY")
+                server_pass = Common.DecryptString(server_pass, "23iStudy45")
             End If
             regkey.Close()
         End If
@@ -91,7 +91,7 @@ Partial Public Class FormPDFDialog
             ' would find no rooms and the members added here would be wiped.
             CheckBoxX_newCourse.Checked = True
             If event_roomid <> "" Then
-                index = ComboBoxEx_Room.Items.IndexOf(event_id)
+                index = ComboBoxEx_Room.Items.IndexOf(event_roomid)
                 If index >= 0 Then
                     ComboBoxEx_Room.SelectedIndex = index
                 End If
@@ -411,6 +411,7 @@ Partial Public Class FormPDFDialog
             Panel_Footer.Top = Panel_Opion.Top + Panel_Opion.Height
             ' The room list is fetched again every time new-course mode is switched on.
             ComboBoxEx_Room.Items.Clear()
+            tbl_room_max = 0
 
             url = server_Url + "/restroom.php"
             nvc = New NameValueCollection
@@ -545,9 +546,9 @@ Partial Public Class FormPDFDialog
     End Sub
 
     Private Sub TextBoxX_StartEnd_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxX_Start.Leave, TextBoxX_End.Leave
-        If (DateTimeInput1.Text <> "") And (TextBoxX_Start.Text <> "") And (TextBoxX_Start.Text <> "") And Not (ComboBoxEx_Room.SelectedIndex = -1) Then
+        If (DateTimeInput1.Text <> "") And (TextBoxX_Start.Text <> "") And (TextBoxX_End.Text <> "") And Not (ComboBoxEx_Room.SelectedIndex = -1) Then
             Dim item = CType(ComboBoxEx_Room.Items.Item(ComboBoxEx_Room.SelectedIndex), ComboBoxItem)
-            Dim room_id = tbl_roomid(CType(item.Tag, Integer))
+            Dim room_id = tbl_roomname(CType(item.Tag, Integer))
             Dim courseend As String
             Dim coursestart As String = TextBoxX_Start.Text
             ' A four-character entry is taken as HHMM and rewritten with a colon, e.g. "0930"

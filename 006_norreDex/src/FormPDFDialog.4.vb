@@ -72,6 +72,7 @@ Partial Public Class FormPDFDialog
         ' The list is cleared and reloaded from the server, so it shows the server's state whether
         ' or not the delete succeeded.
         ListBox_Doc.Items.Clear()
+        tbl_doc_max = 0
 
         req_url4 = server_Url & "/restdoc.php"
         collection4 = New System.Collections.Specialized.NameValueCollection

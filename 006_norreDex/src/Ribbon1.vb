@@ -25,7 +25,7 @@ Imports Microsoft.Win32
 
 Public Class Ribbon1
     Private lockThis As New Object
-    Private Sub Ribbon1_Load(sender As Object, e As RibbonUIEventArgs)
+    Private Sub Ribbon1_Load(sender As Object, e As RibbonUIEventArgs) Handles MyBase.Load
 
         If ThisAddIn.oLocale <> "" Then
             Dim cultures As CultureInfo() = CultureInfo.GetCultures(CultureTypes.AllCultures)

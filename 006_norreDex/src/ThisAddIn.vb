@@ -173,14 +173,14 @@ Partial Public NotInheritable Class ThisAddIn
     Public Shared myControlO As UserControlOption
     Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
     Public Shared myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
-    Private Sub AppPowerPoint_AfterNewPresentation(ByVal Pres As PowerPoint.Presentation)
+    Private Sub AppPowerPoint_AfterNewPresentation(ByVal Pres As PowerPoint.Presentation) Handles Application.AfterNewPresentation
         Globals.Ribbons.Ribbon1.Group_Link.Visible = Common.Licence_1
         Globals.Ribbons.Ribbon1.Group_Edit.Visible = Common.Licence_1
         Globals.Ribbons.Ribbon1.Group_Action.Visible = Common.Licence_1
         Globals.Ribbons.Ribbon1.ButtonItem_PDFSave.Enabled = Common.Licence_1
 
     End Sub
-    Private Sub AppPowerPoint_AfterOpenPresentation(ByVal Pres As PowerPoint.Presentation)
+    Private Sub AppPowerPoint_AfterOpenPresentation(ByVal Pres As PowerPoint.Presentation) Handles Application.AfterPresentationOpen
         Globals.Ribbons.Ribbon1.Group_Link.Visible = Common.Licence_1
         Globals.Ribbons.Ribbon1.Group_Edit.Visible = Common.Licence_1
         Globals.Ribbons.Ribbon1.Group_Action.Visible = Common.Licence_1
@@ -200,13 +200,15 @@ Partial Public NotInheritable Class ThisAddIn
             ' oTargetPath must end with a separator. For example, "C:\out\", doc id "42" and
             ' "Deck.pptx" give "C:\out\42\Deck.pdf".
             If IO.File.Exists(oTargetPath & doc_id & "\" & fname) Then
+                ' Preview opens saveFilename, so it names the PDF found here.
+                saveFilename = fname
 
                 Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
             End If
 
         End If
     End Sub
-    Sub AppPowerPoint_PresentationClose(ByVal Pres As PowerPoint.Presentation)
+    Sub AppPowerPoint_PresentationClose(ByVal Pres As PowerPoint.Presentation) Handles Application.PresentationClose
         If myControlL IsNot Nothing Then
             If myControlL.Visible Then
                 myTaskPaneL.Visible = False
@@ -223,7 +225,7 @@ Partial Public NotInheritable Class ThisAddIn
         End If
     End Sub
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Startup
-        Const csiStudyReg As String = "SOFTWARE\System Technology i\telnoNor Viewer Studio"
+        Const csiStudyReg As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
         ' Only the 14.0 host is supported. For any other version the tab is hidden and nothing
         ' below runs, so paths, licence, locale and colours stay unset.
         If Application.Version <> "14.0" Then
@@ -260,7 +262,7 @@ Partial Public NotInheritable Class ThisAddIn
         internal_key = ""
         oOEM = ""
         Dim key2 As Microsoft.Win32.RegistryKey
-        key2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\System Melveno Co.,Ltd.\telnoNor Viewer Studio", False)
+        key2 = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\PririLix Co.,Ltd.\telnoNor Viewer Studio", False)
         If key2 IsNot Nothing Then
             oiStudyPath = CStr(key2.GetValue("Path", ""))
             internal_key = CStr(key2.GetValue("Key", ""))
@@ -450,7 +452,10 @@ Partial Public NotInheritable Class ThisAddIn
         screenImage = Common.CaptureActiveWindow(0, 0, bounds_left, 0, bounds_width, scr.Height)
         ' Every capture overwrites the same slideshow.jpg under oTargetPath. With an empty target
         ' path it lands in the current directory.
-        screenImage.Save(oTargetPath & "slideshow.jpg")
+        ' libgdiplus takes a path as it is, backslashes included, so the image goes through a stream.
+        Using file As New FileStream(oTargetPath & "slideshow.jpg", FileMode.Create)
+            screenImage.Save(file, ImageFormat.Png)
+        End Using
         screenImage.Dispose()
         Dim fname = uploadFileToServer(oTargetPath & "slideshow.jpg")
         ' When the upload fails, fname is "" and the message is still sent with an empty second
@@ -489,7 +494,7 @@ Partial Public NotInheritable Class ThisAddIn
 
     End Sub
     Sub sendBroadcastMessage(message_type As String, annotation_str As String)
-        Dim broadcastip As String = "255.255.255.255"
+        Dim broadcastip As String = If(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\PririLix\telnoNor Viewer Studio", "BroadcastAddress", Nothing), "255.255.255.255")
         ' Wire format is type,payload,room,group. A comma inside any field shifts the fields for
         ' the receiver. ASCII turns non-ASCII characters, such as in a group name, into '?'.
         Dim bytes() As Byte = System.Text.Encoding.ASCII.GetBytes(message_type & "," & annotation_str & "," & my_room & "," & g_group)

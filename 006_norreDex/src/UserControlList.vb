@@ -138,9 +138,9 @@ Public Class UserControlList
                         hidden = shape.TextFrame.TextRange.Text
                     End If
                     If shapeName = "telnoNor-Q-Name" Then
-                        ' Mid is one-based, so this compares the first nine characters with the
+                        ' Mid is one-based, so this compares the first eleven characters with the
                         ' prefix.
-                        If Mid(shape.TextFrame.TextRange.Text, 1, 9) = "telnoNor-Q-" Then
+                        If Mid(shape.TextFrame.TextRange.Text, 1, 11) = "telnoNor-Q-" Then
                             is_question = True
                         End If
                     End If
@@ -166,6 +166,11 @@ Public Class UserControlList
                 ' Nesting is rebuilt from slide order alone. Each node attaches to the most recent
                 ' node one level up, so moving a slide changes its parent.
                 curr_slide_level = slide_level
+                ' A level with no node one level up above it moves up until it has one (a first
+                ' slide at level 2 becomes level 1).
+                While curr_slide_level > 1 AndAlso curr_slide_level <= 5 AndAlso {0, n1_count, n2_count, n3_count, n4_count}(curr_slide_level - 1) = 0
+                    curr_slide_level = curr_slide_level - 1
+                End While
 
                 checked = True
                 ' Only the exact text "off" unchecks a node. A missing shape or any other text
@@ -423,7 +428,7 @@ Public Class UserControlList
 
     Private Sub AdvTree1_AfterCheck(ByVal sender As System.Object, ByVal e As DevComponents.AdvTree.AdvTreeCellEventArgs) Handles AdvTree1.AfterCheck
         Dim slideid As Integer
-        slideid = CInt(e.Cell.Tag)
+        slideid = CInt(e.Cell.Parent.Tag)
         ' A checked box writes an empty string and an unchecked box writes "off". These are the
         ' only values Display_Tree tells apart.
         If e.Cell.Checked Then

@@ -58,19 +58,15 @@ Module Common
         Return System.Text.Encoding.GetEncoding("Shift-JIS").GetByteCount(s)
     End Function
     Public Function CaptureActiveWindow(ByVal x As Integer, ByVal y As Integer, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal img_width As Integer, ByVal img_height As Integer) As Bitmap
-        Dim hWnd As IntPtr = GetForegroundWindow()
-        Dim srcHdc As IntPtr = GetWindowDC(hWnd)
-        Dim rect As New RECT
-        GetWindowRect(hWnd, rect)
+        ' Mono has no user32 window DC: the foreground window's area (the screen when no form of
+        ' this program is active) is copied from the screen.
+        Dim rect As Rectangle = If(Form.ActiveForm Is Nothing, Screen.PrimaryScreen.Bounds, Form.ActiveForm.Bounds)
 
         Dim bmp As New Bitmap(img_width, img_height)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        Dim destHdc As IntPtr = g.GetHdc()
         'ウィンドウをコピーする
-        BitBlt(destHdc, x, y, bmp.Width, bmp.Height, srcHdc, xSrc, ySrc, SRCCOPY)
-        g.ReleaseHdc(destHdc)
+        g.CopyFromScreen(rect.X + xSrc, rect.Y + ySrc, x, y, New Size(img_width, img_height))
         g.Dispose()
-        ReleaseDC(hWnd, srcHdc)
         Return bmp
     End Function
     Public Function CaptureWindow(ByVal hWnd As IntPtr) As Bitmap
