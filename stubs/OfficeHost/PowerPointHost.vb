@@ -1,6 +1,6 @@
 ' Host stand-in (the host's part, no more): makes PowerPoint's Application, builds the add-in's ThisAddIn
-' with the factory and a service provider as PowerPoint does, runs its initialization, builds its ribbons
-' and raises their Load, then Startup; opens, makes and closes presentations, runs slide shows and raises
+' with the factory and a service provider as PowerPoint does, runs its initialization, builds its ribbons,
+' runs Startup, then raises the ribbons' Load; opens, makes and closes presentations, runs slide shows and raises
 ' ColorSchemeChanged when the Office theme is changed; shuts the add-in down.
 Imports System.Reflection
 Imports Microsoft.Office.Tools
@@ -64,10 +64,11 @@ Public Class PowerPointHost
         host.AddIn.HostInitialize()
         host.Ribbons = host.AddIn.HostCreateRibbons()
         host.Window = New PowerPointWindow(host)
+        ' Office builds the ribbons before Startup and raises their Load once it shows them, after Startup.
+        host.Run(AddressOf host.AddIn.HostStartup)
         For Each addInRibbon In host.Ribbons
             host.Run(AddressOf addInRibbon.RaiseLoad)
         Next
-        host.Run(AddressOf host.AddIn.HostStartup)
         host.Window.BuildRibbon()
         AddHandler host.Window.FormClosed, Sub() host.Shutdown()
         Return host

@@ -1,0 +1,140 @@
+Imports DevComponents.AdvTree
+Imports Microsoft.Office.Core
+Imports Microsoft.Win32
+Imports Xunit
+Imports norreDex
+Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
+
+''' <summary>
+''' The PowerPoint 2010 add-in's jobs, each run in the host stand-in as PowerPoint runs the add-in,
+''' against the meeting server stand-in. The licence stays closed: a job it gates is raised behind
+''' the check.
+''' </summary>
+Public Class PowerPointAddInTests
+    Private Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "powerpoint-install")
+
+    Private Shared Function Ribbon() As Ribbon1
+        Return Globals.Ribbons.Ribbon1
+    End Function
+
+    ''' <summary>The install folder in HKLM Path (closing backslash, as the installer writes it), with other machine values.</summary>
+    Private Shared Sub Install(ParamArray values As String())
+        IO.Directory.CreateDirectory(installFolder)
+        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
+            key.SetValue("Path", installFolder & "\")
+            For i As Integer = 0 To values.Length - 1 Step 2
+                key.SetValue(values(i), values(i + 1))
+            Next
+        End Using
+    End Sub
+
+    Private Shared Function Texts(nodes As NodeCollection) As String()
+        Return nodes.Cast(Of Node).Select(Function(n) n.Text & If(n.Checked, "", " (off)") & If(n.HasChildNodes, "[" & String.Join(",", Texts(n.Nodes)) & "]", "")).ToArray()
+    End Function
+
+    Private Shared Function ShapeText(pres As PowerPoint.Presentation, slide As Integer, name As String) As String
+        Return pres.Slides(slide).Shapes(name).TextFrame.TextRange.Text
+    End Function
+
+    ' Job 1: in PowerPoint 2010 the start reads the settings and keeps the licence gate closed; an
+    ' OEM "@meeting" start asks the resource library for its titles, and reports that it is missing.
+    <Fact>
+    Public Sub StartIn2010ReadsTheSettingsBehindAClosedLicence()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Install("OEM", "@meeting")
+            Dim gate As Boolean() = Nothing
+            Dim run As New PowerPointRun("14.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().Group_Action.Visible, Ribbon().Group_Link.Visible, Ribbon().Button_SlideList.Enabled, Ribbon().Button_Preview.Enabled, Ribbon().Group_Setting.Visible})
+            Assert.Equal({True, False, False, False, False, True}, gate)
+            Assert.False(Common.Licence_1)
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Assert.Single(run.Ui.Messages, Function(m) m.StartsWith("Err:"))
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
+
+    ' The version gate: another PowerPoint hides the tab and reads no settings.
+    <Fact>
+    Public Sub AnotherPowerPointVersionHidesTheTabAndReadsNoSettings()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim shown As Boolean = True
+            Dim run As New PowerPointRun("15.0", Sub(r) shown = UiRunner.Find(Of Control)(r.Host.Window, "Button_Help").Visible)
+            Assert.False(shown)
+            Assert.Null(ThisAddIn.oTargetPath)
+        End Using
+    End Sub
+
+    ' Job 2: the ribbon's load applies its labels and the tab's title.
+    <Fact>
+    Public Sub RibbonLoadAppliesTheLabelsAndTheTabTitle()
+        Dim labels As String() = Nothing
+        Dim run As New PowerPointRun("14.0", Sub(r) labels = {"Button_SlideList", "ButtonItem_PDFSave", "Button_Help"}.Select(Function(n) UiRunner.Find(Of Control)(r.Host.Window, n).Text).ToArray())
+        Assert.Equal({"Slide list", "Upload PDF", "Help"}, labels)
+        Assert.Equal("telnoNor Viewer", Ribbon().telnoNorViewerTab1.Label)
+    End Sub
+
+    ' Job 3: a presentation whose PDF was made turns Preview on, under the PDF's name; closing the
+    ' last presentation closes the slide list and hides the groups.
+    <Fact>
+    Public Sub OpeningAPresentationWithItsPdfTurnsPreviewOnAndClosingTheLastHidesTheGroups()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
+            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Deck1.pdf"), True)
+            Dim opened As Boolean, closed As Boolean() = Nothing
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             opened = Ribbon().Button_Preview.Enabled
+                                             r.ClickBehindLicence(Ribbon().Button_SlideList)
+                                             r.Host.ClosePresentation()
+                                             closed = {Ribbon().Group_Action.Visible, ThisAddIn.myTaskPaneL.Visible, Ribbon().Button_SlideList.Checked}
+                                         End Sub,
+                                         prepare:=Sub(p) CType(p.CustomDocumentProperties, DocumentProperties).Add(norreDex.My.Resources.MSG_PDFDailog_DocID, False, MsoDocProperties.msoPropertyTypeString, "5"))
+            Assert.True(opened)
+            Assert.Equal("Deck1.pdf", ThisAddIn.saveFilename)
+            Assert.Equal({False, False, False}, closed)
+        End Using
+    End Sub
+
+    ' Job 4: a theme change gives the panes its colour.
+    <Fact>
+    Public Sub AThemeChangeGivesThePanesItsColour()
+        Dim run As New PowerPointRun("14.0", Sub(r) r.Host.ChangeTheme(3))
+        Assert.Equal(Color.FromArgb(235, 235, 235), ThisAddIn.oBackColor)
+        Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\Microsoft\Office\14.0", False)
+    End Sub
+
+    ' Job 5: the slide list shows the shown slides by their levels, titles and ticks; a rename,
+    ' an untick and a move left are kept in the presentation and read again after it is reopened.
+    <Fact>
+    Public Sub TheSlideListKeepsItsChangesInThePresentation()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim before As String() = Nothing, after As String() = Nothing, shown As Integer
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             r.ClickBehindLicence(Ribbon().Button_SlideList)
+                                             Dim tree = UiRunner.Find(Of AdvTree)(ThisAddIn.myControlL, "AdvTree1")
+                                             before = Texts(tree.Nodes)
+                                             Dim sales = tree.Nodes(0).Nodes(0).Nodes(0)
+                                             tree.SelectedNode = sales
+                                             UiRunner.Raise(tree, "OnClick", EventArgs.Empty)
+                                             shown = r.Host.Application.ActiveWindow.Selection.SlideRange.SlideIndex
+                                             UiRunner.Raise(tree, "OnAfterLabelEdit", New NodeLabelEditEventArgs(sales, "Sales by region"))
+                                             sales.Checked = False
+                                             UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(ThisAddIn.myControlL, "Button_Left").PerformClick()
+                                             r.Host.Application.ActivePresentation.Save()
+                                             r.Host.ClosePresentation()
+                                             r.Host.Open(PowerPointRun.Deck)
+                                             ThisAddIn.myControlL.LoadItems()
+                                             after = Texts(tree.Nodes)
+                                         End Sub)
+            Assert.Equal({"Quarterly review[Agenda[Sales],Questions (off)]"}, before)
+            Assert.Equal(3, shown)
+            Assert.Equal({"Quarterly review[Agenda,Sales by region (off),Questions (off)]"}, after)
+            Dim pres = New PowerPoint.Application("14.0").Presentations.Open(PowerPointRun.Deck)
+            Assert.Equal({"Sales by region", "off", "2"}, {ShapeText(pres, 3, "telnoNor-Desc"), ShapeText(pres, 3, "telnoNor-Hidden"), ShapeText(pres, 3, "telnoNor-Level")})
+        End Using
+    End Sub
+End Class
