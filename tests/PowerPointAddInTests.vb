@@ -137,4 +137,162 @@ Public Class PowerPointAddInTests
             Assert.Equal({"Sales by region", "off", "2"}, {ShapeText(pres, 3, "telnoNor-Desc"), ShapeText(pres, 3, "telnoNor-Hidden"), ShapeText(pres, 3, "telnoNor-Level")})
         End Using
     End Sub
+
+    ''' <summary>The titles of a PDF's outline, each entry's children in brackets.</summary>
+    Private Shared Function Outline(entries As PdfSharp.Pdf.PdfOutlineCollection) As String
+        Return String.Join(",", entries.Select(Function(o) o.Title & If(o.Outlines.Count > 0, "[" & Outline(o.Outlines) & "]", "")))
+    End Function
+
+    ' The meeting dialog of the calendar's first meeting, set to an export mode and sent; the PDF's page
+    ' count and outline, and the meeting's documents.
+    Private Shared Function Upload(server As ServerRun, mode As String, page As Integer, ByRef outlineText As String) As Integer
+        Dim meeting As String = Nothing, file As String = Nothing
+        Dim run As New PowerPointRun("14.0",
+                                     Sub(r)
+                                         r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                         Application.OpenForms.OfType(Of FormPDFView)().Single().Close()
+                                     End Sub,
+                                     Function(f)
+                                         If TypeOf f Is FormMeeting Then
+                                             UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
+                                             Return True
+                                         End If
+                                         If TypeOf f Is FormPDFView Then Return True
+                                         Dim dialog = DirectCast(f, FormPDFDialog)
+                                         meeting = dialog.event_id
+                                         dialog.ComboBoxEx_Mode.SelectedItem = dialog.GetType().GetProperty(mode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
+                                         dialog.ComboBoxEx_Page.SelectedIndex = page
+                                         dialog.ButtonX1.PerformClick()
+                                         Return True
+                                     End Function)
+        Assert.Equal({"PowerPointWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
+        Assert.Null(run.Host.LastError)
+        Assert.Contains(server.Post("restdoc.php", "eventid", meeting).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(l) l.StartsWith("Deck1.pdf,Quarterly review,"))
+        Using pdf = PdfSharp.Pdf.IO.PdfReader.Open(IO.Path.Combine(server.Target, meeting, "Deck1.pdf"), PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
+            outlineText = Outline(pdf.Outlines)
+            Return pdf.PageCount
+        End Using
+    End Function
+
+    ' Job 7: the slides' PDF, with bookmarks from the slide list (the unticked slide left out), is
+    ' registered to the meeting chosen in the calendar and shown.
+    <Fact>
+    Public Sub UploadPdfRegistersTheSlidesToAMeeting()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim bookmarks As String = Nothing
+            Assert.Equal(4, Upload(server, "ComboItem_Slide", 4, bookmarks))
+            Assert.Equal("Quarterly review[Agenda[Sales]]", bookmarks)
+        End Using
+    End Sub
+
+    ' The export modes PowerPoint prints: handouts of two a page (their bookmarks on the page that
+    ' holds the slide), notes pages, and the outline with a single bookmark.
+    <Theory>
+    <InlineData("ComboItem_Handout", 1, 2, "Quarterly review[Agenda[Sales]]")>
+    <InlineData("ComboItem_Note", 0, 4, "Quarterly review[Agenda[Sales]]")>
+    <InlineData("ComboItem_Outline", 0, 1, "Quarterly review")>
+    Public Sub EachExportModeGivesItsPagesAndBookmarks(mode As String, page As Integer, pages As Integer, bookmarks As String)
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim made As String = Nothing
+            Assert.Equal(pages, Upload(server, mode, page, made))
+            Assert.Equal(bookmarks, made)
+        End Using
+    End Sub
+
+    ' Job 8: Preview opens the PDF made for the presentation in the viewer.
+    <Fact>
+    Public Sub PreviewShowsThePdfMadeForThePresentation()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
+            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Deck1.pdf"), True)
+            Dim shown As String = Nothing
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             r.ClickBehindLicence(Ribbon().Button_Preview)
+                                             Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
+                                             shown = view.PdfDocument1.FilePath
+                                             view.Close()
+                                         End Sub,
+                                         prepare:=Sub(p) CType(p.CustomDocumentProperties, DocumentProperties).Add(norreDex.My.Resources.MSG_PDFDailog_DocID, False, MsoDocProperties.msoPropertyTypeString, "5"))
+            Assert.Equal(server.Target & "\5\Deck1.pdf", shown)
+        End Using
+    End Sub
+
+    ' Job 9: the licence server refuses an activation; its answer is shown and the licence stays closed.
+    <Fact>
+    Public Sub TheLicenceServerRefusesAnActivation()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Install()
+            IO.File.WriteAllText(IO.Path.Combine(installFolder, "LicenceURL.cfg"), "url=http://127.0.0.1:" & ServerRun.HttpPort & "/licence.php" & vbCrLf)
+            Dim answer As String = Nothing
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r) r.Click("Button_Licence"),
+                                         Function(f)
+                                             Dim licence = DirectCast(f, LicForm)
+                                             licence.TextBoxX_Serial.Text = "ABCD-1234"
+                                             licence.TextBoxX_EMail.Text = "user@example.com"
+                                             licence.Button3.PerformClick()
+                                             answer = licence.Label_Errmsg.Text
+                                             Return False
+                                         End Function)
+            Assert.Equal("This licence server does not issue licences.", answer)
+            Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
+            Assert.False(Ribbon().Button_Licence.Checked)
+        End Using
+    End Sub
+
+    ' Job 10: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    <Fact>
+    Public Sub HelpStartsTheHelpFile()
+        Install()
+        Dim opened As String = IO.Path.Combine(installFolder, "opened")
+        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
+        IO.File.Delete(opened)
+        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
+        Dim run As New PowerPointRun("14.0", Sub(r) r.Click("Button_Help"))
+        For i As Integer = 1 To 50
+            If IO.File.Exists(opened) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.True(IO.File.Exists(opened))
+        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+    End Sub
+
+    ' Job 11: connect (autoconfig, login, rooms), choose a room and group, run the show: each slide
+    ' shown is sent to the relay and announced (UDP and message server), then the show's end.
+    <Fact>
+    Public Sub EachSlideOfTheShowIsSentToTheChosenRoom()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim rooms As String() = Nothing
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             r.ClickBehindLicence(Ribbon().Button_SyncSlideShow)
+                                             rooms = Ribbon().DropDown_Room.Items.Select(Function(i) i.Label).ToArray()
+                                             Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
+                                             group.Text = "G1"
+                                             UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
+                                             Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
+                                             list.SelectedIndex = 1
+                                             UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                             Dim show = r.Host.Window.StartShow()
+                                             For i As Integer = 1 To 4
+                                                 UiRunner.Raise(show, "OnKeyDown", New KeyEventArgs(Keys.Space))
+                                             Next
+                                             r.ClickBehindLicence(Ribbon().Button_SyncSlideShow)
+                                         End Sub)
+            Assert.Null(run.Host.LastError)
+            Assert.Equal({"Room A", "Room B", "Hall"}, rooms)
+            Dim shown = "annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1"
+            Assert.Equal({shown, shown, shown, shown, "annotation-showend,,r2,G1"}, IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log")))
+            Assert.True(IO.File.Exists(IO.Path.Combine(server.Data, "relay", "r2", "slideshow.jpg")))
+            Assert.Equal(5, IO.File.ReadAllLines(IO.Path.Combine(server.Data, "messages.log")).Length)
+            Assert.Null(run.Host.LastError)
+        End Using
+    End Sub
 End Class

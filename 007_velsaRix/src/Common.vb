@@ -65,7 +65,9 @@ Module Common
         Dim bmp As New Bitmap(img_width, img_height)
         Dim g As Graphics = Graphics.FromImage(bmp)
         'ウィンドウをコピーする
-        g.CopyFromScreen(rect.X + xSrc, rect.Y + ySrc, x, y, New Size(img_width, img_height))
+        ' As BitBlt, a part off the screen stays blank (X11 refuses to copy it).
+        Dim area As Rectangle = Rectangle.Intersect(New Rectangle(rect.X + xSrc, rect.Y + ySrc, img_width, img_height), Screen.PrimaryScreen.Bounds)
+        If Not area.IsEmpty Then g.CopyFromScreen(area.Location, New Point(x + area.X - rect.X - xSrc, y + area.Y - rect.Y - ySrc), area.Size)
         g.Dispose()
         Return bmp
     End Function
