@@ -138,6 +138,64 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
+    ' The slide list's rules: a name over 100 bytes is refused and kept out of the slide; a slide whose
+    ' level has no slide one level up above it moves up (here the first slide, at level 3).
+    <Fact>
+    Public Sub TheSlideListRefusesALongNameAndMovesUpALevelWithoutParent()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim tree As String() = Nothing, desc As String = Nothing
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             r.ClickBehindLicence(Ribbon().Button_SlideList)
+                                             Dim view = UiRunner.Find(Of AdvTree)(ThisAddIn.myControlL, "AdvTree1")
+                                             tree = Texts(view.Nodes)
+                                             view.SelectedNode = view.Nodes(0)
+                                             UiRunner.Raise(view, "OnClick", EventArgs.Empty)
+                                             UiRunner.Raise(view, "OnAfterLabelEdit", New NodeLabelEditEventArgs(view.Nodes(0), New String("x"c, 101)))
+                                             desc = r.Host.Application.ActivePresentation.Slides(1).Shapes.Cast(Of PowerPoint.Shape).FirstOrDefault(Function(s) s.Name = "telnoNor-Desc")?.TextFrame.TextRange.Text
+                                         End Sub,
+                                         prepare:=Sub(p)
+                                                      Dim level = p.Slides(1).Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, 0, 0, 100, 10)
+                                                      level.Name = "telnoNor-Level"
+                                                      level.TextFrame.TextRange.Text = "3"
+                                                  End Sub)
+            Assert.Equal({"Quarterly review[Agenda[Sales],Questions (off)]"}, tree)
+            Assert.Equal({norreDex.My.Resources.MSG_USERLIST_MSG1}, run.Ui.Messages)
+            Assert.Null(desc)
+        End Using
+    End Sub
+
+    ' Job 6: the options pane refuses a server address without a path, then saves the settings (the
+    ' password encrypted) and closes.
+    <Fact>
+    Public Sub TheOptionsPaneChecksAndSavesTheSettings()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim loaded As String = Nothing, paneOpen As Boolean = True
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             r.Click("Button_Setting")
+                                             Dim pane = ThisAddIn.myControlO
+                                             loaded = pane.TextBox_UserID.Text
+                                             pane.TextBox_URL.Text = "http://127.0.0.1:18080/"
+                                             pane.Button_Ok.PerformClick()
+                                             pane.TextBox_URL.Text = ServerRun.Url
+                                             pane.TextBox_UserID.Text = "user1"
+                                             pane.TextBox_Pass.Text = "user1pass"
+                                             pane.Button_Ok.PerformClick()
+                                             paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
+                                         End Sub)
+            Assert.Equal("admin", loaded)
+            Assert.Equal({norreDex.My.Resources.MSG_OPTION_ERROR4}, run.Ui.Messages)
+            Assert.False(paneOpen)
+            Using key = Registry.CurrentUser.OpenSubKey(ServerRun.keyname)
+                Assert.Equal("user1pass", Common.DecryptString(key.GetValue("Pass"), "23iStudy45"))
+            End Using
+            Assert.Equal("user1", ThisAddIn.oUser)
+        End Using
+    End Sub
+
     ''' <summary>The titles of a PDF's outline, each entry's children in brackets.</summary>
     Private Shared Function Outline(entries As PdfSharp.Pdf.PdfOutlineCollection) As String
         Return String.Join(",", entries.Select(Function(o) o.Title & If(o.Outlines.Count > 0, "[" & Outline(o.Outlines) & "]", "")))

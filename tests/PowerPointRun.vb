@@ -3,7 +3,7 @@ Imports OfficeHost
 Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 
 ''' <summary>
-''' The PowerPoint 2010 add-in (006) started in the host stand-in as PowerPoint starts it, on a fresh
+''' A PowerPoint add-in (006, or 003) started in the host stand-in as PowerPoint starts it, on a fresh
 ''' copy of tests/data/Deck1.pptx: the host's window is handed to the test on the UI thread, every
 ''' other form to <c>other</c>. Each start gets the add-in's shared state as a new PowerPoint has it.
 ''' </summary>
@@ -13,22 +13,24 @@ Public Class PowerPointRun
     Public ReadOnly Ui As New UiRunner
 
     ''' <param name="prepare">changes the presentation (through PowerPoint's objects) before the start</param>
-    Public Sub New(version As String, window As Action(Of PowerPointRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional prepare As Action(Of PowerPoint.Presentation) = Nothing)
+    ''' <param name="addIn">the add-in's assembly: 006's, or 003's (the PowerPoint 2013 twin)</param>
+    Public Sub New(version As String, window As Action(Of PowerPointRun), Optional other As Func(Of Form, Boolean) = Nothing, Optional prepare As Action(Of PowerPoint.Presentation) = Nothing, Optional addIn As Assembly = Nothing)
+        If addIn Is Nothing Then addIn = GetType(norreDex.ThisAddIn).Assembly
         IO.File.Copy(IO.Path.Combine(ServerRun.RepositoryRoot(), "tests", "data", "Deck1.pptx"), Deck, True)
         If prepare IsNot Nothing Then
             Dim pres As PowerPoint.Presentation = New PowerPoint.Application(version).Presentations.Open(Deck)
             prepare(pres)
             pres.Save()
         End If
-        For Each t As Type In GetType(norreDex.ThisAddIn).Assembly.GetTypes()
-            If t.Namespace = "norreDex.My" OrElse t.ContainsGenericParameters Then Continue For
+        For Each t As Type In addIn.GetTypes()
+            If t.Namespace = addIn.GetName().Name & ".My" OrElse t.ContainsGenericParameters Then Continue For
             For Each f As FieldInfo In t.GetFields(BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic)
                 If Not f.IsLiteral AndAlso Not f.IsInitOnly Then f.SetValue(Nothing, If(f.FieldType.IsValueType, Activator.CreateInstance(f.FieldType), Nothing))
             Next
             If t.TypeInitializer IsNot Nothing Then t.TypeInitializer.Invoke(Nothing, Nothing)
         Next
         Ui.Run(Sub()
-                   Host = PowerPointHost.Start(GetType(norreDex.ThisAddIn).Assembly, version)
+                   Host = PowerPointHost.Start(addIn, version)
                    Host.Open(Deck)
                    Application.Run(Host.Window)
                End Sub,

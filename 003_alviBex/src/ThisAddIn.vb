@@ -50,6 +50,8 @@ Partial Public NotInheritable Class ThisAddIn
 
     Public Shared myControlL As UserControlList
     Public Shared myControlO As UserControlOption
+    Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
+    Public Shared myTaskPaneO As Microsoft.Office.Tools.CustomTaskPane
     Public broadcast As UdpClient = Nothing
 
     Public Shared server_URL As String
@@ -225,6 +227,8 @@ Partial Public NotInheritable Class ThisAddIn
         ' This handler only enables Preview and never disables it.
         If nDocumentID <> "" Then
             If File.Exists(oTargetPath + nDocumentID & "\" & all_filename) Then
+                ' Preview opens saveFilename, so it names the PDF found here.
+                saveFilename = all_filename
                 Globals.Ribbons.Ribbon1.Button_Preview.Enabled = True
             End If
         End If
@@ -255,7 +259,7 @@ Partial Public NotInheritable Class ThisAddIn
 
     Private Sub ThisAddIn_Startup(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Startup
 
-        Dim oBasePath As String = "SOFTWARE\System Technology i\telnoNor Viewer Studio"
+        Dim oBasePath As String = "SOFTWARE\PririLix\telnoNor Viewer Studio"
         ' Only PowerPoint 2013 reports version "15.0". Any other host hides the first ribbon tab
         ' and returns here, so no settings are read and Licence_1 is never decided.
         If Application.Version <> "15.0" Then
@@ -520,7 +524,10 @@ Partial Public NotInheritable Class ThisAddIn
 
         Dim bmp As System.Drawing.Bitmap = CaptureActiveWindow(0, 0, x, 0, w, screen.Height)
         ' Every capture overwrites the same file, so the uploaded name is always slideshow.jpg.
-        bmp.Save(ThisAddIn.oTargetPath & "slideshow.jpg")
+        ' libgdiplus takes a path as it is, backslashes included, so the image goes through a stream.
+        Using file As New FileStream(ThisAddIn.oTargetPath & "slideshow.jpg", FileMode.Create)
+            bmp.Save(file, ImageFormat.Png)
+        End Using
         bmp.Dispose()
 
         Dim url As String = uploadFileToServer(ThisAddIn.oTargetPath & "slideshow.jpg")
@@ -555,7 +562,7 @@ Partial Public NotInheritable Class ThisAddIn
     End Sub
 
     Private Sub Application_SlideShowEnd(ByVal Pres As PowerPoint.Presentation) _
-                Handles Application.PresentationClose
+                Handles Application.SlideShowEnd
         If Globals.Ribbons.Ribbon1.Button_SyncSlideShow.Checked Then
             sendBroadcastMessage("annotation-showend", "")
             ' The socket is closed only when local broadcasting created it.
@@ -570,7 +577,7 @@ Partial Public NotInheritable Class ThisAddIn
     ''' shifts the later fields. ASCII encoding turns non-ASCII characters into '?'.
     ''' </summary>
     Public Sub sendBroadcastMessage(message_type As String, annotation_str As String)
-        Dim strIP As String = "255.255.255.255"
+        Dim strIP As String = If(Registry.GetValue("HKEY_CURRENT_USER\SOFTWARE\PririLix\telnoNor Viewer Studio", "BroadcastAddress", Nothing), "255.255.255.255")
 
         Dim enc As Encoding = Encoding.ASCII
         Dim sendBytes As [Byte]() = enc.GetBytes(message_type & "," & annotation_str & "," & my_room & "," & g_group)

@@ -190,7 +190,7 @@ Public Class PowerPointWindow
     Public Function StartShow() As Form
         If host.Application.Presentations.Count = 0 Then Return Nothing
         Dim pres = host.Application.ActivePresentation
-        Dim screenForm As New Form With {.FormBorderStyle = FormBorderStyle.None, .WindowState = FormWindowState.Maximized, .BackColor = Color.Black, .Name = "SlideShow", .TopMost = True, .KeyPreview = True}
+        Dim screenForm As New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Bounds = Screen.PrimaryScreen.Bounds, .BackColor = Color.Black, .Name = "SlideShow", .TopMost = True, .KeyPreview = True}
         Dim picture As New PictureBox With {.Dock = DockStyle.Fill, .SizeMode = PictureBoxSizeMode.Zoom}
         screenForm.Controls.Add(picture)
         Dim wn As PowerPoint.SlideShowWindow = Nothing
