@@ -51,8 +51,8 @@ Public Class PowerPoint2013AddInTests
         End Using
     End Sub
 
-    ' Job 5: each slide of a show is sent to the room, the show's end is announced when the show ends,
-    ' and a second show of the same presentation is sent as the first.
+    ' Job 5: each slide of a show is sent to the room (with none chosen, "#room1"), the show's end is
+    ' announced when the show ends, and a second show of the same presentation is sent as the first.
     <Fact>
     Public Sub EachShowIsSentAndItsEndAnnounced()
         Using server As New ServerRun
@@ -60,7 +60,8 @@ Public Class PowerPoint2013AddInTests
             Dim run As New PowerPointRun("15.0",
                                          Sub(r)
                                              r.ClickBehindLicence(Ribbon().Button_SyncSlideShow)
-                                             For Each show In {r.Host.Window.StartShow(), r.Host.Window.StartShow()}
+                                             For n As Integer = 1 To 2
+                                                 Dim show = r.Host.Window.StartShow()
                                                  For i As Integer = 1 To 4
                                                      UiRunner.Raise(show, "OnKeyDown", New KeyEventArgs(Keys.Space))
                                                  Next
@@ -68,8 +69,8 @@ Public Class PowerPoint2013AddInTests
                                          End Sub,
                                          addIn:=AddIn)
             Assert.Null(run.Host.LastError)
-            Dim shown = "annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r1&file=slideshow.jpg,r1,"
-            Dim one = {shown, shown, shown, shown, "annotation-showend,,r1,"}
+            Dim shown = "annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=%23room1&file=slideshow.jpg,#room1,"
+            Dim one = {shown, shown, shown, shown, "annotation-showend,,#room1,"}
             Assert.Equal(one.Concat(one), IO.File.ReadAllLines(IO.Path.Combine(server.Data, "broadcasts.log")))
         End Using
     End Sub

@@ -152,7 +152,9 @@ Public Class PowerPointAddInTests
                                              tree = Texts(view.Nodes)
                                              view.SelectedNode = view.Nodes(0)
                                              UiRunner.Raise(view, "OnClick", EventArgs.Empty)
-                                             UiRunner.Raise(view, "OnAfterLabelEdit", New NodeLabelEditEventArgs(view.Nodes(0), New String("x"c, 101)))
+                                             view.Nodes(0).BeginEdit()
+                                             view.Controls.OfType(Of TextBox)().Single().Text = New String("x"c, 101)
+                                             view.Nodes(0).EndEdit(False)
                                              desc = r.Host.Application.ActivePresentation.Slides(1).Shapes.Cast(Of PowerPoint.Shape).FirstOrDefault(Function(s) s.Name = "telnoNor-Desc")?.TextFrame.TextRange.Text
                                          End Sub,
                                          prepare:=Sub(p)
@@ -256,6 +258,43 @@ Public Class PowerPointAddInTests
             Dim made As String = Nothing
             Assert.Equal(pages, Upload(server, mode, page, made))
             Assert.Equal(bookmarks, made)
+        End Using
+    End Sub
+
+    ' A new meeting: a number already taken is warned of as it is typed, and a room booked at that
+    ' time once both times are in (the date box shows the server's yyyy/MM/dd, as in Japan).
+    <Fact>
+    Public Sub ANewMeetingWarnsOfATakenNumberAndABookedRoom()
+        Using server As New ServerRun(Function(seed) seed.Replace("version=3", "version=3" & vbLf & "numbers=manual"))
+            server.Settings("admin", "admin123")
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Dim run As PowerPointRun
+            Try
+                run = New PowerPointRun("14.0",
+                                        Sub(r)
+                                            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+                                            r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                        End Sub,
+                                        Function(f)
+                                            If TypeOf f Is FormMeeting Then
+                                                UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
+                                                Return False
+                                            End If
+                                            Dim dialog = DirectCast(f, FormPDFDialog)
+                                            dialog.TextBoxX_CourseId2.Text = "1"
+                                            UiRunner.Raise(dialog.TextBoxX_CourseId2, "OnLeave", EventArgs.Empty)
+                                            dialog.DateTimeInput1.Value = Today
+                                            dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                            dialog.TextBoxX_Start.Text = "10:30"
+                                            UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
+                                            dialog.TextBoxX_End.Text = "11:30"
+                                            UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
+                                            Return False
+                                        End Function)
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
+            Assert.Equal({norreDex.My.Resources.MSG_PDFDailog_MSG23, norreDex.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
         End Using
     End Sub
 

@@ -73,6 +73,13 @@ Namespace DevComponents.AdvTree
             RaiseEvent AfterCellEdit(Me, args)
         End Sub
 
+        ''' <summary>A click on a node selects it and raises Click, as AdvTree does (Mono's TreeView raises no Click).</summary>
+        Protected Overrides Sub OnNodeMouseClick(e As TreeNodeMouseClickEventArgs)
+            MyBase.OnNodeMouseClick(e)
+            MyBase.SelectedNode = e.Node
+            OnClick(EventArgs.Empty)
+        End Sub
+
         Protected Overrides Sub OnAfterSelect(e As TreeViewEventArgs)
             MyBase.OnAfterSelect(e)
             RaiseEvent AfterNodeSelect(Me, New AdvTreeNodeEventArgs(CType(e.Node, Node)))

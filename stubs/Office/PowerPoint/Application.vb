@@ -169,7 +169,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
             End Get
         End Property
 
-        ''' <summary>The slide shown, raised when a slide is selected.</summary>
+        ''' <summary>What is selected: the slide shown (Slide.Select changes it).</summary>
         Public ReadOnly Property Selection As New Selection
     End Class
 
