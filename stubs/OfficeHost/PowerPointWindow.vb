@@ -204,7 +204,7 @@ Public Class PowerPointWindow
                                following.Export(file, "png", 1280, CInt(1280 * pres.PageSetup.SlideHeight / pres.PageSetup.SlideWidth))
                                picture.Image = New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
                            End If
-                           screenForm.Refresh()
+                           picture.Refresh()
                        End Sub
         Dim goOn = Sub()
                        If wn Is Nothing OrElse host.Application.SlideShowWindows.Count = 0 Then Return
