@@ -1,7 +1,7 @@
 ' Plain stand-in of the PowerPoint object model (Microsoft.Office.Interop.PowerPoint / Microsoft.Office.Core):
 ' reading a presentation from its .pptx file and saving it back, through DocumentFormat.OpenXml. Read: the
 ' slide size, the slides in order (id, name, hidden flag), their shapes with text (name, placeholder kind,
-' text, place, hidden flag), the custom file properties and the core Title. Saved: the custom properties,
+' text, place, hidden flag), the custom file properties (as text) and the core Title. Saved: the custom properties,
 ' and the shapes that changed or were added (name, text, hidden flag).
 Imports System.Globalization
 Imports DocumentFormat.OpenXml
