@@ -43,6 +43,7 @@ Public Class PowerPointWindow
         Controls.Add(ribbonBar)
         Controls.Add(menu)
         AddHandler slideList.SelectedIndexChanged, AddressOf SlideClicked
+        AddHandler host.Application.WindowSelectionChange, Sub(sel) ShowState()
         For Each panes As CustomTaskPaneCollection In host.Factory.TaskPaneCollections
             AddHandler panes.PaneAdded, Sub(pane, e) AddHandler CType(pane, CustomTaskPane).VisibleChanged, AddressOf PaneVisibleChanged
         Next

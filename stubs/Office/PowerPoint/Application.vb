@@ -1,7 +1,7 @@
 ' Plain stand-in of the PowerPoint object model (Microsoft.Office.Interop.PowerPoint / Microsoft.Office.Core),
 ' namespace Microsoft.Office.Interop.PowerPoint: Application (the version it reports, its open presentations,
 ' the active presentation and window, FileDialog, the slide show windows and the events PowerPoint raises for new,
-' opened and closed presentations, colour scheme changes and slide shows), Presentations, the document
+' opened and closed presentations, a slide selected, colour scheme changes and slide shows), Presentations, the document
 ' window with its panes and selection, and the slide show (SlideShowSettings.Run, its window and view,
 ' which step through the slides that are not hidden and raise the show's events as PowerPoint does).
 Imports System.IO
@@ -21,6 +21,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Public Event SlideShowNextClick(Wn As SlideShowWindow, nEffect As Effect)
         Public Event SlideShowNextBuild(Wn As SlideShowWindow)
         Public Event SlideShowEnd(Pres As Presentation)
+        Public Event WindowSelectionChange(Sel As Selection)
 
         ''' <param name="version">The version this PowerPoint reports, e.g. "14.0" for PowerPoint 2010.</param>
         Public Sub New(version As String)
@@ -75,6 +76,10 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Else
                 RaiseEvent AfterPresentationOpen(pres)
             End If
+        End Sub
+
+        Friend Sub OnSelectionChange(sel As Selection)
+            RaiseEvent WindowSelectionChange(sel)
         End Sub
 
         Friend Sub OnClose(pres As Presentation)

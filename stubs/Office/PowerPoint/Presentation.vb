@@ -176,9 +176,10 @@ Namespace Microsoft.Office.Interop.PowerPoint
             End Get
         End Property
 
-        ''' <summary>Shows the slide in its window: it becomes the selection.</summary>
+        ''' <summary>Shows the slide in its window: it becomes the selection (WindowSelectionChange).</summary>
         Public Sub [Select]()
             Presentation.Window.Selection.SlideRange = New SlideRange(Me)
+            Presentation.Application.OnSelectionChange(Presentation.Window.Selection)
         End Sub
 
         ''' <summary>Writes the slide's picture (its shapes' texts at their places) of ScaleWidth by
