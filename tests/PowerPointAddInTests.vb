@@ -234,12 +234,12 @@ Public Class PowerPointAddInTests
         End Using
     End Function
 
-    ' Job 7: the slides' PDF, with bookmarks from the slide list (the unticked slide left out), is
-    ' registered to the meeting chosen in the calendar and shown.
+    ' Job 7: the server found by UPnP, the slides' PDF, with bookmarks from the slide list (the
+    ' unticked slide left out), is registered to the meeting chosen in the calendar and shown.
     <Fact>
     Public Sub UploadPdfRegistersTheSlidesToAMeeting()
         Using server As New ServerRun
-            server.Settings("admin", "admin123")
+            server.Settings("admin", "admin123", "")
             Dim bookmarks As String = Nothing
             Assert.Equal(4, Upload(server, "ComboItem_Slide", 4, bookmarks))
             Assert.Equal("Quarterly review[Agenda[Sales]]", bookmarks)

@@ -23,7 +23,8 @@ Partial Public Class FormPDFDialog
         regkey = Registry.CurrentUser.OpenSubKey(keyname)
         If Not regkey Is Nothing Then
             target_path = regkey.GetValue("Target", "")
-            server_Url = regkey.GetValue("Server", "")
+            ' The upload goes to the server the dialog loaded from (found by UPnP or set in the options).
+            server_Url = ThisAddIn.oServer
             server_user = regkey.GetValue("User", "ies")
             server_pass = regkey.GetValue("Pass", "")
             If server_pass <> "" Then
