@@ -24,7 +24,8 @@ Imports UPNPLib
 Imports Microsoft.Win32
 
 Public Class Ribbon1
-    Private Sub Ribbon1_Load(sender As Object, e As RibbonUIEventArgs)
+    Private lockThis As New Object
+    Private Sub Ribbon1_Load(sender As Object, e As RibbonUIEventArgs) Handles MyBase.Load
 
         If ThisAddIn.oLocale <> "" Then
             Dim cultures As CultureInfo() = CultureInfo.GetCultures(CultureTypes.AllCultures)

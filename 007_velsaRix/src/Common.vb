@@ -58,19 +58,17 @@ Module Common
         Return System.Text.Encoding.GetEncoding("Shift-JIS").GetByteCount(s)
     End Function
     Public Function CaptureActiveWindow(ByVal x As Integer, ByVal y As Integer, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal img_width As Integer, ByVal img_height As Integer) As Bitmap
-        Dim hWnd As IntPtr = GetForegroundWindow()
-        Dim srcHdc As IntPtr = GetWindowDC(hWnd)
-        Dim rect As New RECT
-        GetWindowRect(hWnd, rect)
+        ' Mono has no user32 window DC: the foreground window's area (the screen when no form of
+        ' this program is active) is copied from the screen.
+        Dim rect As Rectangle = If(Form.ActiveForm Is Nothing, Screen.PrimaryScreen.Bounds, Form.ActiveForm.Bounds)
 
         Dim bmp As New Bitmap(img_width, img_height)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        Dim destHdc As IntPtr = g.GetHdc()
         'ウィンドウをコピーする
-        BitBlt(destHdc, x, y, bmp.Width, bmp.Height, srcHdc, xSrc, ySrc, SRCCOPY)
-        g.ReleaseHdc(destHdc)
+        ' As BitBlt, a part off the screen stays blank (X11 refuses to copy it).
+        Dim area As Rectangle = Rectangle.Intersect(New Rectangle(rect.X + xSrc, rect.Y + ySrc, img_width, img_height), Screen.PrimaryScreen.Bounds)
+        If Not area.IsEmpty Then g.CopyFromScreen(area.Location, New Point(x + area.X - rect.X - xSrc, y + area.Y - rect.Y - ySrc), area.Size)
         g.Dispose()
-        ReleaseDC(hWnd, srcHdc)
         Return bmp
     End Function
     Public Function CaptureWindow(ByVal hWnd As IntPtr) As Bitmap
