@@ -2,64 +2,29 @@
 ' with the factory and a service provider as Excel does, runs its initialization, builds its ribbons
 ' and raises their Load, then Startup; opens workbooks and closes them; shuts the add-in down.
 Imports System.Reflection
-Imports Microsoft.Office.Tools
-Imports Microsoft.Office.Tools.Ribbon
 Imports Excel = Microsoft.Office.Interop.Excel
 
 Public Class ExcelHost
-    Implements IServiceProvider
+    Inherits AddInHost
 
     Public ReadOnly Property Application As Excel.Application
     Public ReadOnly Property Factory As New Microsoft.Office.Tools.Excel.ApplicationFactory
-    Public Property AddIn As AddInBase
-    Public Property Ribbons As RibbonBase()
-    Public Property Window As HostWindow
-    ''' <summary>The last exception an add-in's event handler threw; Excel swallows them.</summary>
-    Public Property LastError As Exception
+    Public ReadOnly Property Window As HostWindow
+        Get
+            Return CType(View, HostWindow)
+        End Get
+    End Property
 
     Private Sub New(version As String)
         Application = New Excel.Application(version)
     End Sub
 
-    Private Function GetService(serviceType As Type) As Object Implements IServiceProvider.GetService
-        If serviceType Is GetType(Excel.Application) Then Return Application
-        Return Nothing
-    End Function
-
     ''' <summary>Builds the add-in of that assembly (its class marked StartupObject) and starts it.</summary>
     Public Shared Function Start(addInAssembly As Assembly, version As String) As ExcelHost
         Dim host As New ExcelHost(version)
-        ' As Office gives an add-in its own folder to load from, the add-in's references resolve there.
-        Dim folder As String = IO.Path.GetDirectoryName(addInAssembly.Location)
-        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
-            Function(sender, e)
-                Dim file As String = IO.Path.Combine(folder, New AssemblyName(e.Name).Name & ".dll")
-                Return If(IO.File.Exists(file), Assembly.LoadFrom(file), Nothing)
-            End Function
-        Dim addInType As Type = addInAssembly.GetTypes().First(Function(t) t.IsSubclassOf(GetType(AddInBase)))
-        host.AddIn = CType(Activator.CreateInstance(addInType, host.Factory, CType(host, IServiceProvider)), AddInBase)
-        host.AddIn.HostInitialize()
-        host.Ribbons = host.AddIn.HostCreateRibbons()
-        host.Window = New HostWindow(host)
-        For Each addInRibbon In host.Ribbons
-            host.Run(AddressOf addInRibbon.RaiseLoad)
-        Next
-        host.Run(AddressOf host.AddIn.HostStartup)
-        host.Window.BuildRibbon()
-        AddHandler host.Window.FormClosed, Sub() host.Shutdown()
+        host.Begin(addInAssembly, host.Factory, host.Application, Function() New HostWindow(host))
         Return host
     End Function
-
-    ''' <summary>Runs an add-in's handler; an exception is kept and written out, not thrown on.</summary>
-    Public Sub Run(handler As Action)
-        Try
-            handler()
-        Catch ex As Exception
-            LastError = ex
-            Console.Error.WriteLine("add-in: " & ex.ToString())
-        End Try
-        If Window IsNot Nothing AndAlso Not Window.IsDisposed Then Window.ShowState()
-    End Sub
 
     Public Sub Open(path As String)
         Run(Sub() Application.Workbooks.Open(path))
@@ -73,7 +38,7 @@ Public Class ExcelHost
         Window.ShowWorkbook()
     End Sub
 
-    Public Sub Shutdown()
+    Public Overrides Sub Shutdown()
         While Application.Workbooks.Count > 0
             Dim count As Integer = Application.Workbooks.Count
             Run(Sub() Application.ActiveWorkbook.Close())

@@ -4,12 +4,11 @@
 ' ColorSchemeChanged when the Office theme is changed; shuts the add-in down.
 Imports System.Reflection
 Imports Microsoft.Office.Tools
-Imports Microsoft.Office.Tools.Ribbon
 Imports Microsoft.Win32
 Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 
 Public Class PowerPointHost
-    Implements IServiceProvider
+    Inherits AddInHost
 
     ''' <summary>The factory PowerPoint hands an add-in: the common one.</summary>
     Private Class AddInFactory
@@ -18,11 +17,11 @@ Public Class PowerPointHost
 
     Public ReadOnly Property Application As PowerPoint.Application
     Public ReadOnly Property Factory As Factory = New AddInFactory
-    Public Property AddIn As AddInBase
-    Public Property Ribbons As RibbonBase()
-    Public Property Window As PowerPointWindow
-    ''' <summary>The last exception an add-in's event handler threw; PowerPoint swallows them.</summary>
-    Public Property LastError As Exception
+    Public ReadOnly Property Window As PowerPointWindow
+        Get
+            Return CType(View, PowerPointWindow)
+        End Get
+    End Property
 
     Private Sub New(version As String)
         Application = New PowerPoint.Application(version)
@@ -42,48 +41,13 @@ Public Class PowerPointHost
         Return AddInType(addInAssembly).GetField("_Application", BindingFlags.Instance Or BindingFlags.NonPublic)?.FieldType Is GetType(PowerPoint.Application)
     End Function
 
-    Private Shared Function AddInType(addInAssembly As Assembly) As Type
-        Return addInAssembly.GetTypes().First(Function(t) t.IsSubclassOf(GetType(AddInBase)))
-    End Function
-
-    Private Function GetService(serviceType As Type) As Object Implements IServiceProvider.GetService
-        If serviceType Is GetType(PowerPoint.Application) Then Return Application
-        Return Nothing
-    End Function
-
-    ''' <summary>Builds the add-in of that assembly (its class marked StartupObject) and starts it.</summary>
+    ''' <summary>Builds the add-in of that assembly (its class marked StartupObject) and starts it.
+    ''' Office builds the ribbons before Startup and raises their Load once it shows them, after Startup.</summary>
     Public Shared Function Start(addInAssembly As Assembly, version As String) As PowerPointHost
         Dim host As New PowerPointHost(version)
-        Dim folder As String = IO.Path.GetDirectoryName(addInAssembly.Location)
-        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
-            Function(sender, e)
-                Dim file As String = IO.Path.Combine(folder, New AssemblyName(e.Name).Name & ".dll")
-                Return If(IO.File.Exists(file), Assembly.LoadFrom(file), Nothing)
-            End Function
-        host.AddIn = CType(Activator.CreateInstance(AddInType(addInAssembly), host.Factory, CType(host, IServiceProvider)), AddInBase)
-        host.AddIn.HostInitialize()
-        host.Ribbons = host.AddIn.HostCreateRibbons()
-        host.Window = New PowerPointWindow(host)
-        ' Office builds the ribbons before Startup and raises their Load once it shows them, after Startup.
-        host.Run(AddressOf host.AddIn.HostStartup)
-        For Each addInRibbon In host.Ribbons
-            host.Run(AddressOf addInRibbon.RaiseLoad)
-        Next
-        host.Window.BuildRibbon()
-        AddHandler host.Window.FormClosed, Sub() host.Shutdown()
+        host.Begin(addInAssembly, host.Factory, host.Application, Function() New PowerPointWindow(host), loadLast:=True)
         Return host
     End Function
-
-    ''' <summary>Runs an add-in's handler; an exception is kept and written out, not thrown on.</summary>
-    Public Sub Run(handler As Action)
-        Try
-            handler()
-        Catch ex As Exception
-            LastError = ex
-            Console.Error.WriteLine("add-in: " & ex.ToString())
-        End Try
-        If Window IsNot Nothing AndAlso Not Window.IsDisposed Then Window.ShowState()
-    End Sub
 
     Public Sub Open(path As String)
         Run(Sub() Application.Presentations.Open(path))
@@ -110,7 +74,7 @@ Public Class PowerPointHost
         Run(Sub() Application.OnColorSchemeChanged(shown))
     End Sub
 
-    Public Sub Shutdown()
+    Public Overrides Sub Shutdown()
         While Application.SlideShowWindows.Count > 0
             Run(AddressOf Application.SlideShowWindows(1).View.Exit)
         End While

@@ -6,41 +6,28 @@
 ' model, which raises the add-in's events; the add-in is shut down when the window closes.
 Imports System.Configuration
 Imports System.Reflection
-Imports Microsoft.Office.Tools
-Imports Microsoft.Office.Tools.Ribbon
 Imports Word = Microsoft.Office.Interop.Word
 
 Public Class WordHost
-    Implements IServiceProvider
+    Inherits AddInHost
 
     Public ReadOnly Property Application As Word.Application
     Public ReadOnly Property Factory As New Microsoft.Office.Tools.Word.ApplicationFactory
-    Public Property AddIn As AddInBase
-    Public Property Ribbons As RibbonBase()
-    Public Property Window As WordWindow
-    ''' <summary>The last exception an add-in's event handler threw; Word swallows them.</summary>
-    Public Property LastError As Exception
+    Public ReadOnly Property Window As WordWindow
+        Get
+            Return CType(View, WordWindow)
+        End Get
+    End Property
 
     Private Sub New(version As String)
         Application = New Word.Application(version)
     End Sub
 
-    Private Function GetService(serviceType As Type) As Object Implements IServiceProvider.GetService
-        If serviceType Is GetType(Word.Application) Then Return Application
-        Return Nothing
-    End Function
-
     ''' <summary>Whether the add-in's ThisAddIn (the class its host builds) is made with Word's factory.
     ''' Its references resolve from its own folder, as Office loads an add-in from there.</summary>
     Public Shared Function AsksForWord(addInAssembly As Assembly) As Boolean
-        Dim folder As String = IO.Path.GetDirectoryName(addInAssembly.Location)
-        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
-            Function(sender, e)
-                Dim file As String = IO.Path.Combine(folder, New AssemblyName(e.Name).Name & ".dll")
-                Return If(IO.File.Exists(file), Assembly.LoadFrom(file), Nothing)
-            End Function
-        Dim addInType As Type = addInAssembly.GetTypes().First(Function(t) t.IsSubclassOf(GetType(AddInBase)))
-        Return addInType.GetConstructors().Any(Function(c) c.GetParameters().Any(Function(p) p.ParameterType Is GetType(Microsoft.Office.Tools.Word.ApplicationFactory)))
+        ResolveFrom(addInAssembly)
+        Return AddInType(addInAssembly).GetConstructors().Any(Function(c) c.GetParameters().Any(Function(p) p.ParameterType Is GetType(Microsoft.Office.Tools.Word.ApplicationFactory)))
     End Function
 
     ''' <summary>OfficeHost.exe &lt;add-in.dll&gt; [document.docx] for a Word add-in.</summary>
@@ -56,31 +43,9 @@ Public Class WordHost
     Public Shared Function Start(addInAssembly As Assembly, version As String, Optional blank As Boolean = False) As WordHost
         Dim host As New WordHost(version)
         If blank Then host.Application.Documents.Add()
-        AsksForWord(addInAssembly)
-        Dim addInType As Type = addInAssembly.GetTypes().First(Function(t) t.IsSubclassOf(GetType(AddInBase)))
-        host.AddIn = CType(Activator.CreateInstance(addInType, host.Factory, CType(host, IServiceProvider)), AddInBase)
-        host.AddIn.HostInitialize()
-        host.Ribbons = host.AddIn.HostCreateRibbons()
-        host.Window = New WordWindow(host)
-        For Each addInRibbon In host.Ribbons
-            host.Run(AddressOf addInRibbon.RaiseLoad)
-        Next
-        host.Run(AddressOf host.AddIn.HostStartup)
-        host.Window.BuildRibbon()
-        AddHandler host.Window.FormClosed, Sub() host.Shutdown()
+        host.Begin(addInAssembly, host.Factory, host.Application, Function() New WordWindow(host))
         Return host
     End Function
-
-    ''' <summary>Runs an add-in's handler; an exception is kept and written out, not thrown on.</summary>
-    Public Sub Run(handler As Action)
-        Try
-            handler()
-        Catch ex As Exception
-            LastError = ex
-            Console.Error.WriteLine("add-in: " & ex.ToString())
-        End Try
-        If Window IsNot Nothing AndAlso Not Window.IsDisposed Then Window.ShowState()
-    End Sub
 
     Public Sub Open(path As String)
         Run(Sub() Application.Documents.Open(IO.Path.GetFullPath(path)))
@@ -105,7 +70,7 @@ Public Class WordHost
         Run(Sub() doc.Activate())
     End Sub
 
-    Public Sub Shutdown()
+    Public Overrides Sub Shutdown()
         While Application.Documents.Count > 0
             Dim count As Integer = Application.Documents.Count
             Run(Sub() Application.ActiveDocument.Close())

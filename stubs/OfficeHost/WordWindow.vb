@@ -10,20 +10,15 @@ Imports Microsoft.Office.Tools.Ribbon
 Imports Word = Microsoft.Office.Interop.Word
 
 Public Class WordWindow
-    Inherits Form
+    Inherits RibbonWindow
 
     Private ReadOnly host As WordHost
-    Private ReadOnly ribbonBar As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .WrapContents = True}
-    Private ReadOnly leftDock As New Panel With {.Dock = DockStyle.Left, .Width = 300, .Visible = False}
-    Private ReadOnly rightDock As New Panel With {.Dock = DockStyle.Right, .Width = 300, .Visible = False}
     Private ReadOnly documents As New TabControl With {.Dock = DockStyle.Fill}
-    ''' <summary>Each drawn control and the ribbon object it shows.</summary>
-    Private ReadOnly drawn As New Dictionary(Of Control, RibbonComponent)
     Private showing As Boolean
 
     Public Sub New(host As WordHost)
+        MyBase.New(host)
         Me.host = host
-        Size = New Size(1100, 720)
         Dim menu As New MenuStrip
         Dim file As New ToolStripMenuItem("File")
         file.DropDownItems.Add("New", Nothing, Sub() host.NewDocument())
@@ -32,11 +27,7 @@ Public Class WordWindow
         file.DropDownItems.Add("Close", Nothing, Sub() host.CloseDocument())
         file.DropDownItems.Add("Exit", Nothing, Sub() Close())
         menu.Items.Add(file)
-        Controls.Add(documents)
-        Controls.Add(leftDock)
-        Controls.Add(rightDock)
-        Controls.Add(ribbonBar)
-        Controls.Add(menu)
+        AddViews(documents, menu)
         AddHandler documents.SelectedIndexChanged,
             Sub()
                 If Not showing AndAlso documents.SelectedTab IsNot Nothing Then host.Activate(CType(documents.SelectedTab.Tag, Word.Document))
@@ -53,56 +44,14 @@ Public Class WordWindow
         End Using
     End Sub
 
-    ''' <summary>Draws one box a group, for every tab of every ribbon.</summary>
-    Public Sub BuildRibbon()
-        For Each addInRibbon As RibbonBase In host.Ribbons
-            For Each ribbonTab As RibbonTab In addInRibbon.Tabs
-                For Each group As RibbonGroup In ribbonTab.Groups
-                    Dim box As New GroupBox With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Tag = ribbonTab}
-                    Dim row As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Location = New Point(3, 16), .WrapContents = False}
-                    box.Controls.Add(row)
-                    drawn(box) = group
-                    For Each item As RibbonButton In group.Items.OfType(Of RibbonButton)()
-                        Dim made As ButtonBase
-                        If TypeOf item Is RibbonToggleButton Then
-                            made = New CheckBox With {.Appearance = Appearance.Button, .AutoCheck = False}
-                        Else
-                            made = New Button
-                        End If
-                        made.AutoSize = True
-                        made.MinimumSize = New Size(64, 48)
-                        made.Name = item.Name
-                        Dim clicked As RibbonButton = item
-                        AddHandler made.Click, Sub() host.Run(AddressOf clicked.RaiseClick)
-                        drawn(made) = item
-                        row.Controls.Add(made)
-                    Next
-                    ribbonBar.Controls.Add(box)
-                Next
-            Next
-        Next
-        ShowState()
-    End Sub
+    ''' <summary>Word's ribbon here draws the buttons of a group.</summary>
+    Protected Overrides Function Draws(item As RibbonControl) As Boolean
+        Return TypeOf item Is RibbonButton
+    End Function
 
     ''' <summary>Shows each ribbon object's state on its control, the documents and the panes.</summary>
-    Friend Sub ShowState()
-        For Each pair In drawn
-            Dim view As Control = pair.Key
-            If TypeOf view Is GroupBox Then
-                view.Text = pair.Value.Label
-                view.Visible = pair.Value.Visible AndAlso CType(view.Tag, RibbonTab).Visible
-                Continue For
-            End If
-            Dim button As RibbonButton = CType(pair.Value, RibbonButton)
-            view.Visible = button.Visible
-            view.Enabled = button.Enabled
-            view.Text = button.Label
-            If button.ShowImage Then
-                CType(view, ButtonBase).Image = button.Image
-                CType(view, ButtonBase).TextImageRelation = TextImageRelation.ImageAboveText
-            End If
-            If TypeOf button Is RibbonToggleButton Then CType(view, CheckBox).Checked = CType(button, RibbonToggleButton).Checked
-        Next
+    Friend Overrides Sub ShowState()
+        MyBase.ShowState()
         ShowDocuments()
         ShowPanes()
     End Sub
@@ -152,14 +101,7 @@ Public Class WordWindow
             side.Controls.Clear()
             For Each pane In wanted
                 Dim box As New Panel With {.Dock = If(wanted.Count = 1, DockStyle.Fill, DockStyle.Top), .Height = Math.Max(200, ClientSize.Height \ Math.Max(1, wanted.Count) - 60)}
-                Dim title As New Label With {.Text = pane.Title, .Dock = DockStyle.Top, .Height = 22}
-                Dim closer As New Button With {.Text = "x", .Dock = DockStyle.Right, .Width = 24}
-                Dim closing As CustomTaskPane = pane
-                AddHandler closer.Click, Sub() host.Run(Sub() closing.Visible = False)
-                title.Controls.Add(closer)
-                pane.Control.Dock = DockStyle.Fill
-                box.Controls.Add(pane.Control)
-                box.Controls.Add(title)
+                AddPane(pane, box)
                 side.Controls.Add(box)
                 side.Controls.SetChildIndex(box, 0)
             Next
