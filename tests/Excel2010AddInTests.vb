@@ -21,7 +21,7 @@ Public Class Excel2010AddInTests
     Public Sub StartIn2010ReadsTheSettingsBehindAClosedLicence()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            ExcelAddInTests.Install()
+            Install()
             Dim gate As Boolean() = Nothing, labels As String() = Nothing
             Dim run As New ExcelRun("14.0",
                                     Sub(r)
@@ -31,7 +31,7 @@ Public Class Excel2010AddInTests
             Assert.Equal({True, False, False, False}, gate)
             Assert.Equal({"Upload PDF", "Connect"}, labels)
             Assert.False(Common.Licence_1)
-            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", ExcelAddInTests.installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", InstallFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
             Assert.Null(run.Host.LastError)
             Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
         End Using
@@ -54,20 +54,18 @@ Public Class Excel2010AddInTests
     Public Sub AWorkbookWithItsPdfShowsTheGroupsAndPreviewsIt()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            ExcelAddInTests.MadePdf(server, "5")
+            MadePdf(server, "5", "Book1.pdf")
             Dim opened As Boolean() = Nothing, closed As Boolean() = Nothing, shown As String = Nothing
             Dim run As New ExcelRun("14.0",
                                     Sub(r)
                                         opened = {Ribbon().Group_Action.Visible, Ribbon().Group_Edit.Visible, Ribbon().Button_Preview.Enabled}
                                         r.ClickBehindLicence(Ribbon().Button_Preview)
-                                        Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                        shown = view.PdfDocument1.FilePath
-                                        view.Close()
+                                        Viewed(Of FormPDFView)(Sub(v) shown = v.PdfDocument1.FilePath)
                                         r.ClickBehindLicence(Ribbon().Button_SlideList)
                                         r.Host.CloseWorkbook()
                                         closed = {Ribbon().Group_Action.Visible, Ribbon().Group_Edit.Visible, ThisAddIn.myTaskPaneL.Visible}
                                     End Sub,
-                                    prepare:=Sub(b) ExcelRun.AddProperty(b, elteVex.My.Resources.MSG_PDFDailog_DocID, "5"), addIn:=addIn)
+                                    prepare:=Sub(b) AddProperty(b, elteVex.My.Resources.MSG_PDFDailog_DocID, "5"), addIn:=addIn)
             Assert.Equal({True, True, True}, opened)
             Assert.Equal(server.Target & "\5\Book1.pdf", shown)
             Assert.Equal({False, False, False}, closed)
@@ -122,9 +120,9 @@ Public Class Excel2010AddInTests
                                         Application.OpenForms.OfType(Of FormPDFView)().Single().Close()
                                         written = CType(r.Host.Application.ActiveWorkbook.CustomDocumentProperties, DocumentProperties).Item(elteVex.My.Resources.MSG_PDFDailog_DocID).Value
                                     End Sub,
-                                    ExcelAddInTests.UploadToTheFirstMeeting(Sub(m) meeting = m), addIn:=addIn)
+                                    UploadToTheFirstMeeting(Sub(d) meeting = d.event_id), addIn:=addIn)
             Assert.Equal({"HostWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
-            Assert.Contains(ExcelAddInTests.Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Book1.pdf,"))
+            Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Book1.pdf,"))
             Assert.Equal(meeting, written)
         End Using
     End Sub
@@ -141,7 +139,7 @@ Public Class Excel2010AddInTests
     ' Job 9: Help starts the help file of the install folder.
     <Fact>
     Public Sub HelpStartsTheHelpFile()
-        Assert.True(ExcelAddInTests.HelpFileRuns(addIn))
+        Assert.True(HelpFileRuns(Function() New ExcelRun("14.0", Sub(r) r.Click("Button_Help"), addIn:=addIn)))
     End Sub
 
     ' Job 10: connect, change the room (the connect's socket is let go first), send the screen to

@@ -8,70 +8,14 @@ Imports dalleVan
 ''' meeting server stand-in. The licence stays closed: a job it gates is raised behind the check.
 ''' </summary>
 Public Class ExcelAddInTests
-    Friend Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "excel-install")
-
     Private Shared Function Ribbon() As Ribbon1
         Return Globals.Ribbons.Ribbon1
-    End Function
-
-    ''' <summary>The install folder in HKLM Path, as the installer writes it (closing backslash), with other machine values.</summary>
-    Friend Shared Sub Install(ParamArray values As String())
-        IO.Directory.CreateDirectory(installFolder)
-        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
-            key.SetValue("Path", installFolder & "\")
-            For i As Integer = 0 To values.Length - 1 Step 2
-                key.SetValue(values(i), values(i + 1))
-            Next
-        End Using
-    End Sub
-
-    ''' <summary>A PDF made earlier for the workbook under that meeting number.</summary>
-    Friend Shared Sub MadePdf(server As ServerRun, meeting As String)
-        IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, meeting))
-        IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, meeting, "Book1.pdf"), True)
-    End Sub
-
-    ''' <summary>FormMeeting opens the first meeting on its calendar, whose number goes to <paramref name="chosen"/>, and the dialog uploads to it.</summary>
-    Friend Shared Function UploadToTheFirstMeeting(chosen As Action(Of String)) As Func(Of Form, Boolean)
-        Return Function(f As Object)
-                   Select Case f.GetType().Name
-                       Case "FormMeeting"
-                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                       Case "FormPDFDialog"
-                           chosen(f.event_id)
-                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX1").PerformClick()
-                   End Select
-                   Return True
-               End Function
-    End Function
-
-    ''' <summary>Help clicked in the add-in (005 unless another is given) starts the install folder's help file, here a stand-in that notes it ran.</summary>
-    Friend Shared Function HelpFileRuns(addIn As Reflection.Assembly) As Boolean
-        Install()
-        Dim opened As String = IO.Path.Combine(installFolder, "opened")
-        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
-        IO.File.Delete(opened)
-        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
-        Dim run As New ExcelRun(If(addIn Is Nothing, "15.0", "14.0"), Sub(r) r.Click("Button_Help"), addIn:=addIn)
-        For i As Integer = 1 To 50
-            If IO.File.Exists(opened) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
-        Return IO.File.Exists(opened)
     End Function
 
     ''' <summary>Connect, group G1 and the second room chosen, the screen sent, disconnect, on the host's ribbon; the rooms offered are returned.</summary>
     Friend Shared Function SendTheScreenToTheSecondRoom(r As ExcelRun) As String()
         r.Click("Button_SyncSlideShow")
-        Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
-        group.Text = "G1"
-        UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
-        Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
-        Dim rooms As String() = list.Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()
-        list.SelectedIndex = 1
-        UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
+        Dim rooms As String() = ChooseTheSecondRoom(r.Host.Window)
         r.Click("ButtonItem_Send")
         r.Click("Button_SyncSlideShow")
         Return rooms
@@ -79,10 +23,6 @@ Public Class ExcelAddInTests
 
     ''' <summary>What the UDP listener gets from that: the screen's address, then the show's end.</summary>
     Friend Shared ReadOnly SentToTheSecondRoom As String() = {"annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1", "annotation-showend,,r2,G1"}
-
-    Friend Shared Function Lines(text As String) As String()
-        Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-    End Function
 
     ' Job 1: in Excel 2013 the start reads the settings and keeps the licence gate closed; an OEM
     ' "@meeting" start asks the resource library for its titles, and reports that it is missing.
@@ -95,7 +35,7 @@ Public Class ExcelAddInTests
             Dim run As New ExcelRun("15.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().ButtonItem_PDFSave.Enabled, Ribbon().Button_SlideList.Enabled, Ribbon().ButtonItem_Send.Enabled, Ribbon().Button_SyncSlideShow.Enabled})
             Assert.Equal({True, False, False, False, True}, gate)
             Assert.False(Common.Licence_1)
-            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", InstallFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
             Assert.Single(run.Ui.Messages, Function(m) m.StartsWith("Err:"))
             Assert.Null(run.Host.LastError)
         End Using
@@ -129,7 +69,7 @@ Public Class ExcelAddInTests
     Public Sub OpeningAWorkbookShowsItsGroupsAndClosingTheLastHidesThem()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            MadePdf(server, "5")
+            MadePdf(server, "5", "Book1.pdf")
             Dim opened As Boolean() = Nothing, closed As Boolean() = Nothing
             Dim run As New ExcelRun("15.0",
                                     Sub(r)
@@ -138,7 +78,7 @@ Public Class ExcelAddInTests
                                         r.Host.CloseWorkbook()
                                         closed = {Ribbon().Group_Action.Visible, Ribbon().Group_Edit.Visible, ThisAddIn.myTaskPaneL.Visible}
                                     End Sub,
-                                    prepare:=Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_PDFDailog_DocID, "5"))
+                                    prepare:=Sub(b) AddProperty(b, dalleVan.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal({True, True, True}, opened)
             Assert.Equal({False, False, False}, closed)
         End Using
@@ -174,14 +114,7 @@ Public Class ExcelAddInTests
             Dim run As New ExcelRun("15.0",
                                     Sub(r)
                                         r.Click("Button_Setting")
-                                        Dim pane = ThisAddIn.myControlO
-                                        loaded = pane.TextBox_UserID.Text
-                                        pane.TextBox_URL.Text = "http://127.0.0.1:18080/"
-                                        pane.Button_Ok.PerformClick()
-                                        pane.TextBox_URL.Text = ServerRun.Url
-                                        pane.TextBox_UserID.Text = "user1"
-                                        pane.TextBox_Pass.Text = "user1pass"
-                                        pane.Button_Ok.PerformClick()
+                                        loaded = SaveTheOptions(ThisAddIn.myControlO)
                                         paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
                                     End Sub)
             Assert.Equal("admin", loaded)
@@ -205,14 +138,14 @@ Public Class ExcelAddInTests
             Dim run As New ExcelRun("15.0",
                                     Sub(r)
                                         r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
-                                        Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                        pages = view.PdfDocument1.PageCount
-                                        bookmarks = view.PdfDocument1.Outline.Select(Function(o) o.Title).ToArray()
-                                        view.Close()
+                                        Viewed(Of FormPDFView)(Sub(v)
+                                                                   pages = v.PdfDocument1.PageCount
+                                                                   bookmarks = v.PdfDocument1.Outline.Select(Function(o) o.Title).ToArray()
+                                                               End Sub)
                                         written = CType(r.Host.Application.ActiveWorkbook.CustomDocumentProperties, DocumentProperties).Item(dalleVan.My.Resources.MSG_PDFDailog_DocID).Value
                                     End Sub,
-                                    UploadToTheFirstMeeting(Sub(m) meeting = m),
-                                    Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_USERLIST_MSG2, "Notes"))
+                                    UploadToTheFirstMeeting(Sub(d) meeting = d.event_id),
+                                    Sub(b) AddProperty(b, dalleVan.My.Resources.MSG_USERLIST_MSG2, "Notes"))
             Assert.Equal({"HostWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
             Assert.Equal(2, pages)
             Assert.Equal({"Sales"}, bookmarks)
@@ -230,29 +163,24 @@ Public Class ExcelAddInTests
             Dim stillOpen As Boolean
             Dim run As New ExcelRun("15.0",
                                     Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
-                                    Function(f)
-                                        If TypeOf f Is FormMeeting Then
-                                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
-                                            Return False
-                                        End If
-                                        If TypeOf f Is FormUsers Then
-                                            Dim users = DirectCast(f, FormUsers)
-                                            users.ListBox_Member.SelectedIndex = 2
-                                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(users, "ButtonX1").PerformClick()
-                                            Return True
-                                        End If
-                                        Dim dialog = DirectCast(f, FormPDFDialog)
-                                        dialog.TextBoxX_CourseId2.Text = "1"
-                                        UiRunner.Raise(dialog.TextBoxX_CourseId2, "OnLeave", EventArgs.Empty)
-                                        dialog.TextBoxX_CourseName2.Text = "Second planning"
-                                        dialog.TextBoxX_Start.Text = "1800"
-                                        dialog.TextBoxX_End.Text = "1900"
-                                        dialog.ComboBoxEx_Room.SelectedIndex = 0
-                                        dialog.ButtonX3.PerformClick()
-                                        dialog.ButtonX1.PerformClick()
-                                        stillOpen = dialog.Visible
-                                        Return False
-                                    End Function)
+                                    NewMeeting(Function(f)
+                                                   If TypeOf f Is FormUsers Then
+                                                       Dim users = DirectCast(f, FormUsers)
+                                                       users.ListBox_Member.SelectedIndex = 2
+                                                       UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(users, "ButtonX1").PerformClick()
+                                                       Return True
+                                                   End If
+                                                   Dim dialog = DirectCast(f, FormPDFDialog)
+                                                   TypeAndLeave(dialog, "TextBoxX_CourseId2", "1")
+                                                   dialog.TextBoxX_CourseName2.Text = "Second planning"
+                                                   dialog.TextBoxX_Start.Text = "1800"
+                                                   dialog.TextBoxX_End.Text = "1900"
+                                                   dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                                   dialog.ButtonX3.PerformClick()
+                                                   dialog.ButtonX1.PerformClick()
+                                                   stillOpen = dialog.Visible
+                                                   Return False
+                                               End Function))
             Assert.Equal({dalleVan.My.Resources.MSG_PDFDailog_MSG23, dalleVan.My.Resources.MSG_PDFDailog_MSG17}, run.Ui.Messages)
             Assert.True(stillOpen)
             Assert.Equal("Weekly planning", Lines(server.Post("restevent.php")).First(Function(l) l.StartsWith("1,")).Split(","c)(4))
@@ -265,20 +193,10 @@ Public Class ExcelAddInTests
         Using server As New ServerRun
             server.Settings("admin", "admin123")
             Dim run As New ExcelRun("15.0", Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
-                                    Function(f)
-                                        If TypeOf f Is FormMeeting Then
-                                            UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
-                                            Return False
-                                        End If
-                                        Dim dialog = DirectCast(f, FormPDFDialog)
-                                        dialog.DateTimeInput1.Value = Today
-                                        dialog.ComboBoxEx_Room.SelectedIndex = 0
-                                        dialog.TextBoxX_Start.Text = "10:30"
-                                        UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
-                                        dialog.TextBoxX_End.Text = "11:30"
-                                        UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
-                                        Return False
-                                    End Function)
+                                    NewMeeting(Function(f)
+                                                   BookTheFirstRoomToday(f)
+                                                   Return False
+                                               End Function))
             Assert.Equal({dalleVan.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
         End Using
     End Sub
@@ -288,17 +206,17 @@ Public Class ExcelAddInTests
     Public Sub PreviewShowsThePdfMadeForTheWorkbook()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            MadePdf(server, "5")
+            MadePdf(server, "5", "Book1.pdf")
             Dim shown As String = Nothing, pages As Integer
             Dim run As New ExcelRun("15.0",
                                     Sub(r)
                                         r.ClickBehindLicence(Ribbon().Button_Preview)
-                                        Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                        shown = view.PdfDocument1.FilePath
-                                        pages = view.PdfDocument1.PageCount
-                                        view.Close()
+                                        Viewed(Of FormPDFView)(Sub(v)
+                                                                   shown = v.PdfDocument1.FilePath
+                                                                   pages = v.PdfDocument1.PageCount
+                                                               End Sub)
                                     End Sub,
-                                    prepare:=Sub(b) ExcelRun.AddProperty(b, dalleVan.My.Resources.MSG_PDFDailog_DocID, "5"))
+                                    prepare:=Sub(b) AddProperty(b, dalleVan.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(server.Target & "\5\Book1.pdf", shown)
             Assert.Equal(1, pages)
         End Using
@@ -309,21 +227,15 @@ Public Class ExcelAddInTests
     Public Sub TheLicenceServerRefusesAnActivation()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Install()
-            IO.File.WriteAllText(IO.Path.Combine(installFolder, "LicenceURL.cfg"), "url=http://127.0.0.1:" & ServerRun.HttpPort & "/licence.php" & vbCrLf)
+            InstallTheLicenceServer()
             Dim answer As String = Nothing, mac As String = Nothing
             Dim run As New ExcelRun("15.0",
                                     Sub(r) r.Click("Button_Licence"),
-                                    Function(f)
-                                        Dim licence = DirectCast(f, LicForm)
-                                        licence.TextBoxX_Serial.Text = "ABCD-1234"
-                                        licence.TextBoxX_EMail.Text = "user@example.com"
-                                        licence.Button3.PerformClick()
-                                        answer = licence.Label_Errmsg.Text
-                                        licence.Button4.PerformClick()
-                                        mac = licence.TextBoxX_MacAddr.Text
-                                        Return False
-                                    End Function)
+                                    Activate(Sub(licence, shown)
+                                                 answer = shown
+                                                 DirectCast(licence, LicForm).Button4.PerformClick()
+                                                 mac = DirectCast(licence, LicForm).TextBoxX_MacAddr.Text
+                                             End Sub))
             Assert.Equal("This licence server does not issue licences.", answer)
             Assert.Equal(Common.getMacAddr(), mac)
             Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
@@ -334,7 +246,7 @@ Public Class ExcelAddInTests
     ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
-        Assert.True(HelpFileRuns(Nothing))
+        Assert.True(HelpFileRuns(Function() New ExcelRun("15.0", Sub(r) r.Click("Button_Help"))))
     End Sub
 
     ' Job 10: connect (autoconfig, login, rooms), choose a room and group, send the screen (relay,

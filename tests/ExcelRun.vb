@@ -27,9 +27,4 @@ Public Class ExcelRun
                        Return Host.Window
                    End Function, Sub() window(Me), other)
     End Sub
-
-    ''' <summary>A custom document property added to the workbook, as the add-in adds them.</summary>
-    Public Shared Sub AddProperty(workbook As Excel.Workbook, name As String, value As String)
-        CType(workbook.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties).Add(Name:=name, LinkToContent:=False, Type:=Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, Value:=value)
-    End Sub
 End Class

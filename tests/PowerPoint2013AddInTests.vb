@@ -1,4 +1,3 @@
-Imports Microsoft.Office.Core
 Imports Xunit
 Imports alviBex
 
@@ -34,8 +33,7 @@ Public Class PowerPoint2013AddInTests
     Public Sub OpeningAPresentationWithItsPdfTurnsPreviewOn()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
-            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Deck1.pdf"), True)
+            MadePdf(server, "5", "Deck1.pdf")
             Dim opened As Boolean, closed As Boolean = True
             Dim run As New PowerPointRun("15.0",
                                          Sub(r)
@@ -43,7 +41,7 @@ Public Class PowerPoint2013AddInTests
                                              r.Host.ClosePresentation()
                                              closed = Ribbon().Group_Action.Visible
                                          End Sub,
-                                         prepare:=Sub(p) CType(p.CustomDocumentProperties, DocumentProperties).Add(alviBex.My.Resources.MSG_PDFDailog_DocID, False, MsoDocProperties.msoPropertyTypeString, "5"),
+                                         prepare:=Sub(p) AddProperty(p, alviBex.My.Resources.MSG_PDFDailog_DocID, "5"),
                                          addIn:=AddIn)
             Assert.True(opened)
             Assert.Equal("Deck1.pdf", ThisAddIn.saveFilename)

@@ -11,22 +11,9 @@ Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 ''' the check.
 ''' </summary>
 Public Class PowerPointAddInTests
-    Private Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "powerpoint-install")
-
     Private Shared Function Ribbon() As Ribbon1
         Return Globals.Ribbons.Ribbon1
     End Function
-
-    ''' <summary>The install folder in HKLM Path (closing backslash, as the installer writes it), with other machine values.</summary>
-    Private Shared Sub Install(ParamArray values As String())
-        IO.Directory.CreateDirectory(installFolder)
-        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
-            key.SetValue("Path", installFolder & "\")
-            For i As Integer = 0 To values.Length - 1 Step 2
-                key.SetValue(values(i), values(i + 1))
-            Next
-        End Using
-    End Sub
 
     Private Shared Function Texts(nodes As NodeCollection) As String()
         Return nodes.Cast(Of Node).Select(Function(n) n.Text & If(n.Checked, "", " (off)") & If(n.HasChildNodes, "[" & String.Join(",", Texts(n.Nodes)) & "]", "")).ToArray()
@@ -47,7 +34,7 @@ Public Class PowerPointAddInTests
             Dim run As New PowerPointRun("14.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().Group_Action.Visible, Ribbon().Group_Link.Visible, Ribbon().Button_SlideList.Enabled, Ribbon().Button_Preview.Enabled, Ribbon().Group_Setting.Visible})
             Assert.Equal({True, False, False, False, False, True}, gate)
             Assert.False(Common.Licence_1)
-            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", InstallFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
             Assert.Single(run.Ui.Messages, Function(m) m.StartsWith("Err:"))
             Assert.Null(run.Host.LastError)
         End Using
@@ -80,8 +67,7 @@ Public Class PowerPointAddInTests
     Public Sub OpeningAPresentationWithItsPdfTurnsPreviewOnAndClosingTheLastHidesTheGroups()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
-            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Deck1.pdf"), True)
+            MadePdf(server, "5", "Deck1.pdf")
             Dim opened As Boolean, closed As Boolean() = Nothing
             Dim run As New PowerPointRun("14.0",
                                          Sub(r)
@@ -90,7 +76,7 @@ Public Class PowerPointAddInTests
                                              r.Host.ClosePresentation()
                                              closed = {Ribbon().Group_Action.Visible, ThisAddIn.myTaskPaneL.Visible, Ribbon().Button_SlideList.Checked}
                                          End Sub,
-                                         prepare:=Sub(p) CType(p.CustomDocumentProperties, DocumentProperties).Add(norreDex.My.Resources.MSG_PDFDailog_DocID, False, MsoDocProperties.msoPropertyTypeString, "5"))
+                                         prepare:=Sub(p) AddProperty(p, norreDex.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.True(opened)
             Assert.Equal("Deck1.pdf", ThisAddIn.saveFilename)
             Assert.Equal({False, False, False}, closed)
@@ -178,14 +164,7 @@ Public Class PowerPointAddInTests
             Dim run As New PowerPointRun("14.0",
                                          Sub(r)
                                              r.Click("Button_Setting")
-                                             Dim pane = ThisAddIn.myControlO
-                                             loaded = pane.TextBox_UserID.Text
-                                             pane.TextBox_URL.Text = "http://127.0.0.1:18080/"
-                                             pane.Button_Ok.PerformClick()
-                                             pane.TextBox_URL.Text = ServerRun.Url
-                                             pane.TextBox_UserID.Text = "user1"
-                                             pane.TextBox_Pass.Text = "user1pass"
-                                             pane.Button_Ok.PerformClick()
+                                             loaded = SaveTheOptions(ThisAddIn.myControlO)
                                              paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
                                          End Sub)
             Assert.Equal("admin", loaded)
@@ -212,22 +191,15 @@ Public Class PowerPointAddInTests
                                          r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
                                          Application.OpenForms.OfType(Of FormPDFView)().Single().Close()
                                      End Sub,
-                                     Function(f)
-                                         If TypeOf f Is FormMeeting Then
-                                             UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                                             Return True
-                                         End If
-                                         If TypeOf f Is FormPDFView Then Return True
-                                         Dim dialog = DirectCast(f, FormPDFDialog)
-                                         meeting = dialog.event_id
-                                         dialog.ComboBoxEx_Mode.SelectedItem = dialog.GetType().GetProperty(mode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
-                                         dialog.ComboBoxEx_Page.SelectedIndex = page
-                                         dialog.ButtonX1.PerformClick()
-                                         Return True
-                                     End Function)
+                                     UploadToTheFirstMeeting(Sub(d)
+                                                                 meeting = d.event_id
+                                                                 Dim dialog = DirectCast(d, FormPDFDialog)
+                                                                 dialog.ComboBoxEx_Mode.SelectedItem = dialog.GetType().GetProperty(mode, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dialog)
+                                                                 dialog.ComboBoxEx_Page.SelectedIndex = page
+                                                             End Sub))
         Assert.Equal({"PowerPointWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
         Assert.Null(run.Host.LastError)
-        Assert.Contains(server.Post("restdoc.php", "eventid", meeting).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(l) l.StartsWith("Deck1.pdf,Quarterly review,"))
+        Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Deck1.pdf,Quarterly review,"))
         Using pdf = PdfSharp.Pdf.IO.PdfReader.Open(IO.Path.Combine(server.Target, meeting, "Deck1.pdf"), PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
             outlineText = Outline(pdf.Outlines)
             Return pdf.PageCount
@@ -268,22 +240,11 @@ Public Class PowerPointAddInTests
         Using server As New ServerRun(Function(seed) seed.Replace("version=3", "version=3" & vbLf & "numbers=manual"))
             server.Settings("admin", "admin123")
             Dim run As New PowerPointRun("14.0", Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
-                                        Function(f)
-                                            If TypeOf f Is FormMeeting Then
-                                                UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
-                                                Return False
-                                            End If
-                                            Dim dialog = DirectCast(f, FormPDFDialog)
-                                            dialog.TextBoxX_CourseId2.Text = "1"
-                                            UiRunner.Raise(dialog.TextBoxX_CourseId2, "OnLeave", EventArgs.Empty)
-                                            dialog.DateTimeInput1.Value = Today
-                                            dialog.ComboBoxEx_Room.SelectedIndex = 0
-                                            dialog.TextBoxX_Start.Text = "10:30"
-                                            UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
-                                            dialog.TextBoxX_End.Text = "11:30"
-                                            UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
-                                            Return False
-                                        End Function)
+                                        NewMeeting(Function(f)
+                                                       TypeAndLeave(f, "TextBoxX_CourseId2", "1")
+                                                       BookTheFirstRoomToday(f)
+                                                       Return False
+                                                   End Function))
             Assert.Equal({norreDex.My.Resources.MSG_PDFDailog_MSG23, norreDex.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
         End Using
     End Sub
@@ -293,17 +254,14 @@ Public Class PowerPointAddInTests
     Public Sub PreviewShowsThePdfMadeForThePresentation()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
-            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Deck1.pdf"), True)
+            MadePdf(server, "5", "Deck1.pdf")
             Dim shown As String = Nothing
             Dim run As New PowerPointRun("14.0",
                                          Sub(r)
                                              r.ClickBehindLicence(Ribbon().Button_Preview)
-                                             Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                             shown = view.PdfDocument1.FilePath
-                                             view.Close()
+                                             Viewed(Of FormPDFView)(Sub(v) shown = v.PdfDocument1.FilePath)
                                          End Sub,
-                                         prepare:=Sub(p) CType(p.CustomDocumentProperties, DocumentProperties).Add(norreDex.My.Resources.MSG_PDFDailog_DocID, False, MsoDocProperties.msoPropertyTypeString, "5"))
+                                         prepare:=Sub(p) AddProperty(p, norreDex.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(server.Target & "\5\Deck1.pdf", shown)
         End Using
     End Sub
@@ -313,19 +271,11 @@ Public Class PowerPointAddInTests
     Public Sub TheLicenceServerRefusesAnActivation()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Install()
-            IO.File.WriteAllText(IO.Path.Combine(installFolder, "LicenceURL.cfg"), "url=http://127.0.0.1:" & ServerRun.HttpPort & "/licence.php" & vbCrLf)
+            InstallTheLicenceServer()
             Dim answer As String = Nothing
             Dim run As New PowerPointRun("14.0",
                                          Sub(r) r.Click("Button_Licence"),
-                                         Function(f)
-                                             Dim licence = DirectCast(f, LicForm)
-                                             licence.TextBoxX_Serial.Text = "ABCD-1234"
-                                             licence.TextBoxX_EMail.Text = "user@example.com"
-                                             licence.Button3.PerformClick()
-                                             answer = licence.Label_Errmsg.Text
-                                             Return False
-                                         End Function)
+                                         Activate(Sub(licence, shown) answer = shown))
             Assert.Equal("This licence server does not issue licences.", answer)
             Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
             Assert.False(Ribbon().Button_Licence.Checked)
@@ -335,19 +285,7 @@ Public Class PowerPointAddInTests
     ' Job 10: Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
-        Install()
-        Dim opened As String = IO.Path.Combine(installFolder, "opened")
-        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
-        IO.File.Delete(opened)
-        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
-        Dim run As New PowerPointRun("14.0", Sub(r) r.Click("Button_Help"))
-        For i As Integer = 1 To 50
-            If IO.File.Exists(opened) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.True(IO.File.Exists(opened))
-        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+        Assert.True(HelpFileRuns(Function() New PowerPointRun("14.0", Sub(r) r.Click("Button_Help"))))
     End Sub
 
     ' Job 11: connect (autoconfig, login, rooms), choose a room and group, run the show: each slide
@@ -361,12 +299,7 @@ Public Class PowerPointAddInTests
                                          Sub(r)
                                              r.ClickBehindLicence(Ribbon().Button_SyncSlideShow)
                                              rooms = Ribbon().DropDown_Room.Items.Select(Function(i) i.Label).ToArray()
-                                             Dim group = UiRunner.Find(Of TextBox)(r.Host.Window, "EditBox_Group")
-                                             group.Text = "G1"
-                                             UiRunner.Raise(group, "OnLeave", EventArgs.Empty)
-                                             Dim list = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room")
-                                             list.SelectedIndex = 1
-                                             UiRunner.Raise(list, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                             ChooseTheSecondRoom(r.Host.Window)
                                              Dim show = r.Host.Window.StartShow()
                                              For i As Integer = 1 To 4
                                                  UiRunner.Raise(show, "OnKeyDown", New KeyEventArgs(Keys.Space))

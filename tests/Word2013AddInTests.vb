@@ -1,4 +1,3 @@
-Imports Microsoft.Office.Core
 Imports Xunit
 Imports telnoNorViewerWord2013AddIn
 
@@ -35,8 +34,7 @@ Public Class Word2013AddInTests
     Public Sub EachWindowHasItsOwnPanesAndAClosingDocumentDisposesItsOwn()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, "5"))
-            IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, "5", "Report.pdf"), True)
+            MadePdf(server, "5", "Report.pdf")
             Dim found As Object() = Nothing
             Dim run As New WordRun(addIn, "15.0",
                                    Sub(r)
@@ -50,7 +48,7 @@ Public Class Word2013AddInTests
                                        r.Host.Run(Sub() report.Close())
                                        found = {first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
                                    End Sub,
-                                   prepare:=Sub(d) WordRun.AddProperty(d, telnoNorViewerWord2013AddIn.My.Resources.MSG_PDFDailog_DocID, "5"))
+                                   prepare:=Sub(d) AddProperty(d, telnoNorViewerWord2013AddIn.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(New Object() {True, True, True, False, "Report.pdf", False}, found)
             Assert.Empty(run.Ui.Messages)
         End Using
@@ -91,24 +89,12 @@ Public Class Word2013AddInTests
                                        r.ClickBehindLicence(Ribbon().Button_HeaddingList)
                                        nodes = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1").GetNodeCount(True)
                                        r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
-                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                       bookmarks = view.PdfDocument1.Outline.Count
-                                       view.Close()
+                                       Viewed(Of FormPDFView)(Sub(v) bookmarks = v.PdfDocument1.Outline.Count)
                                    End Sub,
-                                   Function(f)
-                                       If TypeOf f Is FormMeeting Then
-                                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                                           Return True
-                                       End If
-                                       If TypeOf f Is FormPDFView Then Return True
-                                       Dim dialog = DirectCast(f, FormPDFDialog)
-                                       meeting = dialog.event_id
-                                       dialog.ButtonX1.PerformClick()
-                                       Return True
-                                   End Function)
+                                   UploadToTheFirstMeeting(Sub(d) meeting = d.event_id))
             Assert.Equal(5, nodes)
             Assert.Equal(2, bookmarks)
-            Assert.Contains(server.Post("restdoc.php", "eventid", meeting).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries), Function(l) l.StartsWith("Report.pdf,"))
+            Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Report.pdf,"))
         End Using
     End Sub
 
@@ -118,33 +104,22 @@ Public Class Word2013AddInTests
     Public Sub OptionsLicenceAndHelpWorkThroughTheLinkedClasses()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "word2013-install")
-            IO.Directory.CreateDirectory(folder)
-            Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
-                key.SetValue("Path", folder & "\")
-            End Using
-            Dim opened As String = IO.Path.Combine(folder, "opened")
-            Dim helpFile As String = IO.Path.Combine(folder, "telnoNorViewerStudioSE_Meeting.chm")
-            IO.File.Delete(opened)
-            IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
-            Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
-            Dim loaded As String = Nothing
-            Dim run As New WordRun(addIn, "15.0",
-                                   Sub(r)
-                                       r.Click("Button_Setting")
-                                       loaded = ThisAddIn.myControlO.TextBox_UserID.Text
-                                       r.Click("Button_Licence")
-                                       r.Click("Button_Help")
-                                   End Sub,
-                                   Function(f) TypeOf f Is LicForm AndAlso False)
-            For i As Integer = 1 To 50
-                If IO.File.Exists(opened) Then Exit For
-                Threading.Thread.Sleep(100)
-            Next
+            Dim loaded As String = Nothing, run As WordRun = Nothing
+            Dim helpRan As Boolean = HelpFileRuns(Function()
+                                                      run = New WordRun(addIn, "15.0",
+                                                                        Sub(r)
+                                                                            r.Click("Button_Setting")
+                                                                            loaded = ThisAddIn.myControlO.TextBox_UserID.Text
+                                                                            r.Click("Button_Licence")
+                                                                            r.Click("Button_Help")
+                                                                        End Sub,
+                                                                        Function(f) TypeOf f Is LicForm AndAlso False)
+                                                      Return run
+                                                  End Function)
             Assert.Equal("admin", loaded)
             Assert.Contains("LicForm", run.Ui.Forms)
             Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
-            Assert.True(IO.File.Exists(opened))
+            Assert.True(helpRan)
         End Using
     End Sub
 End Class

@@ -8,30 +8,12 @@ Imports belroVia
 ''' meeting server stand-in. The licence stays closed: a job it gates is raised behind the check.
 ''' </summary>
 Public Class WordAddInTests
-    Private Shared ReadOnly installFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "word-install")
     Private Shared ReadOnly addIn As Reflection.Assembly = GetType(ThisAddIn).Assembly
     Private Const Hidden As String = "しおり非表示"
 
     Private Shared Function Ribbon() As Ribbon1
         Return Globals.Ribbons.Ribbon1
     End Function
-
-    ''' <summary>The install folder in HKLM Path, as the installer writes it (closing backslash), with other machine values.</summary>
-    Private Shared Sub Install(ParamArray values As String())
-        IO.Directory.CreateDirectory(installFolder)
-        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
-            key.SetValue("Path", installFolder & "\")
-            For i As Integer = 0 To values.Length - 1 Step 2
-                key.SetValue(values(i), values(i + 1))
-            Next
-        End Using
-    End Sub
-
-    ''' <summary>A PDF made earlier for the document under that meeting number.</summary>
-    Private Shared Sub MadePdf(server As ServerRun, meeting As String)
-        IO.Directory.CreateDirectory(IO.Path.Combine(server.Target, meeting))
-        IO.File.Copy(IO.Path.Combine(server.Data, "docs", "1", "agenda.pdf"), IO.Path.Combine(server.Target, meeting, "Report.pdf"), True)
-    End Sub
 
     ''' <summary>The heading list's nodes in order, each behind a dash a level, unticked ones in brackets.</summary>
     Private Shared Function Headings() As String()
@@ -53,10 +35,6 @@ Public Class WordAddInTests
         Return items.SelectMany(Function(o) {dashes & o.Title & "@" & o.PageNumber}.Concat(Outline(o.Items, dashes & "-"))).ToArray()
     End Function
 
-    Private Shared Function Lines(text As String) As String()
-        Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-    End Function
-
     ' Job 1: in Word 2010 the start reads the settings and keeps the licence gate closed; an OEM
     ' "@meeting" start asks the resource library for its titles, and reports that it is missing.
     <Fact>
@@ -69,7 +47,7 @@ Public Class WordAddInTests
             Dim run As New WordRun(addIn, "14.0", Sub(r) gate = {Ribbon().telnoNorViewerTab1.Visible, Ribbon().Button_HeaddingList.Enabled, Ribbon().ButtonItem_PDFSave.Enabled, Ribbon().Button_Preview.Enabled, Ribbon().Button_Setting.Enabled})
             Assert.Equal({True, False, False, False, True}, gate)
             Assert.False(Common.Licence_1)
-            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", installFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
+            Assert.Equal({ServerRun.Url, "admin", "admin123", server.Target & "\", InstallFolder & "\"}, {ThisAddIn.oServer, ThisAddIn.oUser, ThisAddIn.oPassword, ThisAddIn.oTargetPath, ThisAddIn.oiStudyPath})
             Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\Microsoft\Office\14.0", False)
             Assert.Equal(Color.FromArgb(213, 228, 242), ThisAddIn.oBackColor)
             Assert.Single(run.Ui.Messages, Function(m) m.StartsWith("Err:"))
@@ -106,7 +84,7 @@ Public Class WordAddInTests
     Public Sub EachWindowHasItsOwnPanes()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            MadePdf(server, "5")
+            MadePdf(server, "5", "Report.pdf")
             Dim found As Object() = Nothing
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
@@ -121,7 +99,7 @@ Public Class WordAddInTests
                                        r.Host.CloseDocument()
                                        found = {firstPane, secondPane, first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.myControlL Is second, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
                                    End Sub,
-                                   prepare:=Sub(d) WordRun.AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
+                                   prepare:=Sub(d) AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(New Object() {True, True, True, True, True, False, True, "Report.pdf", False}, found)
             Assert.Null(run.Host.LastError)
         End Using
@@ -169,7 +147,7 @@ Public Class WordAddInTests
                                        ThisAddIn.myControlL.ComboBoxEx1.SelectedIndex = 1
                                        flat = Headings()
                                    End Sub,
-                                   prepare:=Sub(d) WordRun.AddProperty(d, Hidden, "2.1 Figures"))
+                                   prepare:=Sub(d) AddProperty(d, Hidden, "2.1 Figures"))
             Assert.Equal({"1. Introduction", "-1.1 Scope", "--1.1.1 Sites", "2. Results", "-(2.1 Figures)"}, tree)
             Assert.Equal({"1.1 Scope", "(2.1 Figures)"}, flat)
         End Using
@@ -187,19 +165,9 @@ Public Class WordAddInTests
                                        r.ClickBehindLicence(Ribbon().Button_HeaddingList)
                                        shown = Headings()
                                        r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
-                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                       bookmarks = Outline(view.PdfDocument1.Outline)
-                                       view.Close()
+                                       Viewed(Of FormPDFView)(Sub(v) bookmarks = Outline(v.PdfDocument1.Outline))
                                    End Sub,
-                                   Function(f)
-                                       If TypeOf f Is FormMeeting Then
-                                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                                           Return True
-                                       End If
-                                       If TypeOf f Is FormPDFView Then Return True
-                                       DirectCast(f, FormPDFDialog).ButtonX1.PerformClick()
-                                       Return True
-                                   End Function, file:="Orphans.docx")
+                                   UploadToTheFirstMeeting(), file:="Orphans.docx")
             Assert.Equal({"1. Main"}, shown)
             Assert.Equal({"1.1.1 Note@0", "1.1 Preface@0", "-1.1.1 Detail@0", "1. Main@0"}, bookmarks)
             Assert.Null(run.Host.LastError)
@@ -216,14 +184,7 @@ Public Class WordAddInTests
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        r.Click("Button_Setting")
-                                       Dim pane = ThisAddIn.myControlO
-                                       loaded = pane.TextBox_UserID.Text
-                                       pane.TextBox_URL.Text = "http://127.0.0.1:18080/"
-                                       pane.Button_Ok.PerformClick()
-                                       pane.TextBox_URL.Text = ServerRun.Url
-                                       pane.TextBox_UserID.Text = "user1"
-                                       pane.TextBox_Pass.Text = "user1pass"
-                                       pane.Button_Ok.PerformClick()
+                                       loaded = SaveTheOptions(ThisAddIn.myControlO)
                                        paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
                                    End Sub)
             Assert.Equal("admin", loaded)
@@ -247,24 +208,14 @@ Public Class WordAddInTests
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
-                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                       pages = view.PdfDocument1.PageCount
-                                       bookmarks = Outline(view.PdfDocument1.Outline)
-                                       view.Close()
+                                       Viewed(Of FormPDFView)(Sub(v)
+                                                                  pages = v.PdfDocument1.PageCount
+                                                                  bookmarks = Outline(v.PdfDocument1.Outline)
+                                                              End Sub)
                                        written = CType(r.Host.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(belroVia.My.Resources.MSG_PDFDailog_DocID).Value
                                    End Sub,
-                                   Function(f)
-                                       If TypeOf f Is FormMeeting Then
-                                           UiRunner.DoubleClickAppointment(UiRunner.Find(Of DevComponents.DotNetBar.Schedule.CalendarView)(f, "CalendarView1"))
-                                           Return True
-                                       End If
-                                       If TypeOf f Is FormPDFView Then Return True
-                                       Dim dialog = DirectCast(f, FormPDFDialog)
-                                       meeting = dialog.event_id
-                                       dialog.ButtonX1.PerformClick()
-                                       Return True
-                                   End Function,
-                                   Sub(d) WordRun.AddProperty(d, Hidden, "1.1.1 Sites"))
+                                   UploadToTheFirstMeeting(Sub(d) meeting = d.event_id),
+                                   Sub(d) AddProperty(d, Hidden, "1.1.1 Sites"))
             Assert.Equal({"WordWindow", "FormMeeting", "FormPDFDialog"}, run.Ui.Forms.Take(3))
             Assert.Equal(2, pages)
             Assert.Equal({"1. Introduction@0", "-1.1 Scope@0", "2. Results@1", "-2.1 Figures@1"}, bookmarks)
@@ -280,20 +231,10 @@ Public Class WordAddInTests
         Using server As New ServerRun
             server.Settings("admin", "admin123")
             Dim run As New WordRun(addIn, "14.0", Sub(r) r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave),
-                                   Function(f)
-                                       If TypeOf f Is FormMeeting Then
-                                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(f, "ButtonX_add").PerformClick()
-                                           Return False
-                                       End If
-                                       Dim dialog = DirectCast(f, FormPDFDialog)
-                                       dialog.DateTimeInput1.Value = Today
-                                       dialog.ComboBoxEx_Room.SelectedIndex = 0
-                                       dialog.TextBoxX_Start.Text = "10:30"
-                                       UiRunner.Raise(dialog.TextBoxX_Start, "OnLeave", EventArgs.Empty)
-                                       dialog.TextBoxX_End.Text = "11:30"
-                                       UiRunner.Raise(dialog.TextBoxX_End, "OnLeave", EventArgs.Empty)
-                                       Return False
-                                   End Function)
+                                   NewMeeting(Function(f)
+                                                  BookTheFirstRoomToday(f)
+                                                  Return False
+                                              End Function))
             Assert.Equal({belroVia.My.Resources.MSG_PDFDailog_MSG24}, run.Ui.Messages)
         End Using
     End Sub
@@ -303,16 +244,14 @@ Public Class WordAddInTests
     Public Sub PreviewShowsThePdfMadeForTheDocument()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            MadePdf(server, "5")
+            MadePdf(server, "5", "Report.pdf")
             Dim shown As String = Nothing
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        r.ClickBehindLicence(Ribbon().Button_Preview)
-                                       Dim view = Application.OpenForms.OfType(Of FormPDFView)().Single()
-                                       shown = view.PdfDocument1.FilePath
-                                       view.Close()
+                                       Viewed(Of FormPDFView)(Sub(v) shown = v.PdfDocument1.FilePath)
                                    End Sub,
-                                   prepare:=Sub(d) WordRun.AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
+                                   prepare:=Sub(d) AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(server.Target & "\5\Report.pdf", shown)
         End Using
     End Sub
@@ -322,19 +261,11 @@ Public Class WordAddInTests
     Public Sub TheLicenceServerRefusesAnActivation()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Install()
-            IO.File.WriteAllText(IO.Path.Combine(installFolder, "LicenceURL.cfg"), "url=http://127.0.0.1:" & ServerRun.HttpPort & "/licence.php" & vbCrLf)
+            InstallTheLicenceServer()
             Dim answer As String = Nothing
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r) r.Click("Button_Licence"),
-                                   Function(f)
-                                       Dim licence = DirectCast(f, LicForm)
-                                       licence.TextBoxX_Serial.Text = "ABCD-1234"
-                                       licence.TextBoxX_EMail.Text = "user@example.com"
-                                       licence.Button3.PerformClick()
-                                       answer = licence.Label_Errmsg.Text
-                                       Return False
-                                   End Function)
+                                   Activate(Sub(licence, shown) answer = shown))
             Assert.Equal("This licence server does not issue licences.", answer)
             Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
             Assert.False(Ribbon().Button_Licence.Checked)
@@ -344,18 +275,6 @@ Public Class WordAddInTests
     ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
-        Install()
-        Dim opened As String = IO.Path.Combine(installFolder, "opened")
-        Dim helpFile As String = IO.Path.Combine(installFolder, "telnoNorViewerStudioSE_Meeting.chm")
-        IO.File.Delete(opened)
-        IO.File.WriteAllText(helpFile, "#!/bin/sh" & vbLf & "touch '" & opened & "'" & vbLf)
-        Process.Start("chmod", "+x '" & helpFile & "'").WaitForExit()
-        Dim run As New WordRun(addIn, "14.0", Sub(r) r.Click("Button_Help"))
-        For i As Integer = 1 To 50
-            If IO.File.Exists(opened) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.True(IO.File.Exists(opened))
-        Registry.LocalMachine.DeleteSubKeyTree(ServerRun.machineKey, False)
+        Assert.True(HelpFileRuns(Function() New WordRun(addIn, "14.0", Sub(r) r.Click("Button_Help"))))
     End Sub
 End Class

@@ -29,9 +29,4 @@ Public Class WordRun
                        Return Host.Window
                    End Function, Sub() window(Me), other)
     End Sub
-
-    ''' <summary>A custom document property added to the document, as the add-in adds them.</summary>
-    Public Shared Sub AddProperty(doc As Word.Document, name As String, value As String)
-        doc.CustomDocumentProperties.Add(Name:=name, LinkToContent:=False, Type:=Microsoft.Office.Core.MsoDocProperties.msoPropertyTypeString, Value:=value)
-    End Sub
 End Class
