@@ -3,7 +3,7 @@
 ' (DocumentProperties, DocumentProperty; the workbook holding them reads them from its file and saves
 ' them back), the FileDialog that Application.FileDialog gives (only the folder picker, shown as a
 ' WinForms FolderBrowserDialog), and the enums that the add-ins and the VSTO stand-in name, with
-' Office's values.
+' Office's values; and NamedItems, what the collections of the three stand-ins share.
 Namespace Microsoft.Office.Core
 
     ''' <summary>The type of a document property's value.</summary>
@@ -79,29 +79,15 @@ Namespace Microsoft.Office.Core
     ''' <summary>A document's custom or built-in properties, looked up by name (case-insensitive) or
     ''' 1-based index. A name that is missing throws, as in Office.</summary>
     Public Class DocumentProperties
-        Implements IEnumerable
+        Inherits NamedItems(Of DocumentProperty)
 
-        Private ReadOnly _items As New List(Of DocumentProperty)
         Private ReadOnly _changed As Action
 
         ''' <param name="changed">Called when a property is added or a value written.</param>
         Friend Sub New(changed As Action)
+            MyBase.New(Function(p) p.Name, "document property")
             _changed = changed
         End Sub
-
-        ''' <summary>The property with this name (a String) or at this 1-based position.</summary>
-        Default Public ReadOnly Property Item(Index As Object) As DocumentProperty
-            Get
-                Return NamedItems.Find(_items, Index, Function(p) p.Name, "document property")
-            End Get
-        End Property
-
-        ''' <summary>The number of properties.</summary>
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
 
         ''' <summary>Adds a property holding Value converted to Type. Linking to content is not stood in.</summary>
         Public Function Add(Name As String, LinkToContent As Boolean, Optional [Type] As Object = Nothing,
@@ -109,7 +95,7 @@ Namespace Microsoft.Office.Core
             If LinkToContent Then Throw New NotSupportedException("Properties linked to content are not stood in.")
             If [Type] Is Nothing Then Throw New ArgumentException("Type is required.", NameOf([Type]))
             If String.IsNullOrEmpty(Name) Then Throw New ArgumentException("Name is required.", NameOf(Name))
-            If _items.Exists(Function(p) String.Equals(p.Name, Name, StringComparison.OrdinalIgnoreCase)) Then
+            If Items.Exists(Function(p) String.Equals(p.Name, Name, StringComparison.OrdinalIgnoreCase)) Then
                 Throw New ArgumentException("A document property named """ & Name & """ already exists.", NameOf(Name))
             End If
             Dim added = Load(Name, CType([Type], MsoDocProperties), Value)
@@ -117,14 +103,10 @@ Namespace Microsoft.Office.Core
             Return added
         End Function
 
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _items.GetEnumerator()
-        End Function
-
         ''' <summary>Adds a property as read from a file, leaving the document unchanged.</summary>
         Friend Function Load(name As String, type As MsoDocProperties, value As Object) As DocumentProperty
             Dim p As New DocumentProperty(Me, name, type, value)
-            _items.Add(p)
+            Items.Add(p)
             Return p
         End Function
 
@@ -144,18 +126,46 @@ Namespace Microsoft.Office.Core
         End Function
     End Class
 
-    ''' <summary>The lookup Office's collections share: by name (case-insensitive) or 1-based position.</summary>
-    Friend Module NamedItems
-        ''' <summary>The item named Index (a String) or at that 1-based position; a missing name throws.</summary>
-        Friend Function Find(Of T)(items As List(Of T), Index As Object, name As Func(Of T, String), what As String) As T
-            If TypeOf Index Is String Then
-                Dim found = items.Find(Function(i) String.Equals(name(i), CStr(Index), StringComparison.OrdinalIgnoreCase))
-                If found Is Nothing Then Throw New ArgumentException("No " & what & " is named """ & CStr(Index) & """.", NameOf(Index))
-                Return found
-            End If
-            Return items(CInt(Index) - 1)
+    ''' <summary>What Office's collections share: their items in order, found by name (case-insensitive)
+    ''' where they have names, or by 1-based position; a missing name throws, as in Office.</summary>
+    Public MustInherit Class NamedItems(Of T)
+        Implements IEnumerable
+
+        Friend ReadOnly Items As List(Of T)
+        Private ReadOnly _name As Func(Of T, String), _what As String
+
+        ''' <param name="name">an item's name, or Nothing: the items are found by position only</param>
+        ''' <param name="items">the list the collection shows, or Nothing: a list of its own</param>
+        Friend Sub New(Optional name As Func(Of T, String) = Nothing, Optional what As String = Nothing, Optional items As List(Of T) = Nothing)
+            _name = name
+            _what = what
+            Me.Items = If(items, New List(Of T))
+        End Sub
+
+        ''' <summary>The number of items.</summary>
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        ''' <summary>The item named Index (a String) or at that 1-based position.</summary>
+        Default Public ReadOnly Property Item(Index As Object) As T
+            Get
+                If _name IsNot Nothing AndAlso TypeOf Index Is String Then
+                    Dim found = Items.Find(Function(i) String.Equals(_name(i), CStr(Index), StringComparison.OrdinalIgnoreCase))
+                    If found Is Nothing Then Throw New ArgumentException("No " & _what & " is named """ & CStr(Index) & """.", NameOf(Index))
+                    Return found
+                End If
+                Return Items(CInt(Index) - 1)
+            End Get
+        End Property
+
+        ''' <summary>The items as they are now: a loop may close one.</summary>
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Items.ToList().GetEnumerator()
         End Function
-    End Module
+    End Class
 
     ''' <summary>A file dialog; only the folder picker is stood in, by a WinForms FolderBrowserDialog.</summary>
     Public Class FileDialog
@@ -190,31 +200,11 @@ Namespace Microsoft.Office.Core
 
     ''' <summary>The paths chosen in a FileDialog, 1-based.</summary>
     Public Class FileDialogSelectedItems
-        Implements IEnumerable
-
-        Private ReadOnly _items As New List(Of String)
-
-        ''' <summary>The number of chosen paths.</summary>
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _items.Count
-            End Get
-        End Property
-
-        ''' <summary>The chosen path at this 1-based position.</summary>
-        Default Public ReadOnly Property Item(Index As Integer) As String
-            Get
-                Return _items(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _items.GetEnumerator()
-        End Function
+        Inherits NamedItems(Of String)
 
         Friend Sub SetItems(ParamArray paths As String())
-            _items.Clear()
-            _items.AddRange(paths)
+            Items.Clear()
+            Items.AddRange(paths)
         End Sub
     End Class
 

@@ -84,53 +84,35 @@ Namespace Microsoft.Office.Interop.Excel
 
     ''' <summary>The open workbooks, in the order they were opened.</summary>
     Public Class Workbooks
-        Implements IEnumerable
+        Inherits NamedItems(Of Workbook)
 
         Private ReadOnly _app As Application
-        Private ReadOnly _list As New List(Of Workbook)
 
         Friend Sub New(app As Application)
+            MyBase.New(Function(w) w.Name, "open workbook")
             _app = app
         End Sub
-
-        ''' <summary>The number of open workbooks.</summary>
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        ''' <summary>The workbook at this 1-based position, or with this name.</summary>
-        Default Public ReadOnly Property Item(Index As Object) As Workbook
-            Get
-                Return NamedItems.Find(_list, Index, Function(w) w.Name, "open workbook")
-            End Get
-        End Property
 
         ''' <summary>Opens an .xlsx file, makes it the active workbook and raises WorkbookOpen. A file
         ''' that is already open is only activated.</summary>
         Public Function Open(Filename As String) As Workbook
             Dim full = Path.GetFullPath(Filename)
-            Dim wb = _list.Find(Function(w) String.Equals(w.FullName, full, StringComparison.OrdinalIgnoreCase))
+            Dim wb = Items.Find(Function(w) String.Equals(w.FullName, full, StringComparison.OrdinalIgnoreCase))
             If wb IsNot Nothing Then
                 _app.Activate(wb)
                 Return wb
             End If
             wb = New Workbook(_app, full)
-            _list.Add(wb)
+            Items.Add(wb)
             _app.Activate(wb)
             _app.OnWorkbookOpen(wb)
             Return wb
         End Function
 
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
-
         ''' <summary>Takes a closed workbook out and activates the last one left.</summary>
         Friend Sub Remove(wb As Workbook)
-            _list.Remove(wb)
-            If _app.ActiveWorkbook Is wb Then _app.Activate(_list.LastOrDefault())
+            Items.Remove(wb)
+            If _app.ActiveWorkbook Is wb Then _app.Activate(Items.LastOrDefault())
         End Sub
     End Class
 

@@ -4,6 +4,7 @@
 ' aligned, columns as wide as their text up to a limit) over as many A4 pages as it needs, down then
 ' across, as Excel prints by default. Fonts come from SystemFontResolver: text with Chinese or Japanese
 ' characters is drawn in its CJK face.
+Imports Microsoft.Office.Core
 Imports PdfSharp
 Imports PdfSharp.Drawing
 Imports PdfSharp.Pdf

@@ -10,7 +10,6 @@ Namespace Microsoft.Office.Interop.Excel
     ''' <summary>An open workbook.</summary>
     Public Class Workbook
         Private ReadOnly _app As Application
-        Private ReadOnly _sheetList As New List(Of Worksheet)
         Private _activeSheet As Worksheet
 
         ''' <summary>Reads the .xlsx file at fullName.</summary>
@@ -20,7 +19,7 @@ Namespace Microsoft.Office.Interop.Excel
             CustomDocumentProperties = New DocumentProperties(AddressOf MarkChanged)
             BuiltinDocumentProperties = New DocumentProperties(AddressOf MarkChanged)
             Window = New Window(Name)
-            Sheets = New Sheets(_sheetList)
+            Sheets = New Sheets()
             XlsxFile.Load(Me)
             Saved = True
         End Sub
@@ -79,7 +78,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Friend Sub AddSheet(sheet As Worksheet)
-            _sheetList.Add(sheet)
+            Sheets.Items.Add(sheet)
         End Sub
 
         Friend Sub SetActiveSheet(sheet As Worksheet)
@@ -93,31 +92,11 @@ Namespace Microsoft.Office.Interop.Excel
 
     ''' <summary>A workbook's worksheets in order, by 1-based position or by name.</summary>
     Public Class Sheets
-        Implements IEnumerable
+        Inherits NamedItems(Of Worksheet)
 
-        Private ReadOnly _list As List(Of Worksheet)
-
-        Friend Sub New(list As List(Of Worksheet))
-            _list = list
+        Friend Sub New()
+            MyBase.New(Function(s) s.Name, "sheet")
         End Sub
-
-        ''' <summary>The number of worksheets.</summary>
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        ''' <summary>The worksheet at this 1-based position, or with this name.</summary>
-        Default Public ReadOnly Property Item(Index As Object) As Worksheet
-            Get
-                Return NamedItems.Find(_list, Index, Function(s) s.Name, "sheet")
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.GetEnumerator()
-        End Function
     End Class
 
 End Namespace

@@ -2,13 +2,11 @@
 ' reading a workbook from its .xlsx file and saving it back, through DocumentFormat.OpenXml. Read: the
 ' sheets in workbook.xml order with their cells (shared and inline strings, numbers, booleans, cached
 ' formula results), the active tab, the custom file properties (docProps/custom.xml) and the core Title.
-' Saved: the custom properties and the Title.
+' Saved: the custom properties and the Title (both in Package.vb, as for Word and PowerPoint).
 Imports System.Globalization
 Imports System.IO
 Imports DocumentFormat.OpenXml
-Imports DocumentFormat.OpenXml.CustomProperties
 Imports DocumentFormat.OpenXml.Packaging
-Imports DocumentFormat.OpenXml.VariantTypes
 Imports Microsoft.Office.Core
 Imports S = DocumentFormat.OpenXml.Spreadsheet
 
@@ -16,7 +14,6 @@ Namespace Microsoft.Office.Interop.Excel
 
     Friend Module XlsxFile
         Private ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
-        Private Const CustomFormatId As String = "{D5CDD505-2E9C-101B-9397-08002B2CF9AE}"
 
         ''' <summary>Fills a new workbook from its file.</summary>
         Friend Sub Load(book As Workbook)
@@ -38,30 +35,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Dim tab = If(view?.ActiveTab Is Nothing, 0, CInt(view.ActiveTab.Value))
                 book.SetActiveSheet(book.Sheets(System.Math.Min(tab, book.Sheets.Count - 1) + 1))
 
-                If doc.CustomFilePropertiesPart IsNot Nothing Then
-                    For Each p In doc.CustomFilePropertiesPart.Properties.Elements(Of CustomDocumentProperty)()
-                        Dim v = p.FirstChild
-                        If p.Name Is Nothing OrElse v Is Nothing Then Continue For
-                        Dim type As MsoDocProperties, value As Object = v.InnerText
-                        Select Case v.LocalName
-                            Case "i1", "i2", "i4", "i8", "int", "ui1", "ui2", "ui4", "ui8", "uint"
-                                type = MsoDocProperties.msoPropertyTypeNumber
-                            Case "r4", "r8", "decimal"
-                                type = MsoDocProperties.msoPropertyTypeFloat
-                                value = Double.Parse(v.InnerText, Inv)
-                            Case "bool"
-                                type = MsoDocProperties.msoPropertyTypeBoolean
-                                value = v.InnerText = "true" OrElse v.InnerText = "1"
-                            Case "filetime", "date"
-                                type = MsoDocProperties.msoPropertyTypeDate
-                                value = Date.Parse(v.InnerText, Inv)
-                            Case Else
-                                type = MsoDocProperties.msoPropertyTypeString
-                        End Select
-                        book.CustomDocumentProperties.Load(p.Name.Value, type, value)
-                    Next
-                End If
-                book.BuiltinDocumentProperties.Load("Title", MsoDocProperties.msoPropertyTypeString, doc.PackageProperties.Title)
+                Package.LoadProperties(doc, book.CustomDocumentProperties, book.BuiltinDocumentProperties)
             End Using
         End Sub
 
@@ -109,34 +83,9 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>Writes the custom properties and the Title to the file.</summary>
         Friend Sub Save(book As Workbook)
             Using doc = SpreadsheetDocument.Open(book.FullName, True)
-                If book.CustomDocumentProperties.Count > 0 OrElse doc.CustomFilePropertiesPart IsNot Nothing Then
-                    Dim part = If(doc.CustomFilePropertiesPart, doc.AddCustomFilePropertiesPart())
-                    Dim props As New Properties()
-                    props.AddNamespaceDeclaration("vt", "http://schemas.openxmlformats.org/officeDocument/2006/docPropsVTypes")
-                    Dim id = 2
-                    For Each p As DocumentProperty In book.CustomDocumentProperties
-                        Dim entry As New CustomDocumentProperty() With {.FormatId = CustomFormatId, .PropertyId = id, .Name = p.Name}
-                        entry.AppendChild(VariantOf(p))
-                        props.AppendChild(entry)
-                        id += 1
-                    Next
-                    part.Properties = props
-                End If
-
-                Dim title = CStr(book.BuiltinDocumentProperties("Title").Value)
-                If title <> If(doc.PackageProperties.Title, "") Then doc.PackageProperties.Title = title
+                Package.SaveProperties(doc, book.CustomDocumentProperties, CStr(book.BuiltinDocumentProperties("Title").Value))
             End Using
         End Sub
-
-        Private Function VariantOf(p As DocumentProperty) As OpenXmlElement
-            Select Case p.Type
-                Case MsoDocProperties.msoPropertyTypeNumber : Return New VTInt32(CInt(p.Value).ToString(Inv))
-                Case MsoDocProperties.msoPropertyTypeFloat : Return New VTDouble(CDbl(p.Value).ToString("R", Inv))
-                Case MsoDocProperties.msoPropertyTypeBoolean : Return New VTBool(If(CBool(p.Value), "true", "false"))
-                Case MsoDocProperties.msoPropertyTypeDate : Return New VTFileTime(CDate(p.Value).ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", Inv))
-                Case Else : Return New VTLPWSTR(CStr(p.Value))
-            End Select
-        End Function
     End Module
 
 End Namespace

@@ -97,33 +97,20 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     ''' <summary>The open presentations, in the order they were opened.</summary>
     Public Class Presentations
-        Implements IEnumerable
+        Inherits Microsoft.Office.Core.NamedItems(Of Presentation)
 
         Private ReadOnly _app As Application
-        Private ReadOnly _list As New List(Of Presentation)
 
         Friend Sub New(app As Application)
+            MyBase.New(Function(p) p.Name, "open presentation")
             _app = app
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        ''' <summary>The presentation at this 1-based position, or with this name.</summary>
-        Default Public ReadOnly Property Item(Index As Object) As Presentation
-            Get
-                Return Microsoft.Office.Core.NamedItems.Find(_list, Index, Function(p) p.Name, "open presentation")
-            End Get
-        End Property
 
         ''' <summary>Opens a .pptx file, makes it active and raises AfterPresentationOpen; a file that is
         ''' already open is only activated.</summary>
         Public Function Open(FileName As String) As Presentation
             Dim full = Path.GetFullPath(FileName)
-            Dim pres = _list.Find(Function(p) String.Equals(p.FullName, full, StringComparison.OrdinalIgnoreCase))
+            Dim pres = Items.Find(Function(p) String.Equals(p.FullName, full, StringComparison.OrdinalIgnoreCase))
             If pres Is Nothing Then Return Added(New Presentation(_app, full), False)
             _app.Activate(pres)
             Return pres
@@ -135,20 +122,16 @@ Namespace Microsoft.Office.Interop.PowerPoint
         End Function
 
         Private Function Added(pres As Presentation, isNew As Boolean) As Presentation
-            _list.Add(pres)
+            Items.Add(pres)
             _app.Activate(pres)
             _app.OnOpened(pres, isNew)
             Return pres
         End Function
 
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
-
         ''' <summary>Takes a closed presentation out and activates the last one left.</summary>
         Friend Sub Remove(pres As Presentation)
-            _list.Remove(pres)
-            _app.Activate(_list.LastOrDefault())
+            Items.Remove(pres)
+            _app.Activate(Items.LastOrDefault())
         End Sub
     End Class
 
@@ -223,25 +206,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     ''' <summary>The running slide shows, 1-based.</summary>
     Public Class SlideShowWindows
-        Implements IEnumerable
-
-        Friend ReadOnly List As New List(Of SlideShowWindow)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(Index As Integer) As SlideShowWindow
-            Get
-                Return List(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.ToList().GetEnumerator()
-        End Function
+        Inherits Microsoft.Office.Core.NamedItems(Of SlideShowWindow)
     End Class
 
     ''' <summary>How a presentation's show runs; Run starts it.</summary>
@@ -256,7 +221,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' SlideShowNextSlide for that slide, as PowerPoint raises them.</summary>
         Public Function Run() As SlideShowWindow
             Dim wn As New SlideShowWindow(_pres)
-            _pres.Application.SlideShowWindows.List.Add(wn)
+            _pres.Application.SlideShowWindows.Items.Add(wn)
             _pres.Application.OnShow("begin", wn)
             wn.View.Next()
             Return wn
@@ -305,7 +270,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' <summary>Ends the show and raises SlideShowEnd.</summary>
         Public Sub [Exit]()
             Dim app = _wn.Presentation.Application
-            If Not app.SlideShowWindows.List.Remove(_wn) Then Return
+            If Not app.SlideShowWindows.Items.Remove(_wn) Then Return
             _Slide = Nothing
             app.OnShow("end", _wn)
         End Sub

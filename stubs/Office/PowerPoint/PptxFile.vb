@@ -2,12 +2,10 @@
 ' reading a presentation from its .pptx file and saving it back, through DocumentFormat.OpenXml. Read: the
 ' slide size, the slides in order (id, name, hidden flag), their shapes with text (name, placeholder kind,
 ' text, place, hidden flag), the custom file properties (as text) and the core Title. Saved: the custom properties,
-' and the shapes that changed or were added (name, text, hidden flag).
+' and the shapes that changed or were added (name, text, hidden flag). The properties are read and saved in Package.vb.
 Imports System.Globalization
 Imports DocumentFormat.OpenXml
-Imports DocumentFormat.OpenXml.CustomProperties
 Imports DocumentFormat.OpenXml.Packaging
-Imports DocumentFormat.OpenXml.VariantTypes
 Imports Microsoft.Office.Core
 Imports A = DocumentFormat.OpenXml.Drawing
 Imports P = DocumentFormat.OpenXml.Presentation
@@ -16,7 +14,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     Friend Module PptxFile
         Private Const Emu As Single = 12700 ' a point
-        Private Const CustomFormatId As String = "{D5CDD505-2E9C-101B-9397-08002B2CF9AE}"
 
         Friend Sub Load(pres As Presentation)
             Using doc = PresentationDocument.Open(pres.FullName, False)
@@ -49,12 +46,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
                     Next
                     pres.Slides.Items.Add(slide)
                 Next
-                If doc.CustomFilePropertiesPart IsNot Nothing Then
-                    For Each prop In doc.CustomFilePropertiesPart.Properties.Elements(Of CustomDocumentProperty)()
-                        If prop.Name IsNot Nothing AndAlso prop.FirstChild IsNot Nothing Then pres.CustomDocumentProperties.Load(prop.Name.Value, MsoDocProperties.msoPropertyTypeString, prop.FirstChild.InnerText)
-                    Next
-                End If
-                pres.BuiltInDocumentProperties.Load("Title", MsoDocProperties.msoPropertyTypeString, doc.PackageProperties.Title)
+                Package.LoadProperties(doc, pres.CustomDocumentProperties, pres.BuiltInDocumentProperties, asText:=True)
             End Using
         End Sub
 
@@ -105,19 +97,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
                     slidePart.Slide.Save()
                 Next
 
-                If pres.CustomDocumentProperties.Count > 0 OrElse doc.CustomFilePropertiesPart IsNot Nothing Then
-                    Dim custom = If(doc.CustomFilePropertiesPart, doc.AddCustomFilePropertiesPart())
-                    Dim props As New Properties()
-                    props.AddNamespaceDeclaration("vt", "http://schemas.openxmlformats.org/officeDocument/2006/docPropsVTypes")
-                    Dim id = 2
-                    For Each prop As DocumentProperty In pres.CustomDocumentProperties
-                        Dim entry As New CustomDocumentProperty() With {.FormatId = CustomFormatId, .PropertyId = id, .Name = prop.Name}
-                        entry.AppendChild(New VTLPWSTR(CStr(prop.Value)))
-                        props.AppendChild(entry)
-                        id += 1
-                    Next
-                    custom.Properties = props
-                End If
+                Package.SaveProperties(doc, pres.CustomDocumentProperties, Nothing, asText:=True)
             End Using
         End Sub
 

@@ -111,36 +111,20 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     ''' <summary>A presentation's slides in order, 1-based.</summary>
     Public Class Slides
-        Implements IEnumerable
+        Inherits NamedItems(Of Slide)
 
         Private ReadOnly _pres As Presentation
-        Friend ReadOnly Items As New List(Of Slide)
 
         Friend Sub New(pres As Presentation)
+            MyBase.New(Function(s) s.Name, "slide")
             _pres = pres
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(Index As Object) As Slide
-            Get
-                Return NamedItems.Find(Items, Index, Function(s) s.Name, "slide")
-            End Get
-        End Property
 
         ''' <summary>The slide with this id; as PowerPoint, a missing id throws.</summary>
         Public Function FindBySlideID(SlideID As Integer) As Slide
             Dim found = Items.Find(Function(s) s.SlideID = SlideID)
             If found Is Nothing Then Throw New ArgumentException("No slide has the id " & SlideID & ".", NameOf(SlideID))
             Return found
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.GetEnumerator()
         End Function
     End Class
 
@@ -201,27 +185,14 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
     ''' <summary>A slide's shapes in their order, by 1-based position or by name.</summary>
     Public Class Shapes
-        Implements IEnumerable
+        Inherits NamedItems(Of Shape)
 
         Private ReadOnly _slide As Slide
-        Friend ReadOnly Items As New List(Of Shape)
 
         Friend Sub New(slide As Slide)
+            MyBase.New(Function(s) s.Name, "shape")
             _slide = slide
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        ''' <summary>The shape with this name or at this position; a missing name throws, as in PowerPoint.</summary>
-        Default Public ReadOnly Property Item(Index As Object) As Shape
-            Get
-                Return NamedItems.Find(Items, Index, Function(s) s.Name, "shape")
-            End Get
-        End Property
 
         ''' <summary>Adds an empty text box at that place (in points), named "TextBox n" until renamed.</summary>
         Public Function AddTextbox(Orientation As MsoTextOrientation, Left As Single, Top As Single, Width As Single, Height As Single) As Shape
@@ -229,10 +200,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Items.Add(shape)
             _slide.Presentation.MarkChanged()
             Return shape
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Items.ToList().GetEnumerator()
         End Function
     End Class
 

@@ -8,7 +8,6 @@ Imports System.IO
 Imports Microsoft.Office.Core
 Imports PdfSharp.Drawing
 Imports PdfSharp.Pdf
-Imports Excel = Microsoft.Office.Interop.Excel
 
 Namespace Microsoft.Office.Interop.PowerPoint
 
@@ -41,7 +40,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         End Function
 
         Friend Sub Write(pres As Presentation, slides As List(Of Slide), file As String, output As PpPrintOutputType, frame As Boolean, order As PpPrintHandoutOrder)
-            Excel.SystemFontResolver.Register()
+            SystemFontResolver.Register()
             Dim setup = pres.PageSetup
             Using doc As New PdfDocument()
                 Dim title = CStr(pres.BuiltInDocumentProperties("Title").Value)
@@ -101,9 +100,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
 
         ''' <summary>Each slide's number and texts, line by line over as many A4 pages as they need.</summary>
         Private Sub WriteOutline(doc As PdfDocument, slides As List(Of Slide))
-            Dim options As New XPdfFontOptions(PdfFontEncoding.Unicode)
-            Dim font As New XFont(Excel.SystemFontResolver.FamilyName, 11, XFontStyleEx.Regular, options)
-            Dim cjk As New XFont(Excel.SystemFontResolver.CjkFamilyName, 11, XFontStyleEx.Regular, options)
             Dim lines As New List(Of String)
             For Each slide In slides
                 lines.Add(slide.SlideNumber & ".")
@@ -120,7 +116,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
                     gfx = XGraphics.FromPdfPage(page)
                     y = 48
                 End If
-                gfx.DrawString(line, If(line.Any(Function(ch) AscW(ch) >= &H2E80), cjk, font), XBrushes.Black, 48, y)
+                gfx.DrawString(line, SystemFontResolver.FontFor(line, 11), XBrushes.Black, 48, y)
                 y += 16
             Next
             If gfx IsNot Nothing Then gfx.Dispose()

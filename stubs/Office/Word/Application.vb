@@ -146,35 +146,21 @@ Namespace Microsoft.Office.Interop.Word
 
     ''' <summary>The open documents, in the order they were opened.</summary>
     Public Class Documents
-        Implements IEnumerable
+        Inherits NamedItems(Of Document)
 
         Private ReadOnly _app As Application
-        Private ReadOnly _list As New List(Of Document)
         Private _made As Integer
 
         Friend Sub New(app As Application)
+            MyBase.New(Function(d) d.Name, "open document")
             _app = app
         End Sub
-
-        ''' <summary>The number of open documents.</summary>
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        ''' <summary>The document at this 1-based position, or with this name.</summary>
-        Default Public ReadOnly Property Item(Index As Object) As Document
-            Get
-                Return NamedItems.Find(_list, Index, Function(d) d.Name, "open document")
-            End Get
-        End Property
 
         ''' <summary>Makes a new empty document ("Document1", ...), makes it active and raises NewDocument.</summary>
         Public Function Add() As Document
             _made += 1
             Dim doc As New Document(_app, "Document" & _made, Nothing)
-            _list.Add(doc)
+            Items.Add(doc)
             _app.OnNewDocument(doc)
             Return doc
         End Function
@@ -183,25 +169,21 @@ Namespace Microsoft.Office.Interop.Word
         ''' already open is only activated.</summary>
         Public Function Open(FileName As String) As Document
             Dim full = Path.GetFullPath(FileName)
-            Dim doc = _list.Find(Function(d) String.Equals(d.FullName, full, StringComparison.OrdinalIgnoreCase))
+            Dim doc = Items.Find(Function(d) String.Equals(d.FullName, full, StringComparison.OrdinalIgnoreCase))
             If doc IsNot Nothing Then
                 _app.Activate(doc)
                 Return doc
             End If
             doc = New Document(_app, Path.GetFileName(full), full)
-            _list.Add(doc)
+            Items.Add(doc)
             _app.OnDocumentOpen(doc)
             Return doc
         End Function
 
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.ToList().GetEnumerator()
-        End Function
-
         ''' <summary>Takes a closed document out and activates the last one left.</summary>
         Friend Sub Remove(doc As Document)
-            _list.Remove(doc)
-            _app.Activate(_list.LastOrDefault())
+            Items.Remove(doc)
+            _app.Activate(Items.LastOrDefault())
         End Sub
     End Class
 

@@ -122,29 +122,11 @@ Namespace Microsoft.Office.Interop.Word
 
     ''' <summary>A document's paragraphs, 1-based.</summary>
     Public Class Paragraphs
-        Implements IEnumerable
-
-        Private ReadOnly _list As List(Of Paragraph)
+        Inherits NamedItems(Of Paragraph)
 
         Friend Sub New(list As List(Of Paragraph))
-            _list = list
+            MyBase.New(items:=list)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(Index As Integer) As Paragraph
-            Get
-                Return _list(Index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _list.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>One paragraph: its text, style, list number and the tables it stands in.</summary>
@@ -248,23 +230,11 @@ Namespace Microsoft.Office.Interop.Word
 
     ''' <summary>The tables a range stands in, 1-based, the outermost first.</summary>
     Public Class Tables
-        Private ReadOnly _list As List(Of Table)
+        Inherits NamedItems(Of Table)
 
         Friend Sub New(list As List(Of Table))
-            _list = list
+            MyBase.New(items:=list)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(Index As Integer) As Table
-            Get
-                Return _list(Index - 1)
-            End Get
-        End Property
     End Class
 
     ''' <summary>A table: its rows of cells, each cell a list of paragraphs.</summary>

@@ -4,11 +4,11 @@
 ' and text, wrapped to the width of an A4 page with Word's default margins; headings (outline levels
 ' 1-3) are larger and bold, table paragraphs indented; a page break, or a paragraph set to start a
 ' page, starts a new page.
-' Fonts come from the Excel stand-in's SystemFontResolver: text with CJK characters uses its CJK face.
+' Fonts come from SystemFontResolver (Core): text with CJK characters uses its CJK face.
 Imports PdfSharp
 Imports PdfSharp.Drawing
 Imports PdfSharp.Pdf
-Imports Microsoft.Office.Interop.Excel
+Imports Microsoft.Office.Core
 
 Namespace Microsoft.Office.Interop.Word
 
@@ -18,8 +18,6 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>Lays the paragraphs out on pages, drawing them into pdf unless it is Nothing.</summary>
         ''' <returns>The page (1-based) each paragraph ends on.</returns>
         Friend Function Layout(doc As Document, pdf As PdfDocument) As Integer()
-            SystemFontResolver.Register()
-            Dim options As New XPdfFontOptions(PdfFontEncoding.Unicode)
             Dim measure = XGraphics.CreateMeasureContext(New XSize(PageWidth, PageHeight), XGraphicsUnit.Point, XPageDirection.Downwards)
             Dim pages(doc.ParagraphList.Count - 1) As Integer
             Dim page = 1, y = Margin
@@ -42,9 +40,7 @@ Namespace Microsoft.Office.Interop.Word
                 Dim size = If(para.OutlineLevel = 1, 16.0, If(para.OutlineLevel = 2, 14.0, If(para.OutlineLevel = 3, 12.0, 10.5)))
                 Dim text = para.Text.Replace(ChrW(11), " ").Replace(vbTab, "    ")
                 If para.ListFormat.ListString <> "" Then text = para.ListFormat.ListString & " " & text
-                Dim cjk = text.Any(Function(ch) AscW(ch) >= &H2E80)
-                Dim font As New XFont(If(cjk, SystemFontResolver.CjkFamilyName, SystemFontResolver.FamilyName), size,
-                                      If(para.OutlineLevel >= 1 AndAlso para.OutlineLevel <= 3, XFontStyleEx.Bold, XFontStyleEx.Regular), options)
+                Dim font = SystemFontResolver.FontFor(text, size, If(para.OutlineLevel >= 1 AndAlso para.OutlineLevel <= 3, XFontStyleEx.Bold, XFontStyleEx.Regular))
                 Dim indent = If(para.TableList.Count > 0, 18.0 * para.TableList.Count, 0.0)
                 Dim lineHeight = font.GetHeight() * 1.15
                 Dim segments = text.Split(ChrW(12))

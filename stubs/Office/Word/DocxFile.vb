@@ -2,13 +2,11 @@
 ' its .docx file and saving it back, through DocumentFormat.OpenXml. Read: the body's paragraphs in
 ' order (those in table cells too, not those in text boxes) with their text, style name, outline
 ' level, list number (numbering.xml, counted per list), page breaks and pictures; the custom file
-' properties (docProps/custom.xml) and the core Title. Saved: the custom properties and the Title.
+' properties (docProps/custom.xml) and the core Title. Saved: the custom properties and the Title (both in Package.vb).
 Imports System.Globalization
 Imports System.IO
 Imports DocumentFormat.OpenXml
-Imports DocumentFormat.OpenXml.CustomProperties
 Imports DocumentFormat.OpenXml.Packaging
-Imports DocumentFormat.OpenXml.VariantTypes
 Imports Microsoft.Office.Core
 Imports W = DocumentFormat.OpenXml.Wordprocessing
 
@@ -16,7 +14,6 @@ Namespace Microsoft.Office.Interop.Word
 
     Friend Module DocxFile
         Private ReadOnly Inv As CultureInfo = CultureInfo.InvariantCulture
-        Private Const CustomFormatId As String = "{D5CDD505-2E9C-101B-9397-08002B2CF9AE}"
 
         ''' <summary>A paragraph style: its name, the style it is based on, its list and outline level.</summary>
         Private Class StyleInfo
@@ -77,25 +74,7 @@ Namespace Microsoft.Office.Interop.Word
                     doc.ParagraphList.Add(para)
                 Next
 
-                If file.CustomFilePropertiesPart IsNot Nothing Then
-                    For Each cp In file.CustomFilePropertiesPart.Properties.Elements(Of CustomDocumentProperty)()
-                        Dim v = cp.FirstChild
-                        If cp.Name Is Nothing OrElse v Is Nothing Then Continue For
-                        Dim type = MsoDocProperties.msoPropertyTypeString
-                        Select Case v.LocalName
-                            Case "i1", "i2", "i4", "i8", "int", "ui1", "ui2", "ui4", "ui8", "uint" : type = MsoDocProperties.msoPropertyTypeNumber
-                            Case "r4", "r8", "decimal" : type = MsoDocProperties.msoPropertyTypeFloat
-                            Case "bool" : type = MsoDocProperties.msoPropertyTypeBoolean
-                            Case "filetime", "date" : type = MsoDocProperties.msoPropertyTypeDate
-                        End Select
-                        Dim value As Object = v.InnerText
-                        If type = MsoDocProperties.msoPropertyTypeFloat Then value = Double.Parse(v.InnerText, Inv)
-                        If type = MsoDocProperties.msoPropertyTypeBoolean Then value = v.InnerText = "true" OrElse v.InnerText = "1"
-                        If type = MsoDocProperties.msoPropertyTypeDate Then value = Date.Parse(v.InnerText, Inv)
-                        doc.CustomDocumentProperties.Load(cp.Name.Value, type, value)
-                    Next
-                End If
-                doc.BuiltInDocumentProperties.Load("Title", MsoDocProperties.msoPropertyTypeString, file.PackageProperties.Title)
+                Package.LoadProperties(file, doc.CustomDocumentProperties, doc.BuiltInDocumentProperties)
             End Using
         End Sub
 
@@ -216,27 +195,7 @@ Namespace Microsoft.Office.Interop.Word
         ''' <summary>Writes the custom properties and the Title to the file.</summary>
         Friend Sub Save(doc As Document)
             Using file = WordprocessingDocument.Open(doc.FullName, True)
-                If doc.CustomDocumentProperties.Count > 0 OrElse file.CustomFilePropertiesPart IsNot Nothing Then
-                    Dim part = If(file.CustomFilePropertiesPart, file.AddCustomFilePropertiesPart())
-                    Dim props As New Properties()
-                    props.AddNamespaceDeclaration("vt", "http://schemas.openxmlformats.org/officeDocument/2006/docPropsVTypes")
-                    Dim id = 2
-                    For Each p As DocumentProperty In doc.CustomDocumentProperties
-                        Dim entry As New CustomDocumentProperty() With {.FormatId = CustomFormatId, .PropertyId = id, .Name = p.Name}
-                        Select Case p.Type
-                            Case MsoDocProperties.msoPropertyTypeNumber : entry.AppendChild(New VTInt32(CInt(p.Value).ToString(Inv)))
-                            Case MsoDocProperties.msoPropertyTypeFloat : entry.AppendChild(New VTDouble(CDbl(p.Value).ToString("R", Inv)))
-                            Case MsoDocProperties.msoPropertyTypeBoolean : entry.AppendChild(New VTBool(If(CBool(p.Value), "true", "false")))
-                            Case MsoDocProperties.msoPropertyTypeDate : entry.AppendChild(New VTFileTime(CDate(p.Value).ToUniversalTime().ToString("yyyy-MM-ddTHH:mm:ssZ", Inv)))
-                            Case Else : entry.AppendChild(New VTLPWSTR(CStr(p.Value)))
-                        End Select
-                        props.AppendChild(entry)
-                        id += 1
-                    Next
-                    part.Properties = props
-                End If
-                Dim title = CStr(doc.BuiltInDocumentProperties("Title").Value)
-                If title <> If(file.PackageProperties.Title, "") Then file.PackageProperties.Title = title
+                Package.SaveProperties(file, doc.CustomDocumentProperties, CStr(doc.BuiltInDocumentProperties("Title").Value))
             End Using
         End Sub
     End Module

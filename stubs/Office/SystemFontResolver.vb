@@ -1,14 +1,16 @@
-' Plain stand-in of the Excel object model (Microsoft.Office.Interop.Excel / Microsoft.Office.Core):
-' the fonts for the PDFs it writes. PDFsharp 6 finds no fonts by itself on Mono/Linux, so this resolver
+' Plain stand-in of the Office object model (Microsoft.Office.Core): the fonts for the PDFs that the
+' Excel, Word and PowerPoint stand-ins write. PDFsharp 6 finds no fonts by itself on Mono/Linux, so this resolver
 ' gives TrueType faces of this machine: for FamilyName, the file fontconfig matches to DejaVu Sans
 ' (Debian package fonts-dejavu-core), else Arial from the Windows fonts folder, else the first .ttf
 ' under /usr/share/fonts; for CjkFamilyName, the TrueType font fontconfig matches to Japanese (e.g.
 ' fonts-droid-fallback), else the same face. Bold and italic are simulated. It is registered only if
 ' no resolver is set yet.
 Imports System.IO
+Imports PdfSharp.Drawing
 Imports PdfSharp.Fonts
+Imports PdfSharp.Pdf
 
-Namespace Microsoft.Office.Interop.Excel
+Namespace Microsoft.Office.Core
 
     Friend Class SystemFontResolver
         Implements IFontResolver
@@ -26,6 +28,13 @@ Namespace Microsoft.Office.Interop.Excel
                 If GlobalFontSettings.FontResolver Is Nothing Then GlobalFontSettings.FontResolver = New SystemFontResolver()
             End SyncLock
         End Sub
+
+        ''' <summary>The font for a text, this resolver registered: the CJK face when the text has Chinese or
+        ''' Japanese characters, else the Latin one.</summary>
+        Friend Shared Function FontFor(text As String, size As Double, Optional style As XFontStyleEx = XFontStyleEx.Regular) As XFont
+            Register()
+            Return New XFont(If(text.Any(Function(ch) AscW(ch) >= &H2E80), CjkFamilyName, FamilyName), size, style, New XPdfFontOptions(PdfFontEncoding.Unicode))
+        End Function
 
         Public Function ResolveTypeface(familyName As String, bold As Boolean, italic As Boolean) As FontResolverInfo Implements IFontResolver.ResolveTypeface
             Return New FontResolverInfo(If(familyName = CjkFamilyName, "cjk", "sans"), bold, italic)
