@@ -20,14 +20,19 @@ Public MustInherit Class AddInHost
         Return If(serviceType Is service.GetType(), service, Nothing)
     End Function
 
+    Private Shared ReadOnly resolvedFolders As New HashSet(Of String)
+
     ''' <summary>The add-in's class marked StartupObject: its ThisAddIn.</summary>
     Protected Shared Function AddInType(addInAssembly As Assembly) As Type
+        ResolveFrom(addInAssembly)
         Return addInAssembly.GetTypes().First(Function(t) t.IsSubclassOf(GetType(AddInBase)))
     End Function
 
-    ''' <summary>As Office gives an add-in its own folder to load from, the add-in's references resolve there.</summary>
-    Protected Shared Sub ResolveFrom(addInAssembly As Assembly)
+    ''' <summary>As Office gives an add-in its own folder to load from, the add-in's references resolve
+    ''' there (one handler a folder, however often add-ins start from it).</summary>
+    Private Shared Sub ResolveFrom(addInAssembly As Assembly)
         Dim folder As String = IO.Path.GetDirectoryName(addInAssembly.Location)
+        If Not resolvedFolders.Add(folder) Then Return
         AddHandler AppDomain.CurrentDomain.AssemblyResolve,
             Function(sender, e)
                 Dim file As String = IO.Path.Combine(folder, New AssemblyName(e.Name).Name & ".dll")
@@ -39,7 +44,6 @@ Public MustInherit Class AddInHost
     ''' it in the window made; the ribbons' Load is raised before Startup, or after it with loadLast.</summary>
     Protected Sub Begin(addInAssembly As Assembly, factory As Object, application As Object, window As Func(Of RibbonWindow), Optional loadLast As Boolean = False)
         service = application
-        ResolveFrom(addInAssembly)
         AddIn = CType(Activator.CreateInstance(AddInType(addInAssembly), factory, CType(Me, IServiceProvider)), AddInBase)
         AddIn.HostInitialize()
         Ribbons = AddIn.HostCreateRibbons()

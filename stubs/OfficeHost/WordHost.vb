@@ -23,10 +23,8 @@ Public Class WordHost
         Application = New Word.Application(version)
     End Sub
 
-    ''' <summary>Whether the add-in's ThisAddIn (the class its host builds) is made with Word's factory.
-    ''' Its references resolve from its own folder, as Office loads an add-in from there.</summary>
+    ''' <summary>Whether the add-in's ThisAddIn (the class its host builds) is made with Word's factory.</summary>
     Public Shared Function AsksForWord(addInAssembly As Assembly) As Boolean
-        ResolveFrom(addInAssembly)
         Return AddInType(addInAssembly).GetConstructors().Any(Function(c) c.GetParameters().Any(Function(p) p.ParameterType Is GetType(Microsoft.Office.Tools.Word.ApplicationFactory)))
     End Function
 
