@@ -128,12 +128,32 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 6: the PDF of the sheets is made, with a bookmark for each sheet not left out, registered
-    ' to the meeting chosen in the calendar, and shown.
+    ' The options saved with no address, after the server was found by UPnP, leave the next connect
+    ' to search again: it lists the rooms.
+    <Fact>
+    Public Sub SavingTheOptionsWithNoAddressSearchesAgainAtTheNextConnect()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123", "")
+            Dim rooms As String() = Nothing
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.Click("Button_SyncSlideShow")
+                                        r.Click("Button_SyncSlideShow")
+                                        r.Click("Button_Setting")
+                                        UiRunner.Find(Of Button)(ThisAddIn.myControlO, "Button_Ok").PerformClick()
+                                        r.Click("Button_SyncSlideShow")
+                                        rooms = UiRunner.Find(Of ComboBox)(r.Host.Window, "DropDown_Room").Items.Cast(Of Object).Select(Function(i) i.ToString()).ToArray()
+                                    End Sub)
+            Assert.Equal({"Room A", "Room B", "Hall"}, rooms)
+        End Using
+    End Sub
+
+    ' Job 6: the server found by UPnP, the PDF of the sheets is made, with a bookmark for each sheet
+    ' not left out, registered to the meeting chosen in the calendar, and shown.
     <Fact>
     Public Sub UploadPdfRegistersTheSheetsToAMeeting()
         Using server As New ServerRun
-            server.Settings("admin", "admin123")
+            server.Settings("admin", "admin123", "")
             Dim meeting As String = Nothing, written As String = Nothing, pages As Integer, bookmarks As String() = Nothing
             Dim run As New ExcelRun("15.0",
                                     Sub(r)

@@ -23,7 +23,8 @@ Partial Public Class FormPDFDialog
         ' If the key is missing, these fields keep whatever values they held before.
         If IsNothing(regkey) = False Then
             target_path = regkey.GetValue("Target", "")
-            server_Url = regkey.GetValue("Server", "")
+            ' The upload goes to the server the dialog loaded from (found by UPnP or set in the options).
+            server_Url = ThisAddIn.oServer
             server_user = regkey.GetValue("User", "ies")
             server_pass = regkey.GetValue("Pass", "")
             ' An empty stored password is sent as an empty string without being decrypted.

@@ -126,6 +126,8 @@ Public Class UserControlOption
         End If
         regkey.SetValue("Server", TextBox_URL.Text)
         ThisAddIn.oServer = TextBox_URL.Text
+        ' The next use takes this address, or searches again when it is empty.
+        ThisAddIn.autoconfig = False
         regkey.SetValue("User", TextBox_UserID.Text)
         ThisAddIn.oUser = TextBox_UserID.Text
         regkey.SetValue("Pass", Common.EncryptString(TextBox_Pass.Text, "23iStudy45"))
