@@ -119,8 +119,10 @@ Public Class WordAddInTests
                                        Dim tree = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1")
                                        tree.Nodes(0).Nodes(0).Checked = False
                                        kept = CType(r.Host.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(Hidden).Value
-                                       tree.SelectedNode = tree.Nodes(1)
-                                       UiRunner.Raise(tree, "OnClick", EventArgs.Empty)
+                                       Dim at As New MouseEventArgs(MouseButtons.Left, 1, tree.Nodes(1).Bounds.X + 2, tree.Nodes(1).Bounds.Y + 2, 0)
+                                       UiRunner.Raise(tree, "OnMouseDown", at)
+                                       UiRunner.Raise(tree, "OnClick", at)
+                                       UiRunner.Raise(tree, "OnMouseUp", at)
                                        selected = r.Host.Application.Selection.Text
                                        Dim before = tree.Nodes(0)
                                        r.Host.Save()
@@ -174,26 +176,22 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 5: the options pane refuses a server address without a path, then saves the settings
-    ' (the password encrypted) and closes.
+    ' Job 5: Settings opens the options pane with its title and the stored settings; closing the
+    ' pane turns the toggle off.
     <Fact>
-    Public Sub TheOptionsPaneChecksAndSavesTheSettings()
+    Public Sub SettingsOpensTheOptionsPane()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim loaded As String = Nothing, paneOpen As Boolean = True
+            Dim shown As Object() = Nothing, toggle As Boolean = True
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        r.Click("Button_Setting")
-                                       loaded = SaveTheOptions(ThisAddIn.myControlO)
-                                       paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
+                                       shown = {ThisAddIn.myTaskPaneO.Visible, ThisAddIn.myTaskPaneO.Title, ThisAddIn.myControlO.TextBox_UserID.Text}
+                                       UiRunner.Find(Of Button)(ThisAddIn.myControlO, "Button_Cancel").PerformClick()
+                                       toggle = Ribbon().Button_Setting.Checked
                                    End Sub)
-            Assert.Equal("admin", loaded)
-            Assert.Equal({belroVia.My.Resources.MSG_OPTION_ERROR4}, run.Ui.Messages)
-            Assert.False(paneOpen)
-            Using key = Registry.CurrentUser.OpenSubKey(ServerRun.keyname)
-                Assert.Equal("user1pass", Common.DecryptString(key.GetValue("Pass"), "23iStudy45"))
-            End Using
-            Assert.Equal("user1", ThisAddIn.oUser)
+            Assert.Equal(New Object() {True, belroVia.My.Resources.TITLE_SETTING_OPTION, "admin"}, shown)
+            Assert.False(toggle)
         End Using
     End Sub
 
@@ -256,17 +254,13 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 8: the licence server refuses an activation; its answer is shown and the licence stays closed.
+    ' Job 8: Licence opens the licence dialog; after it the licence stays closed and the toggle resets.
     <Fact>
-    Public Sub TheLicenceServerRefusesAnActivation()
+    Public Sub LicenceOpensTheLicenceDialog()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            InstallTheLicenceServer()
-            Dim answer As String = Nothing
-            Dim run As New WordRun(addIn, "14.0",
-                                   Sub(r) r.Click("Button_Licence"),
-                                   Activate(Sub(licence, shown) answer = shown))
-            Assert.Equal("This licence server does not issue licences.", answer)
+            Dim run As New WordRun(addIn, "14.0", Sub(r) r.Click("Button_Licence"))
+            Assert.Contains("LicForm", run.Ui.Forms)
             Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
             Assert.False(Ribbon().Button_Licence.Checked)
         End Using

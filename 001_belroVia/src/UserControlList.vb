@@ -388,7 +388,7 @@ Public Class UserControlList
         Call Windows.Forms.Help.ShowHelp(Me, HelpProvider1.HelpNamespace, Windows.Forms.HelpNavigator.TopicId, "1021")
     End Sub
 
-    Private Sub AdvTree1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TreeView1.Click
+    Private Sub AdvTree1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TreeView1.AfterSelect
         Dim j As Integer
         ' Tag holds the shared heading index set during the scan.
         j = TreeView1.SelectedNode.Tag
