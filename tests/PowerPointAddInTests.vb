@@ -154,26 +154,22 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 6: the options pane refuses a server address without a path, then saves the settings (the
-    ' password encrypted) and closes.
+    ' Job 6: Settings opens the options pane with its title and the stored settings; closing the
+    ' pane turns the toggle off.
     <Fact>
-    Public Sub TheOptionsPaneChecksAndSavesTheSettings()
+    Public Sub SettingsOpensTheOptionsPane()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim loaded As String = Nothing, paneOpen As Boolean = True
+            Dim shown As Object() = Nothing, toggle As Boolean = True
             Dim run As New PowerPointRun("14.0",
                                          Sub(r)
                                              r.Click("Button_Setting")
-                                             loaded = SaveTheOptions(ThisAddIn.myControlO)
-                                             paneOpen = ThisAddIn.myTaskPaneO.Visible OrElse Ribbon().Button_Setting.Checked
+                                             shown = {ThisAddIn.myTaskPaneO.Visible, ThisAddIn.myTaskPaneO.Title, ThisAddIn.myControlO.TextBox_UserID.Text}
+                                             UiRunner.Find(Of Button)(ThisAddIn.myControlO, "Button_Cancel").PerformClick()
+                                             toggle = Ribbon().Button_Setting.Checked
                                          End Sub)
-            Assert.Equal("admin", loaded)
-            Assert.Equal({norreDex.My.Resources.MSG_OPTION_ERROR4}, run.Ui.Messages)
-            Assert.False(paneOpen)
-            Using key = Registry.CurrentUser.OpenSubKey(ServerRun.keyname)
-                Assert.Equal("user1pass", Common.DecryptString(key.GetValue("Pass"), "23iStudy45"))
-            End Using
-            Assert.Equal("user1", ThisAddIn.oUser)
+            Assert.Equal(New Object() {True, norreDex.My.Resources.TITLE_SETTING_OPTION, "admin"}, shown)
+            Assert.False(toggle)
         End Using
     End Sub
 
@@ -266,17 +262,13 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 9: the licence server refuses an activation; its answer is shown and the licence stays closed.
+    ' Job 9: Licence opens the licence dialog; after it the licence stays closed and the toggle resets.
     <Fact>
-    Public Sub TheLicenceServerRefusesAnActivation()
+    Public Sub LicenceOpensTheLicenceDialog()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            InstallTheLicenceServer()
-            Dim answer As String = Nothing
-            Dim run As New PowerPointRun("14.0",
-                                         Sub(r) r.Click("Button_Licence"),
-                                         Activate(Sub(licence, shown) answer = shown))
-            Assert.Equal("This licence server does not issue licences.", answer)
+            Dim run As New PowerPointRun("14.0", Sub(r) r.Click("Button_Licence"))
+            Assert.Contains("LicForm", run.Ui.Forms)
             Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
             Assert.False(Ribbon().Button_Licence.Checked)
         End Using

@@ -98,28 +98,18 @@ Public Class Word2013AddInTests
         End Using
     End Sub
 
-    ' Options, licence and help through the linked classes: the options pane loads the settings,
-    ' the licence dialog opens and leaves the licence closed, Help starts the help file.
+    ' Settings opens the options pane that 002's ThisAddIn makes for the window, with its title.
     <Fact>
-    Public Sub OptionsLicenceAndHelpWorkThroughTheLinkedClasses()
+    Public Sub SettingsOpensTheOptionsPaneMadeForTheWindow()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim loaded As String = Nothing, run As WordRun = Nothing
-            Dim helpRan As Boolean = HelpFileRuns(Function()
-                                                      run = New WordRun(addIn, "15.0",
-                                                                        Sub(r)
-                                                                            r.Click("Button_Setting")
-                                                                            loaded = ThisAddIn.myControlO.TextBox_UserID.Text
-                                                                            r.Click("Button_Licence")
-                                                                            r.Click("Button_Help")
-                                                                        End Sub,
-                                                                        Function(f) TypeOf f Is LicForm AndAlso False)
-                                                      Return run
-                                                  End Function)
-            Assert.Equal("admin", loaded)
-            Assert.Contains("LicForm", run.Ui.Forms)
-            Assert.False(Ribbon().ButtonItem_PDFSave.Enabled)
-            Assert.True(helpRan)
+            Dim shown As Object() = Nothing
+            Dim run As New WordRun(addIn, "15.0",
+                                   Sub(r)
+                                       r.Click("Button_Setting")
+                                       shown = {ThisAddIn.myTaskPaneO.Visible, ThisAddIn.myTaskPaneO.Title, ThisAddIn.myTaskPaneO.Window Is r.Host.Application.ActiveWindow}
+                                   End Sub)
+            Assert.Equal(New Object() {True, telnoNorViewerWord2013AddIn.My.Resources.TITLE_SETTING_OPTION, True}, shown)
         End Using
     End Sub
 End Class

@@ -86,7 +86,7 @@ Public Class FormUsers
 
                     user = sequence(i).Split(",")
 
-                    ' A line with no comma, such as the empty text after a final LF, is skipped.
+                    ' Only a line with all seven fields (its id is the seventh) is listed; the empty text after a final LF is skipped.
                     If user.Count >= 7 Then
 
                         ListBox_Member.Items.Add(user(0))
