@@ -106,12 +106,13 @@ Public Class WordAddInTests
     End Sub
 
     ' Job 4: the heading list shows the three heading levels with their numbers; an unticked heading
-    ' is kept in the document; a click selects its paragraph; saving builds the list again.
+    ' is kept in the document; a click selects its paragraph, the node already selected too; saving
+    ' builds the list again and leaves the selection where it was.
     <Fact>
     Public Sub TheHeadingListKeepsAnUntickedHeadingAndSelectsAClickedOne()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim shown As String() = Nothing, kept As String = Nothing, selected As String = Nothing, rebuilt As Boolean
+            Dim shown As String() = Nothing, kept As String = Nothing, selected As String() = Nothing, rebuilt As Boolean
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        r.ClickBehindLicence(Ribbon().Button_HeaddingList)
@@ -119,18 +120,26 @@ Public Class WordAddInTests
                                        Dim tree = UiRunner.Find(Of TreeView)(ThisAddIn.myControlL, "TreeView1")
                                        tree.Nodes(0).Nodes(0).Checked = False
                                        kept = CType(r.Host.Application.ActiveDocument.CustomDocumentProperties, DocumentProperties)(Hidden).Value
-                                       Dim at As New MouseEventArgs(MouseButtons.Left, 1, tree.Nodes(1).Bounds.X + 2, tree.Nodes(1).Bounds.Y + 2, 0)
-                                       UiRunner.Raise(tree, "OnMouseDown", at)
-                                       UiRunner.Raise(tree, "OnClick", at)
-                                       UiRunner.Raise(tree, "OnMouseUp", at)
-                                       selected = r.Host.Application.Selection.Text
+                                       Dim click As Action(Of TreeNode) =
+                                           Sub(node)
+                                               Dim at As New MouseEventArgs(MouseButtons.Left, 1, node.Bounds.X + 2, node.Bounds.Y + 2, 0)
+                                               UiRunner.Raise(tree, "OnMouseDown", at)
+                                               UiRunner.Raise(tree, "OnClick", at)
+                                               UiRunner.Raise(tree, "OnMouseUp", at)
+                                           End Sub
+                                       click(tree.Nodes(1))
+                                       Dim clicked = r.Host.Application.Selection.Text
                                        Dim before = tree.Nodes(0)
                                        r.Host.Save()
                                        rebuilt = tree.Nodes(0) IsNot before AndAlso Not tree.Nodes(0).Nodes(0).Checked
+                                       Dim saved = r.Host.Application.Selection.Text
+                                       r.Host.Application.ActiveDocument.Paragraphs(1).Range.Select()
+                                       click(tree.SelectedNode)
+                                       selected = {clicked, saved, r.Host.Application.Selection.Text}
                                    End Sub)
             Assert.Equal({"1. Introduction", "-1.1 Scope", "--1.1.1 Sites", "2. Results", "-2.1 Figures"}, shown)
             Assert.Equal("1.1 Scope", kept)
-            Assert.Equal("Results" & vbCr, selected)
+            Assert.Equal({"Results" & vbCr, "Results" & vbCr, "Introduction" & vbCr}, selected)
             Assert.True(rebuilt)
         End Using
     End Sub

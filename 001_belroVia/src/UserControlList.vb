@@ -388,10 +388,10 @@ Public Class UserControlList
         Call Windows.Forms.Help.ShowHelp(Me, HelpProvider1.HelpNamespace, Windows.Forms.HelpNavigator.TopicId, "1021")
     End Sub
 
-    Private Sub AdvTree1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TreeView1.AfterSelect
+    Private Sub AdvTree1_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
         Dim j As Integer
         ' Tag holds the shared heading index set during the scan.
-        j = TreeView1.SelectedNode.Tag
+        j = e.Node.Tag
         ' Only entries that got a paragraph number are selected.
         If wd_Para(j) > 0 Then
             WordApp.ActiveDocument.Paragraphs(wd_Para(j)).Range.Select()

@@ -126,7 +126,7 @@ Public Class UserControlOption
         End If
         regkey.SetValue("Server", TextBox_URL.Text)
         ThisAddIn.oServer = TextBox_URL.Text
-        ' The next use takes this address, or searches again when it is empty.
+        ' The next use takes this address, or searches again when it is empty and automatic search is ticked.
         ThisAddIn.autoconfig = False
         regkey.SetValue("User", TextBox_UserID.Text)
         ThisAddIn.oUser = TextBox_UserID.Text
