@@ -75,6 +75,7 @@ Public Class Ribbon1
         infRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(oPath)
         If (infRegKey Is Nothing = False) Then
             If (CStr(infRegKey.GetValue("Target", "")) = "") Then
+                infRegKey.Close()
                 MsgBox(My.Resources.Resources.MSG_Ribon1_MSG1)
                 Exit Sub
             End If
