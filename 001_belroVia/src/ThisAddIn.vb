@@ -43,7 +43,8 @@ Partial Public NotInheritable Class ThisAddIn
     Private myMax_Count As Integer
 
     ''' <summary>
-    ''' Each table holds indices 0 to 20. Slot 0 stays unused because the window loops start at 1
+    ''' Each table starts with indices 0 to 20 and grows when a new or opened document's window
+    ''' takes a slot past the last. Slot 0 stays unused because the window loops start at 1
     ''' and myMax_Count is raised before each new slot is filled.
     ''' </summary>
     Private tbl_myControlL(20) As UserControlList
@@ -211,6 +212,7 @@ Partial Public NotInheritable Class ThisAddIn
             Else
                 iTheme = LKey.GetValue("Theme", 2)
             End If
+            LKey.Close()
         End If
 
         If iTheme = 1 Then oBackColor = Color.FromArgb(213, 228, 242)
@@ -237,6 +239,13 @@ Partial Public NotInheritable Class ThisAddIn
         If Not FlagWindow Then
             ' myMax_Count only grows. Closing a window never gives back its slot.
             myMax_Count = myMax_Count + 1
+            If myMax_Count > UBound(tbl_myWindow) Then
+                ReDim Preserve tbl_myControlL(myMax_Count)
+                ReDim Preserve tbl_myControlO(myMax_Count)
+                ReDim Preserve tbl_myTaskPaneL(myMax_Count)
+                ReDim Preserve tbl_myTaskPaneO(myMax_Count)
+                ReDim Preserve tbl_myWindow(myMax_Count)
+            End If
 
             myControlL = New UserControlList()
             myTaskPaneL = Me.CustomTaskPanes.Add(myControlL, My.Resources.TITLE_BOOKMARK, Application.ActiveWindow)
@@ -317,6 +326,13 @@ L0:
 
             myControlL = New UserControlList()
             myTaskPaneL = Me.CustomTaskPanes.Add(myControlL, My.Resources.TITLE_BOOKMARK, Application.ActiveWindow)
+            If myMax_Count > UBound(tbl_myWindow) Then
+                ReDim Preserve tbl_myControlL(myMax_Count)
+                ReDim Preserve tbl_myControlO(myMax_Count)
+                ReDim Preserve tbl_myTaskPaneL(myMax_Count)
+                ReDim Preserve tbl_myTaskPaneO(myMax_Count)
+                ReDim Preserve tbl_myWindow(myMax_Count)
+            End If
             ' Unlike the new-document path, panes created on open have their dock restriction
             ' cleared.
             myTaskPaneL.DockPositionRestrict = Office.MsoCTPDockPositionRestrict.msoCTPDockPositionRestrictNone
