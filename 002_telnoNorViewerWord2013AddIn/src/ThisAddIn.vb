@@ -74,6 +74,9 @@ Partial Public NotInheritable Class ThisAddIn
     ' A new slot is taken and both panes are created for this window. The panes are stored in
     ' the tables under the same index as the caption.
     If myFind = False Then
+      If myMax_Count >= UBound(tbl_myWindow) Then
+        ReDim Preserve tbl_myControlL(myMax_Count * 2), tbl_myControlO(myMax_Count * 2), tbl_myTaskPaneL(myMax_Count * 2), tbl_myTaskPaneO(myMax_Count * 2), tbl_myWindow(myMax_Count * 2)
+      End If
       myMax_Count = myMax_Count + 1
 
       myControlL = New UserControlList
@@ -149,6 +152,9 @@ Err_Handler:
     Next
 
     If myFind = False Then
+      If myMax_Count >= UBound(tbl_myWindow) Then
+        ReDim Preserve tbl_myControlL(myMax_Count * 2), tbl_myControlO(myMax_Count * 2), tbl_myTaskPaneL(myMax_Count * 2), tbl_myTaskPaneO(myMax_Count * 2), tbl_myWindow(myMax_Count * 2)
+      End If
       myMax_Count = myMax_Count + 1
 
       myControlL = New UserControlList
@@ -473,6 +479,7 @@ Err_Handler:
       Else
         oTheme = key.GetValue("Theme", 2)
       End If
+      key.Close()
     End If
 
     ' Only themes 1 to 3 set a colour. Any other value leaves oBackColor as it was, which is
