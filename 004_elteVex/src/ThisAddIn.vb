@@ -199,8 +199,8 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             ' A missing property or any read error leaves v_docid empty, so Preview is not
             ' enabled.
-            If isDocumentProperty(Globals.ThisAddIn.Application.ActiveWorkbook.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
-                v_docid = Globals.ThisAddIn.Application.ActiveWorkbook.CustomDocumentProperties(My.Resources.MSG_PDFDailog_DocID).Value
+            If isDocumentProperty(Wb.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
+                v_docid = Wb.CustomDocumentProperties(My.Resources.MSG_PDFDailog_DocID).Value
             End If
         Catch ex As Exception
             ' do nothing
@@ -209,7 +209,7 @@ Partial Public NotInheritable Class ThisAddIn
         ' The PDF is expected at oTargetPath & docid & "\" & name.pdf. For example "C:\out\" +
         ' "42" gives "C:\out\42\Sales.pdf". No separator is added after oTargetPath, so it must
         ' end with one.
-        v_filename = System.IO.Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActiveWorkbook.FullName) & ".pdf"
+        v_filename = System.IO.Path.GetFileNameWithoutExtension(Wb.FullName) & ".pdf"
         If v_docid <> "" Then
             If System.IO.File.Exists(oTargetPath & v_docid & "\" & v_filename) Then
                 ' This only enables Preview; nothing here disables it again.
@@ -586,6 +586,12 @@ Partial Public NotInheritable Class ThisAddIn
         Catch ex As Exception
             ' Any failure shows the message and returns "". Callers tell a failed upload from a
             ' successful one by the empty string.
+            If f IsNot Nothing Then
+                f.Close()
+            End If
+            If req IsNot Nothing Then
+                req.Abort()
+            End If
             MsgBox(My.Resources.MSG_ERROR2 & ex.Message)
             Return ""
         End Try
