@@ -50,7 +50,7 @@ Partial Public Class FormPDFDialog
                 TextBoxX_CourseId2.Focus()
                 Exit Sub
             Else
-                If Char.IsLetterOrDigit(TextBoxX_CourseId2.Text) = False Then  '英数字ではない場合
+                If Array.TrueForAll(TextBoxX_CourseId2.Text.ToCharArray(), Function(c As Char) Char.IsLetterOrDigit(c)) = False Then  '英数字ではない場合
                     MsgBox(My.Resources.MSG_PDFDialog_MSG3)
                     TextBoxX_CourseId2.Focus()
                     Exit Sub
@@ -207,6 +207,7 @@ Partial Public Class FormPDFDialog
 
         CircularProgress1.Visible = True
         CircularProgress1.IsRunning = True
+        ButtonX1.Enabled = False
         ' DoEvents lets the progress indicator appear before the long Excel work starts.
         Application.DoEvents()
 
@@ -289,16 +290,24 @@ Partial Public Class FormPDFDialog
                 If row_have_value Then
                     Try
                         ' Each sheet gets its own temporary file named d2_index.pdf. Export errors
-                        ' are swallowed, and the File.Exists check below decides whether to go on.
+                        ' are reported, and the File.Exists check below decides whether to go on.
                         ws.ExportAsFixedFormat(Excel.XlFixedFormatType.xlTypePDF, ThisAddIn.oTargetPath + course_id + "\" + d2 + "_" + CStr(ws.Index) + ".pdf", Excel.XlFixedFormatQuality.xlQualityStandard, False, False)
                     Catch ex As Exception
+                        MsgBox(ex.Message)
                     End Try
                     ' One sheet that fails to export stops the whole operation before any PDF is
                     ' merged or uploaded.
                     If File.Exists(ThisAddIn.oTargetPath + course_id + "\" + d2 + "_" + CStr(ws.Index) + ".pdf") = False Then
+                        Globals.ThisAddIn.Application.ScreenUpdating = True
+                        For Each tmpPdf As String In pdflist   'Tempファイルを削除する
+                            If IO.File.Exists(tmpPdf) = True Then
+                                IO.File.Delete(tmpPdf)
+                            End If
+                        Next
                         Me.Cursor = Cursors.Default
                         CircularProgress1.Visible = False
                         CircularProgress1.IsRunning = False
+                        ButtonX1.Enabled = True
                         Exit Sub
                     Else
                         pdflist.Add(ThisAddIn.oTargetPath + course_id + "\" + d2 + "_" + CStr(ws.Index) + ".pdf")
@@ -313,6 +322,7 @@ Partial Public Class FormPDFDialog
             ' same file and saves over it.
             Globals.ThisAddIn.Application.ActiveSheet.ExportAsFixedFormat(Excel.XlFixedFormatType.xlTypePDF, ThisAddIn.oTargetPath + course_id + "\" + d2 + ".pdf", Excel.XlFixedFormatQuality.xlQualityStandard, False, True)
             If File.Exists(ThisAddIn.oTargetPath + course_id + "\" + d2 + ".pdf") = False Then
+                ButtonX1.Enabled = True
                 Me.Cursor = Cursors.Default
                 CircularProgress1.Visible = False
                 CircularProgress1.IsRunning = False
@@ -516,6 +526,7 @@ Partial Public Class FormPDFDialog
         ' a message and nothing is uploaded.
         If objplus = 0 Then
             MsgBox(My.Resources.MSG_PDFDailog_MSG101)
+            ButtonX1.Enabled = True
             Me.Cursor = Cursors.Default
             CircularProgress1.Visible = False
             CircularProgress1.IsRunning = False
@@ -547,6 +558,7 @@ Partial Public Class FormPDFDialog
         ' that digit string.
         boundary = System.Environment.TickCount.ToString()
 
+        Dim fs As FileStream = Nothing
         Try
 
             Dim req As System.Net.HttpWebRequest
@@ -656,7 +668,6 @@ Partial Public Class FormPDFDialog
             Dim postDataBytes As Byte()
             postDataBytes = enc.GetBytes(postData)  ' 送信するデータを作成
 
-            Dim fs As FileStream
             postData = vbCrLf + "--" + boundary + "--" + vbCrLf
             Dim postData2() As Byte
             postData2 = enc.GetBytes(postData)
@@ -714,6 +725,7 @@ Partial Public Class FormPDFDialog
                 If result = "E003" Then
                     MsgBox(My.Resources.MSG_PDFDailog_MSG17)
                     sr.Close()
+                    ButtonX1.Enabled = True
 
                     Me.Cursor = Cursors.Default
                     CircularProgress1.Visible = False
@@ -723,6 +735,7 @@ Partial Public Class FormPDFDialog
                 If result = "E004" Then
                     MsgBox(My.Resources.MSG_PDFDailog_MSG18)
                     sr.Close()
+                    ButtonX1.Enabled = True
                     Me.Cursor = Cursors.Default
                     CircularProgress1.Visible = False
                     CircularProgress1.IsRunning = False
@@ -734,10 +747,12 @@ Partial Public Class FormPDFDialog
         Catch ex As Exception
             ' After a failed request the dialog still goes on to preview and closes with
             ' DialogResult.Yes.
+            If fs IsNot Nothing Then fs.Close()
             MsgBox(My.Resources.MSG_PDFDailog_MSG19 + ex.Message)
         End Try
 
         Me.Cursor = Cursors.Default
+        ButtonX1.Enabled = True
         CircularProgress1.Visible = False
         CircularProgress1.IsRunning = False
 
