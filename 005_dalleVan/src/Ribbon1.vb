@@ -95,6 +95,7 @@ Partial Public Class Ribbon1
         Dim rKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(rKeyString)
         If Not (rKey Is Nothing) Then
             If CStr(rKey.GetValue("Target", "")) = "" Then
+                rKey.Close()
                 MsgBox(My.Resources.Resources.MSG_Ribon1_MSG1)
                 Exit Sub
             End If
