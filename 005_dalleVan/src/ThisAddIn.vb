@@ -209,16 +209,16 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             ' A missing property or a failed read leaves documentID empty, which keeps the preview
             ' button untouched below.
-            If isDocumentProperty(Globals.ThisAddIn.Application.ActiveWorkbook.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) = True Then
-                documentID = CType(Globals.ThisAddIn.Application.ActiveWorkbook.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties).Item(My.Resources.MSG_PDFDailog_DocID).Value
+            If isDocumentProperty(Wb.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) = True Then
+                documentID = CType(Wb.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties).Item(My.Resources.MSG_PDFDailog_DocID).Value
 
             End If
         Catch ex As Exception
         End Try
 
 
-        ' This reads the active workbook, not Wb.
-        oPDFFilename = Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActiveWorkbook.FullName) + ".pdf"
+        ' This reads the opened workbook Wb, not the active one.
+        oPDFFilename = Path.GetFileNameWithoutExtension(Wb.FullName) + ".pdf"
 
         ' oTargetPath gets no separator added, so it must end with a backslash. For example
         ' "C:\out\" + "42" + "\" + "Book1.pdf" gives "C:\out\42\Book1.pdf".
@@ -536,9 +536,9 @@ Partial Public NotInheritable Class ThisAddIn
 
         If msgserver Then
 
-            ' Only "#" is escaped, because a raw "#" would start the URL fragment. No other part
-            ' of the query is encoded.
-            url = serverMessage_URL + "?mode=send&from=" + g_iesUserID + "&to=" + my_room.Replace("#", "%23")
+            ' The sender and room values are percent-encoded, so "#" becomes "%23" and does not
+            ' start the URL fragment.
+            url = serverMessage_URL + "?mode=send&from=" + System.Uri.EscapeDataString(g_iesUserID) + "&to=" + System.Uri.EscapeDataString(my_room)
             nvc = New NameValueCollection()
 
             Try
@@ -569,7 +569,7 @@ Partial Public NotInheritable Class ThisAddIn
         ' The boundary is the tick count as text, for example "123456789". It must not occur
         ' inside the file bytes.
         Dim boundary As String = System.Environment.TickCount.ToString()
-        Dim fs As System.IO.FileStream
+        Dim fs As System.IO.FileStream = Nothing
 
         Dim dataBefore() As Byte
         Dim dataLast() As Byte
@@ -679,6 +679,9 @@ Partial Public NotInheritable Class ThisAddIn
             End If
 
         Catch ex As Exception
+            If fs IsNot Nothing Then
+                fs.Close()
+            End If
             MsgBox(My.Resources.MSG_ERROR2 + ex.Message)
             uploadFileToServer = ""
 
