@@ -28,16 +28,17 @@ Public Class FormPDFView
     ''' passed as UTF-8 bytes.
     ''' </summary>
     Private Sub PdfDocument1_PasswordRequired(ByVal sender As Object, ByVal e As PasswordRequiredEventArgs) Handles PdfDocument1.PasswordRequired
-        Dim frmPassword As New FormPassword
-        If frmPassword.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            If frmPassword.TextBoxX1.Text = "" Then
-                e.Cancel = True
+        Using frmPassword As New FormPassword
+            If frmPassword.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                If frmPassword.TextBoxX1.Text = "" Then
+                    e.Cancel = True
+                Else
+                    e.Password = System.Text.Encoding.UTF8.GetBytes(frmPassword.TextBoxX1.Text)
+                End If
             Else
-                e.Password = System.Text.Encoding.UTF8.GetBytes(frmPassword.TextBoxX1.Text)
+                e.Cancel = True
             End If
-        Else
-            e.Cancel = True
-        End If
+        End Using
     End Sub
 
 End Class
