@@ -107,6 +107,7 @@ Public Class Ribbon1
         targetKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strKEY)
         If Not targetKey Is Nothing Then ' キーが存在する場合
             If CStr(targetKey.GetValue("Target", "")) = "" Then
+                targetKey.Close()
                 MsgBox(My.Resources.MSG_Ribon1_MSG1)
                 Exit Sub
             End If
@@ -507,6 +508,9 @@ Public Class Ribbon1
                     End If
 
                     rowFields = col(i).Split(";")
+                    If rowFields.Length < 2 Then
+                        Continue For
+                    End If
                     aList(row) = rowFields(0)
                     pList(row) = rowFields(1)
                     row = row + 1
