@@ -395,6 +395,7 @@ Partial Public NotInheritable Class ThisAddIn
             Else
                 rValue = myReg.GetValue("Theme", 2)
             End If
+            myReg.Close()
 
         End If
         If rValue = 1 Then
@@ -421,6 +422,7 @@ Partial Public NotInheritable Class ThisAddIn
     Public Shared msgserver As Boolean
     Public Shared serverMessage_URL As String
     Dim g_serverName As String
+    Dim uploading As Boolean = False
 
 
     Private Sub Application_SlideShowBegin(ByVal Wn As Microsoft.Office.Interop.PowerPoint.SlideShowWindow) Handles Application.SlideShowBegin
@@ -440,6 +442,7 @@ Partial Public NotInheritable Class ThisAddIn
         End If
     End Sub
     Private Sub GetSlideShow_Screen(ByVal Wn As Microsoft.Office.Interop.PowerPoint.SlideShowWindow)
+        If uploading Then Exit Sub
         Dim screenImage As Bitmap
         Dim scr As Rectangle = Screen.PrimaryScreen.Bounds
         ' Slide width scaled to the full screen height, assuming the show fills the height and is
@@ -457,7 +460,9 @@ Partial Public NotInheritable Class ThisAddIn
             screenImage.Save(file, ImageFormat.Png)
         End Using
         screenImage.Dispose()
+        uploading = True
         Dim fname = uploadFileToServer(oTargetPath & "slideshow.jpg")
+        uploading = False
         ' When the upload fails, fname is "" and the message is still sent with an empty second
         ' field.
         sendBroadcastMessage("annotation-showfile", fname)
@@ -532,6 +537,8 @@ Partial Public NotInheritable Class ThisAddIn
         Dim uploadURL As String = serverRelayURL & "/upload.php"
         Dim s As String = ""
         Dim myRequest As HttpWebRequest
+        Dim fs As FileStream = Nothing
+        Dim rs As Stream = Nothing
 
         Try
 
@@ -564,13 +571,13 @@ Partial Public NotInheritable Class ThisAddIn
             Dim byFoot() As Byte = sEncoding.GetBytes(sbHead)
 
             'Open the file for reading.
-            Dim fs As FileStream = New FileStream(p_filename, FileMode.Open, FileAccess.Read)
+            fs = New FileStream(p_filename, FileMode.Open, FileAccess.Read)
 
             'Set content length
             myRequest.ContentLength = byHead.Length + byFoot.Length + fs.Length
 
             'Get request stream
-            Dim rs As Stream = myRequest.GetRequestStream()
+            rs = myRequest.GetRequestStream()
 
             'Send header
             rs.Write(byHead, 0, byHead.Length)
@@ -612,6 +619,13 @@ Partial Public NotInheritable Class ThisAddIn
             If s Is Nothing Then Return ""
 
         Catch oEx As Exception
+            If fs IsNot Nothing Then fs.Close()
+            If rs IsNot Nothing Then
+                Try
+                    rs.Close()
+                Catch
+                End Try
+            End If
             MsgBox(My.Resources.MSG_ERROR2 & oEx.Message)
             Return ""
         End Try
