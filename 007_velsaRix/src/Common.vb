@@ -333,7 +333,9 @@ Module Common
                     MsgBox(String.Format(My.Resources.Resources.MSG_SEND_ERROR1, errorRes.StatusCode, errorRes.StatusDescription))
                 End If
                 httpstatus = errorRes.StatusCode
+                errorRes.Close()
             Else
+                httpstatus = 0
                 MsgBox(String.Format(My.Resources.Resources.MSG_SEND_ERROR2, ex.Message, ex.Status))
             End If
         End Try
