@@ -636,6 +636,7 @@ Public Class FormMeeting
                         If cols.Count > 12 Then
                             tbl_updatedate(tbl_max) = cols(12)
                         End If
+                        tbl_linkid(tbl_max) = ""
                         If cols.Count > 13 Then
                             tbl_linkid(tbl_max) = cols(13)
                         End If
@@ -697,7 +698,7 @@ Public Class FormMeeting
         Dim data_idx As Integer
         Dim frm As DialogResult
 
-        Dim appCtrl As AppointmentWeekDayView = CalendarView1.SelectedAppointments(0)
+        Dim appCtrl As AppointmentView = CalendarView1.SelectedAppointments(0)
 
         If Not (CStr(appCtrl.Appointment.Tag) = "") Then
 
@@ -725,7 +726,7 @@ Public Class FormMeeting
         ToolStripMenuItem_Select.Visible = False
 
         If (CalendarView1.SelectedAppointments.Count > 0) Then
-            Dim appCtrl As AppointmentWeekDayView = CalendarView1.SelectedAppointments(0)
+            Dim appCtrl As AppointmentView = CalendarView1.SelectedAppointments(0)
             If Not (CStr(appCtrl.Appointment.Tag) = "") Then
                 ToolStripMenuItem_New.Visible = False
                 ToolStripMenuItem_Select.Visible = True

@@ -5,7 +5,7 @@ Imports DevComponents.Schedule.Model
 Namespace DevComponents.DotNetBar.Schedule
 
     Public Class AppointmentMonthView
-        Inherits AppointmentWeekDayView
+        Inherits AppointmentView
 
         Friend Sub New(appointment As Appointment)
             MyBase.New(appointment)

@@ -1,16 +1,15 @@
 ' Replacement stand-in for DevComponents DotNetBar over WinForms: a selected appointment as the Day
-' and Week views of a CalendarView show it. It is the base of the Month and TimeLine kinds, so a
-' selected appointment of any view can be taken as this kind.
+' and Week views of a CalendarView show it.
 Imports DevComponents.Schedule.Model
 
 Namespace DevComponents.DotNetBar.Schedule
 
     Public Class AppointmentWeekDayView
-        Friend Sub New(appointment As Appointment)
-            Me.Appointment = appointment
-        End Sub
+        Inherits AppointmentView
 
-        Public ReadOnly Property Appointment As Appointment
+        Friend Sub New(appointment As Appointment)
+            MyBase.New(appointment)
+        End Sub
     End Class
 
 End Namespace

@@ -22,7 +22,7 @@ Namespace DevComponents.DotNetBar.Schedule
 
         Private ReadOnly model As New CalendarModel()
         Private ReadOnly scroll As New VScrollBar()
-        Private ReadOnly selected As New List(Of AppointmentWeekDayView)
+        Private ReadOnly selected As New List(Of AppointmentView)
         Private view As eCalendarView = eCalendarView.Day
         Private shown As Date = Today
         Private workHours As Boolean
@@ -65,7 +65,7 @@ Namespace DevComponents.DotNetBar.Schedule
         End Property
 
         ' The selected appointment (one at most), as the kind that fits the current view.
-        Public ReadOnly Property SelectedAppointments As ReadOnlyCollection(Of AppointmentWeekDayView)
+        Public ReadOnly Property SelectedAppointments As ReadOnlyCollection(Of AppointmentView)
             Get
                 Return selected.AsReadOnly()
             End Get
