@@ -16,6 +16,7 @@ Module Main
             ' A missing or empty User or Pass sends the user to the options form. Only a full pair
             ' opens the meeting form.
             If CStr(regkey.GetValue("User", "")) = "" Or CStr(regkey.GetValue("Pass", "")) = "" Then
+                regkey.Close()
                 Application.Run(New FormOption)
             Else
                 regkey.Close()
