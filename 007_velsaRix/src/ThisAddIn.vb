@@ -22,6 +22,7 @@ Public Class ThisAddIn
         Dim oForm As New FormOption
         ' ShowDialog blocks the caller until the options form closes.
         oForm.ShowDialog()
+        oForm.Dispose()
 
     End Sub
 
