@@ -62,6 +62,7 @@ Partial Public NotInheritable Class ThisAddIn
     Public Shared serverMessgae_Interval As Integer
     Dim my_room As String = "#room1"
     Dim g_group As String = ""
+    Dim uploading As Boolean = False
     Public Shared internal_key As String = ""
     Public Shared autoconfig As Boolean = False
     Public Shared vnc_port_admin As Integer = 29001
@@ -471,6 +472,7 @@ Partial Public NotInheritable Class ThisAddIn
             Else
                 Theme = oRegist.GetValue("Theme", 2)
             End If
+            oRegist.Close()
         End If
 
         If Theme = 1 Then
@@ -513,6 +515,7 @@ Partial Public NotInheritable Class ThisAddIn
     End Sub
 
     Private Sub GetSlideShow_Screen(Wn As PowerPoint.SlideShowWindow)
+        If uploading Then Exit Sub
 
         Dim screen As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
 
@@ -530,7 +533,9 @@ Partial Public NotInheritable Class ThisAddIn
         End Using
         bmp.Dispose()
 
+        uploading = True
         Dim url As String = uploadFileToServer(ThisAddIn.oTargetPath & "slideshow.jpg")
+        uploading = False
 
         ' When the upload fails the URL is "", and the announcement is still sent with an empty
         ' second field.
@@ -589,9 +594,9 @@ Partial Public NotInheritable Class ThisAddIn
 
         If ThisAddIn.msgserver Then
             Dim url As String
-            ' Only '#' is escaped, since a raw '#' would start a URL fragment; "#room1" becomes
-            ' "%23room1". The sender ID is not escaped.
-            url = ThisAddIn.serverMessage_URL & "?mode=send&from=" & g_iesUserID & "&to=" & my_room.Replace("#", "%23")
+            ' The sender and room values are percent-encoded, so '#' becomes "%23" and does not
+            ' start a URL fragment; "#room1" becomes "%23room1".
+            url = ThisAddIn.serverMessage_URL & "?mode=send&from=" & Uri.EscapeDataString(g_iesUserID) & "&to=" & Uri.EscapeDataString(my_room)
 
             Dim params As New Collections.Specialized.NameValueCollection()
             Try
@@ -612,6 +617,7 @@ Partial Public NotInheritable Class ThisAddIn
         Dim boundary As String = dt.ToString()
         Dim enc As Encoding = Encoding.GetEncoding("UTF-8")
         Dim url As String = ThisAddIn.serverRelayURL & "/upload.php"   'URL
+        Dim strm As FileStream = Nothing
         Try
 
             '  URLなどの情報を設定
@@ -649,7 +655,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim respBoundary() As Byte = enc.GetBytes(postData)
 
             '送信するファイルを開く
-            Dim strm As New FileStream(p_filename, FileMode.Open, FileAccess.Read)
+            strm = New FileStream(p_filename, FileMode.Open, FileAccess.Read)
 
             'Form要素とコンテンツタイプとファイルのバイナリデータを
             'あわせた長さをレングスに指定する
@@ -703,6 +709,7 @@ Partial Public NotInheritable Class ThisAddIn
             End If
 
         Catch ex As Exception
+            If strm IsNot Nothing Then strm.Close()
             MsgBox(My.Resources.MSG_ERROR2 + ex.Message)
 
             ' Callers treat "" as a failed upload.
