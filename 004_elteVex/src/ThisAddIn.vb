@@ -436,6 +436,7 @@ Partial Public NotInheritable Class ThisAddIn
             Else
                 iColor = regkey.GetValue("Theme", 2)
             End If
+            regkey.Close()
         End If
         If iColor = 1 Then
             oBackColor = Color.FromArgb(213, 228, 242)
@@ -467,8 +468,9 @@ Partial Public NotInheritable Class ThisAddIn
             broadcast.Send(sendBytes, sendBytes.Length, host, vnc_port)
         End If
         If msgserver = True Then
-            ' The room's "#" is escaped for the query string, as in the upload URL.
-            Dim url As String = serverMessage_URL & "?mode=send&from=" & g_iesUserID & "&to=" & my_room.Replace("#", "%23")
+            ' The sender and the room are percent-encoded for the query string, so the room's "#"
+            ' becomes "%23" as in the upload URL.
+            Dim url As String = serverMessage_URL & "?mode=send&from=" & Uri.EscapeDataString(g_iesUserID) & "&to=" & Uri.EscapeDataString(my_room)
             Dim post_data As New NameValueCollection
 
             Try

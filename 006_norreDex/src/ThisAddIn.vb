@@ -509,9 +509,9 @@ Partial Public NotInheritable Class ThisAddIn
             broadcast.Send(bytes, bytes.Length, broadcastip, vnc_port)
         End If
         If msgserver Then
-            ' "#" is escaped as %23 because it would otherwise start the URL fragment and drop the
-            ' recipient. No other field here is escaped.
-            Dim url = serverMessage_URL & "?mode=send&from=" & g_iesUserID & "&to=" & my_room.Replace("#", "%23")
+            ' The sender and the room are percent-encoded, so "#" becomes %23 and does not start
+            ' the URL fragment and drop the recipient.
+            Dim url = serverMessage_URL & "?mode=send&from=" & Uri.EscapeDataString(g_iesUserID) & "&to=" & Uri.EscapeDataString(my_room)
             Dim param As System.Collections.Specialized.NameValueCollection = New System.Collections.Specialized.NameValueCollection()
             Try
                 param.Add("xml", message_type & "," & annotation_str & "," & my_room & "," & g_group)
