@@ -741,6 +741,9 @@ Public Class Ribbon1
                         Dim tmp_item() As String
                         If Not Mid(cserver, 1, 8) = "version=" Then
                             tmp_item = cserver.Split(";")
+                            If tmp_item.Length < 2 Then
+                                Continue For
+                            End If
                             server_ipaddress(connect_count) = tmp_item(0)
                             server_name(connect_count) = tmp_item(1)
                             connect_count = connect_count + 1

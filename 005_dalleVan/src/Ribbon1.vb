@@ -415,6 +415,9 @@ Partial Public Class Ribbon1
                     For i As Integer = 0 To linedata.Length - 1
                         If Mid(linedata(i), 1, 8) <> "version=" Then
                             Dim s() As String = linedata(i).Split(";")
+                            If s.Length < 2 Then
+                                Continue For
+                            End If
                             server_url(server_index) = s(0)
                             server_title(server_index) = s(1)
                             server_index = server_index + 1
