@@ -497,6 +497,7 @@ Partial Public NotInheritable Class ThisAddIn
             Else
                 dwType = regkeyL.GetValue("Theme", 2)
             End If
+            regkeyL.Close()
         End If
         If dwType = 1 Then   'Blue
             oBackColor = Color.FromArgb(213, 228, 242)
