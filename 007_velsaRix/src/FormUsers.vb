@@ -173,10 +173,12 @@ Public Class FormUsers
                 ' The status is kept in a field so the caller can read it after the call. result
                 ' stays Nothing on any caught failure.
                 httpstatus = httpResponse.StatusCode
+                httpResponse.Close()
             Else
 
                 ' Failures with no HTTP response, such as name lookup or timeout, show only the
-                ' status. httpstatus is left as it was.
+                ' status, and httpstatus becomes 0.
+                httpstatus = 0
                 MsgBox(String.Format(My.Resources.MSG_SEND_ERROR2, ex.Status, 0))
 
             End If
