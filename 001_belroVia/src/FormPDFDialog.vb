@@ -101,7 +101,7 @@ Public Class FormPDFDialog
                 TextBoxX_CourseId2.Focus()
                 Exit Sub
             End If
-            If Char.IsLetterOrDigit(CType(TextBoxX_CourseId2.Text, Char)) = False Then
+            If Array.TrueForAll(TextBoxX_CourseId2.Text.ToCharArray(), Function(c As Char) Char.IsLetterOrDigit(c)) = False Then
                 MsgBox(My.Resources.MSG_PDFDialog_MSG3)
                 TextBoxX_CourseId2.Focus()
                 Exit Sub

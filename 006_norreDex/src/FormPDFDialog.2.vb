@@ -108,8 +108,8 @@ Partial Public Class FormPDFDialog
                 TextBoxX_CourseId2.Focus()
                 Exit Sub
             End If
-            ' CChar takes only the first character, so only that character is checked.
-            If Not Char.IsLetterOrDigit(CChar(TextBoxX_CourseId2.Text)) Then
+            ' Every character must be a letter or a digit.
+            If Not Array.TrueForAll(TextBoxX_CourseId2.Text.ToCharArray(), Function(c As Char) Char.IsLetterOrDigit(c)) Then
                 MsgBox(My.Resources.MSG_PDFDialog_MSG3)
                 TextBoxX_CourseId2.Focus()
                 Exit Sub

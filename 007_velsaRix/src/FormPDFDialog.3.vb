@@ -49,9 +49,8 @@ Partial Public Class FormPDFDialog
                 TextBoxX_CourseId2.Focus()
                 Exit Sub
             End If
-            ' CChar takes only the first character, so only that character is checked. The empty
-            ' check above must come first, because CChar of "" throws.
-            If Char.IsLetterOrDigit(CChar(TextBoxX_CourseId2.Text)) = False Then
+            ' Every character must be a letter or a digit.
+            If Array.TrueForAll(TextBoxX_CourseId2.Text.ToCharArray(), Function(c As Char) Char.IsLetterOrDigit(c)) = False Then
                 MsgBox(My.Resources.MSG_PDFDialog_MSG3)
                 TextBoxX_CourseId2.Focus()
                 Exit Sub
