@@ -239,6 +239,7 @@ Public Class FormPDFDialog
         End If
         '開始
         ThisAddIn.exeute_run = True
+        ButtonX1.Enabled = False
         CircularProgress1.Visible = True
         CircularProgress1.IsRunning = True
         Application.DoEvents()
@@ -265,6 +266,7 @@ Public Class FormPDFDialog
             CircularProgress1.Visible = False
             CircularProgress1.IsRunning = False
             ThisAddIn.exeute_run = False
+            ButtonX1.Enabled = True
             Exit Sub
         End If
         'ブックマーク抽出
@@ -463,6 +465,7 @@ Public Class FormPDFDialog
         encoding = System.Text.Encoding.GetEncoding("UTF-8")
         strBoundary = System.Environment.TickCount.ToString()
         Dim xdoc As New XmlDocument
+        Dim fs As System.IO.FileStream = Nothing
         Try
             Dim request As HttpWebRequest = CType(WebRequest.Create(oUrl), HttpWebRequest)
             If ThisAddIn.oLocale <> "" Then
@@ -526,7 +529,7 @@ Public Class FormPDFDialog
             Dim hbuf As Byte() = encoding.GetBytes(header)
             Dim footer As String = vbCrLf & "--" & strBoundary & "--" & vbCrLf
             Dim fbuf As Byte() = encoding.GetBytes(footer)
-            Dim fs As New System.IO.FileStream(ThisAddIn.oTargetPath & courseid & "\" & txt & ".pdf", IO.FileMode.Open, IO.FileAccess.Read)
+            fs = New System.IO.FileStream(ThisAddIn.oTargetPath & courseid & "\" & txt & ".pdf", IO.FileMode.Open, IO.FileAccess.Read)
             request.ContentLength = hbuf.Length + fbuf.Length + fs.Length
 
             Dim req As IO.Stream = request.GetRequestStream()
@@ -556,6 +559,7 @@ Public Class FormPDFDialog
                     CircularProgress1.Visible = False
                     CircularProgress1.IsRunning = False
                     ThisAddIn.exeute_run = False
+                    ButtonX1.Enabled = True
                     Exit Sub
                 ElseIf errorstatus = "E004" Then
                     MsgBox(My.Resources.MSG_PDFDailog_MSG18)
@@ -564,11 +568,13 @@ Public Class FormPDFDialog
                     CircularProgress1.Visible = False
                     CircularProgress1.IsRunning = False
                     ThisAddIn.exeute_run = False
+                    ButtonX1.Enabled = True
                     Exit Sub
                 End If
             End If
             sr.Close()
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
             MsgBox(My.Resources.MSG_PDFDailog_MSG19 & ex.Message)
         End Try
         Globals.Ribbons.Ribbon1.Button_Preview.Enabled = Common.Licence_1
@@ -579,6 +585,7 @@ Public Class FormPDFDialog
         CircularProgress1.Visible = False
         CircularProgress1.IsRunning = False
         ThisAddIn.exeute_run = False
+        ButtonX1.Enabled = True
         Me.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.Close()
     End Sub

@@ -260,6 +260,7 @@ Partial Public Class FormPDFDialog
 
         CircularProgress1.Visible = True
         CircularProgress1.IsRunning = True
+        ButtonX1.Enabled = False
         ' Lets the progress indicator appear before the long export blocks the UI thread.
         Application.DoEvents()
 
@@ -408,6 +409,7 @@ Partial Public Class FormPDFDialog
                 Me.Cursor = Cursors.Default
                 CircularProgress1.Visible = False
                 CircularProgress1.IsRunning = False
+                ButtonX1.Enabled = True
                 Exit Sub
             End Try
         End If
@@ -416,6 +418,7 @@ Partial Public Class FormPDFDialog
             Me.Cursor = Cursors.Default
             CircularProgress1.Visible = False
             CircularProgress1.IsRunning = False
+            ButtonX1.Enabled = True
             Exit Sub
         End If
 
@@ -835,6 +838,7 @@ Partial Public Class FormPDFDialog
                     Me.Cursor = Cursors.Default
                     CircularProgress1.Visible = False
                     CircularProgress1.IsRunning = False
+                    ButtonX1.Enabled = True
 
                     Exit Sub
                 Else
@@ -844,17 +848,20 @@ Partial Public Class FormPDFDialog
                         Me.Cursor = Cursors.Default
                         CircularProgress1.Visible = False
                         CircularProgress1.IsRunning = False
+                        ButtonX1.Enabled = True
                         Exit Sub
                     End If
                 End If
             End If
             sr.Close()
         Catch ex As Exception
+            If fstr IsNot Nothing Then fstr.Close()
             MsgBox(My.Resources.MSG_PDFDailog_MSG19 & ex.Message)
         End Try
         Me.Cursor = Cursors.Default
         CircularProgress1.Visible = False
         CircularProgress1.IsRunning = False
+        ButtonX1.Enabled = True
 
         Me.DialogResult = DialogResult.Yes
         Me.Close()

@@ -197,6 +197,7 @@ Partial Public Class FormPDFDialog
         ' running, and every exit below turns it off.
         CircularProgress1.Visible = True
         CircularProgress1.IsRunning = True
+        ButtonX1.Enabled = False
         ' Lets the spinner paint before the blocking request work starts.
         Application.DoEvents()
 
@@ -216,6 +217,7 @@ Partial Public Class FormPDFDialog
         ' All parts of one request must use the same value.
         Dim boundary As String = System.Environment.TickCount.ToString()
 
+        Dim fs As FileStream = Nothing
         Try
             Dim oWebReq As System.Net.HttpWebRequest = DirectCast(System.Net.WebRequest.Create(url), System.Net.HttpWebRequest)
             ' An empty locale falls back to "ja" rather than sending no Accept-Language header.
@@ -353,7 +355,6 @@ Partial Public Class FormPDFDialog
             Dim filesize As Int64 = 0
             'DOCファイル
             Dim buf() As Byte
-            Dim fs As FileStream
             Dim bodyBytesLast1 As Byte()
             Dim bodyBytesLast0 As Byte()
             For i = 0 To tbl_doc_max - 1
@@ -434,6 +435,7 @@ Partial Public Class FormPDFDialog
                 Me.Cursor = Cursors.Default
                 CircularProgress1.Visible = False
                 CircularProgress1.IsRunning = False
+                ButtonX1.Enabled = True
                 Exit Sub
             ElseIf webstring IsNot Nothing AndAlso webstring = "E004" Then
                 MsgBox(My.Resources.MSG_PDFDailog_MSG18)
@@ -441,6 +443,7 @@ Partial Public Class FormPDFDialog
                 Me.Cursor = Cursors.Default
                 CircularProgress1.Visible = False
                 CircularProgress1.IsRunning = False
+                ButtonX1.Enabled = True
                 Exit Sub
             End If
             sr.Close()
@@ -448,6 +451,7 @@ Partial Public Class FormPDFDialog
         Catch ex As Exception
             ' After the message, execution falls through. The temporary PDF is still removed and
             ' the dialog closes with DialogResult.Yes.
+            If fs IsNot Nothing Then fs.Close()
             MsgBox(My.Resources.MSG_PDFDailog_MSG19 & ex.Message)
         End Try
 
@@ -463,6 +467,7 @@ Partial Public Class FormPDFDialog
         Me.Cursor = Cursors.Default
         CircularProgress1.Visible = False
         CircularProgress1.IsRunning = False
+        ButtonX1.Enabled = True
         Me.DialogResult = Windows.Forms.DialogResult.Yes
         Me.Close()
 
