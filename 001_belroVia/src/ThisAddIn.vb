@@ -358,7 +358,7 @@ L0:
         Try
             ' A document without this custom property throws here. The empty Catch leaves sDoc_id
             ' as "", so Preview is not enabled for it.
-            sDoc_id = CType(Application.ActiveDocument.CustomDocumentProperties, Office.DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
+            sDoc_id = CType(Doc.CustomDocumentProperties, Office.DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
         Catch ex As Exception
 
         End Try
@@ -366,7 +366,7 @@ L0:
         ' For example, a FullName of C:\docs\report.docx gives report.pdf. The path checked is
         ' then oTargetPath & sDoc_id & "\report.pdf". oTargetPath is joined with no separator, so
         ' it needs its own trailing backslash.
-        Dim sFilepdf As String = Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActiveDocument.FullName) & ".pdf"
+        Dim sFilepdf As String = Path.GetFileNameWithoutExtension(Doc.FullName) & ".pdf"
 
         ' This path only ever enables Preview, as far as the licence allows. Startup is where it gets disabled.
         If sDoc_id <> "" AndAlso File.Exists(oTargetPath & sDoc_id & "\" & sFilepdf) Then

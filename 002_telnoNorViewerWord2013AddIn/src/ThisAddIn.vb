@@ -195,13 +195,13 @@ Err_Handler:
     ' A missing or unreadable property is ignored and sdoc_id stays "", which keeps Preview in
     ' its current state.
     Try
-      If (isDocumentProperty(CType(Application.ActiveDocument.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties), My.Resources.MSG_PDFDailog_DocID)) Then
-        sdoc_id = CType(Application.ActiveDocument.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
+      If (isDocumentProperty(CType(Doc.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties), My.Resources.MSG_PDFDailog_DocID)) Then
+        sdoc_id = CType(Doc.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
       End If
     Catch ex As Exception
     End Try
 
-    spdfFilename = System.IO.Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActiveDocument.FullName) & ".pdf"
+    spdfFilename = System.IO.Path.GetFileNameWithoutExtension(Doc.FullName) & ".pdf"
 
     ' Preview is enabled only when the document carries the id property and the PDF exists. No
     ' separator is added after oTargetPath, so the stored path must end with one. Example:

@@ -215,15 +215,15 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             ' A missing property or any COM error leaves the document ID empty, so Preview is not
             ' enabled.
-            If isDocumentProperty(Globals.ThisAddIn.Application.ActivePresentation.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
-                nDocumentID = CType(Globals.ThisAddIn.Application.ActivePresentation.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
+            If isDocumentProperty(Pres.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
+                nDocumentID = CType(Pres.CustomDocumentProperties, Microsoft.Office.Core.DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
             End If
         Catch ex As Exception
         End Try
         ' The PDF is looked for at oTargetPath & docID & "\" & name.pdf. oTargetPath is joined
         ' with no separator, so it must end with "\". For example, "C:\Out\" with ID "42" and
         ' "Deck.pptx" gives "C:\Out\42\Deck.pdf".
-        Dim all_filename As String = Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActivePresentation.FullName) & ".pdf"
+        Dim all_filename As String = Path.GetFileNameWithoutExtension(Pres.FullName) & ".pdf"
 
         ' This handler only enables Preview and never disables it.
         If nDocumentID <> "" Then

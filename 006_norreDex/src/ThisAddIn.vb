@@ -189,13 +189,13 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             ' A missing property or any failure reading it leaves doc_id empty, so Preview stays
             ' as it was.
-            If isDocumentProperty(Application.ActivePresentation.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
-                doc_id = CType(Application.ActivePresentation.CustomDocumentProperties, DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
+            If isDocumentProperty(Pres.CustomDocumentProperties, My.Resources.MSG_PDFDailog_DocID) Then
+                doc_id = CType(Pres.CustomDocumentProperties, DocumentProperties)(My.Resources.MSG_PDFDailog_DocID).Value
             End If
         Catch ex As Exception
         End Try
 
-        Dim fname = IO.Path.GetFileNameWithoutExtension(Globals.ThisAddIn.Application.ActivePresentation.FullName) & ".pdf"
+        Dim fname = IO.Path.GetFileNameWithoutExtension(Pres.FullName) & ".pdf"
         If doc_id <> "" Then
             ' oTargetPath must end with a separator. For example, "C:\out\", doc id "42" and
             ' "Deck.pptx" give "C:\out\42\Deck.pdf".
