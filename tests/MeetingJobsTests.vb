@@ -164,6 +164,34 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
+    ' In the month view the calendar's menu on a meeting offers Select, which opens that meeting.
+    <Fact>
+    Public Sub TheMenuOnAMeetingInTheMonthViewOpensIt()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            Dim chosen As String = Nothing, offered As Boolean, opened As String = Nothing
+            RunProgram(Sub(m)
+                           UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_Month").PerformClick()
+                           Dim cal = Calendar(m)
+                           For x As Integer = 0 To cal.Width Step 8
+                               For y As Integer = 0 To cal.Height Step 4
+                                   If cal.SelectedAppointments.Count = 0 Then UiRunner.Raise(cal, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, x, y, 0))
+                               Next
+                           Next
+                           chosen = cal.SelectedAppointments(0).Appointment.Subject
+                           UiRunner.Raise(m.ContextMenuStrip1, "OnOpening", New System.ComponentModel.CancelEventArgs())
+                           offered = m.ToolStripMenuItem_Select.Available AndAlso Not m.ToolStripMenuItem_New.Available
+                           m.ToolStripMenuItem_Select.PerformClick()
+                       End Sub,
+                       Function(f)
+                           opened = DirectCast(f, FormPDFDialog).TextBoxX_CourseName.Text
+                           Return False
+                       End Function)
+            Assert.True(offered)
+            Assert.Equal(chosen, opened)
+        End Using
+    End Sub
+
     ' Job 7: Add opens a new meeting with the next free number and the rooms.
     <Fact>
     Public Sub AddOpensANewMeetingWithTheNextNumberAndTheRooms()
@@ -216,6 +244,26 @@ Public Class MeetingJobsTests
             Assert.Equal({velsaRix.My.Resources.MSG_PDFDailog_MSG23, velsaRix.My.Resources.MSG_PDFDailog_MSG17}, ui.Messages)
             Assert.True(stillOpen)
             Assert.Equal("Weekly planning", Lines(server.Post("restevent.php")).First(Function(l) l.StartsWith("1,")).Split(","c)(4))
+        End Using
+    End Sub
+
+    ' A new number must be letters and digits throughout: one with a sign in it is refused.
+    <Fact>
+    Public Sub ANumberWithASignInItIsRefused()
+        Using server As New ServerRun(Function(seed) seed.Replace("version=3", "version=3" & vbLf & "numbers=manual"))
+            server.Settings("admin", "admin123")
+            Dim ui = RunProgram(Sub(m) UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_add").PerformClick(),
+                                Function(f)
+                                    Dim dialog = DirectCast(f, FormPDFDialog)
+                                    dialog.TextBoxX_CourseId2.Text = "7-8"
+                                    dialog.TextBoxX_CourseName2.Text = "Planning"
+                                    dialog.TextBoxX_Start.Text = "1800"
+                                    dialog.TextBoxX_End.Text = "1900"
+                                    dialog.ComboBoxEx_Room.SelectedIndex = 0
+                                    dialog.ButtonX1.PerformClick()
+                                    Return False
+                                End Function)
+            Assert.Equal({velsaRix.My.Resources.MSG_PDFDialog_MSG3}, ui.Messages)
         End Using
     End Sub
 

@@ -29,13 +29,14 @@ Public Class Word2013AddInTests
     End Sub
 
     ' Each window gets its own panes, found again when activated; closing a document in the
-    ' background disposes its panes, not the active window's; the found PDF is named for Preview.
+    ' background disposes its panes, not the active window's; the found PDF is named for Preview;
+    ' past the twentieth window a new one still gets its panes.
     <Fact>
     Public Sub EachWindowHasItsOwnPanesAndAClosingDocumentDisposesItsOwn()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
             MadePdf(server, "5", "Report.pdf")
-            Dim found As Object() = Nothing
+            Dim found As Object() = Nothing, many As Boolean
             Dim run As New WordRun(addIn, "15.0",
                                    Sub(r)
                                        Dim report = r.Host.Application.ActiveDocument
@@ -47,10 +48,16 @@ Public Class Word2013AddInTests
                                        r.Host.Activate(r.Host.Application.Documents(2))
                                        r.Host.Run(Sub() report.Close())
                                        found = {first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
+                                       For n As Integer = 1 To 20
+                                           r.Host.NewDocument()
+                                       Next
+                                       many = ThisAddIn.myTaskPaneL.Window Is r.Host.Application.ActiveWindow AndAlso ThisAddIn.myControlL IsNot second
                                    End Sub,
                                    prepare:=Sub(d) AddProperty(d, telnoNorViewerWord2013AddIn.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(New Object() {True, True, True, False, "Report.pdf", False}, found)
+            Assert.True(many)
             Assert.Empty(run.Ui.Messages)
+            Assert.Null(run.Host.LastError)
         End Using
     End Sub
 

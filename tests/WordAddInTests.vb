@@ -78,14 +78,14 @@ Public Class WordAddInTests
     End Sub
 
     ' Job 3: each document window gets its own panes, found again when the window is activated and
-    ' disposed when its document closes; a document whose PDF was made names it for Preview, which
-    ' the closed licence keeps disabled.
+    ' disposed when its document closes, past the twentieth window too; a document whose PDF was
+    ' made names it for Preview, which the closed licence keeps disabled.
     <Fact>
     Public Sub EachWindowHasItsOwnPanes()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
             MadePdf(server, "5", "Report.pdf")
-            Dim found As Object() = Nothing
+            Dim found As Object() = Nothing, many As Boolean
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        Dim report = r.Host.Application.ActiveDocument
@@ -98,9 +98,15 @@ Public Class WordAddInTests
                                        Dim back As Boolean = ThisAddIn.myControlL Is first
                                        r.Host.CloseDocument()
                                        found = {firstPane, secondPane, first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.myControlL Is second, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
+                                       ' Past the twentieth window the tables grow, and the new window still gets its panes.
+                                       For n As Integer = 1 To 20
+                                           r.Host.NewDocument()
+                                       Next
+                                       many = ThisAddIn.myTaskPaneL.Window Is r.Host.Application.ActiveWindow AndAlso ThisAddIn.myControlL IsNot second
                                    End Sub,
                                    prepare:=Sub(d) AddProperty(d, belroVia.My.Resources.MSG_PDFDailog_DocID, "5"))
             Assert.Equal(New Object() {True, True, True, True, True, False, True, "Report.pdf", False}, found)
+            Assert.True(many)
             Assert.Null(run.Host.LastError)
         End Using
     End Sub
