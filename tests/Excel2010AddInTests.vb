@@ -15,7 +15,7 @@ Public Class Excel2010AddInTests
         Return Globals.Ribbons.Ribbon1
     End Function
 
-    ' Job 1: in Excel 2010 the start reads the settings of the options pane and keeps the licence
+    ' In Excel 2010 the start reads the settings of the options pane and keeps the licence
     ' gate closed; job 2: the ribbon's load applies its labels.
     <Fact>
     Public Sub StartIn2010ReadsTheSettingsBehindAClosedLicence()
@@ -48,8 +48,8 @@ Public Class Excel2010AddInTests
         End Using
     End Sub
 
-    ' Job 3: a workbook whose PDF was made shows the groups with Preview on; closing the last
-    ' workbook hides them and the sheet list. Job 7: Preview then opens that PDF.
+    ' A workbook whose PDF was made shows the groups with Preview on; closing the last
+    ' workbook hides them and the sheet list. Preview then opens that PDF.
     <Fact>
     Public Sub AWorkbookWithItsPdfShowsTheGroupsAndPreviewsIt()
         Using server As New ServerRun
@@ -72,7 +72,7 @@ Public Class Excel2010AddInTests
         End Using
     End Sub
 
-    ' Job 4: the sheet list pane lists the sheets with content, and its toggle follows the pane.
+    ' The sheet list pane lists the sheets with content, and its toggle follows the pane.
     <Fact>
     Public Sub TheSheetListShowsTheSheets()
         Using server As New ServerRun
@@ -91,7 +91,7 @@ Public Class Excel2010AddInTests
         End Using
     End Sub
 
-    ' Job 5: the options pane saves the settings, which the next start reads.
+    ' The options pane saves the settings, which the next start reads.
     <Fact>
     Public Sub TheOptionsPaneSavesWhatTheNextStartReads()
         Using server As New ServerRun
@@ -108,7 +108,7 @@ Public Class Excel2010AddInTests
         End Using
     End Sub
 
-    ' Job 6: the PDF of the sheets is made and registered to the meeting chosen in the calendar.
+    ' The PDF of the sheets is made and registered to the meeting chosen in the calendar.
     <Fact>
     Public Sub UploadPdfRegistersTheWorkbookToAMeeting()
         Using server As New ServerRun
@@ -127,7 +127,7 @@ Public Class Excel2010AddInTests
         End Using
     End Sub
 
-    ' Job 8: the licence dialog shows; the licence is checked again after it and stays closed.
+    ' The licence dialog shows; the licence is checked again after it and stays closed.
     <Fact>
     Public Sub TheLicenceIsCheckedAgainAfterItsDialog()
         Dim run As New ExcelRun("14.0", Sub(r) r.Click("Button_Licence"), addIn:=addIn)
@@ -136,13 +136,13 @@ Public Class Excel2010AddInTests
         Assert.False(Ribbon().Button_Licence.Checked)
     End Sub
 
-    ' Job 9: Help starts the help file of the install folder.
+    ' Help starts the help file of the install folder.
     <Fact>
     Public Sub HelpStartsTheHelpFile()
         Assert.True(HelpFileRuns(Function() New ExcelRun("14.0", Sub(r) r.Click("Button_Help"), addIn:=addIn)))
     End Sub
 
-    ' Job 10: connect, change the room (the connect's socket is let go first), send the screen to
+    ' Connect, change the room (the connect's socket is let go first), send the screen to
     ' the room and group, disconnect.
     <Fact>
     Public Sub TheScreenIsSentToTheChosenRoom()

@@ -24,7 +24,7 @@ Public Class ExcelAddInTests
     ''' <summary>What the UDP listener gets from that: the screen's address, then the show's end.</summary>
     Friend Shared ReadOnly SentToTheSecondRoom As String() = {"annotation-showfile,http://127.0.0.1:" & ServerRun.HttpPort & "/relay/getfile.php?room=r2&file=slideshow.jpg,r2,G1", "annotation-showend,,r2,G1"}
 
-    ' Job 1: in Excel 2013 the start reads the settings and keeps the licence gate closed; an OEM
+    ' In Excel 2013 the start reads the settings and keeps the licence gate closed; an OEM
     ' "@meeting" start asks the resource library for its titles, and reports that it is missing.
     <Fact>
     Public Sub StartIn2013ReadsTheSettingsBehindAClosedLicence()
@@ -54,7 +54,7 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 2: the ribbon's load applies its labels; at 100 % the icons stay the designer's.
+    ' The ribbon's load applies its labels; at 100 % the icons stay the designer's.
     <Fact>
     Public Sub RibbonLoadAppliesTheLabels()
         Dim labels As String() = Nothing
@@ -63,7 +63,7 @@ Public Class ExcelAddInTests
         Assert.Equal(100, ThisAddIn.oDPIX)
     End Sub
 
-    ' Job 3: a workbook whose PDF was made shows the groups with Preview on; closing the last
+    ' A workbook whose PDF was made shows the groups with Preview on; closing the last
     ' workbook hides them and the sheet list.
     <Fact>
     Public Sub OpeningAWorkbookShowsItsGroupsAndClosingTheLastHidesThem()
@@ -84,7 +84,7 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 4: the sheet list shows the sheets with content (Notes starts with a number); an unticked sheet
+    ' The sheet list shows the sheets with content (Notes starts with a number); an unticked sheet
     ' is kept in the workbook.
     <Fact>
     Public Sub TheSheetListKeepsAnUntickedSheetInTheWorkbook()
@@ -104,7 +104,7 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 5: the options pane refuses a server address without a path, then saves the settings
+    ' The options pane refuses a server address without a path, then saves the settings
     ' (the password encrypted) and closes.
     <Fact>
     Public Sub TheOptionsPaneChecksAndSavesTheSettings()
@@ -148,7 +148,7 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 6: the server found by UPnP, the PDF of the sheets is made, with a bookmark for each sheet
+    ' The server found by UPnP, the PDF of the sheets is made, with a bookmark for each sheet
     ' not left out, registered to the meeting chosen in the calendar, and shown.
     <Fact>
     Public Sub UploadPdfRegistersTheSheetsToAMeeting()
@@ -221,7 +221,7 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 7: Preview opens the PDF made for the workbook in the viewer, with its page count.
+    ' Preview opens the PDF made for the workbook in the viewer, with its page count.
     <Fact>
     Public Sub PreviewShowsThePdfMadeForTheWorkbook()
         Using server As New ServerRun
@@ -242,7 +242,7 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 8: the licence server refuses an activation; its answer is shown and the licence stays closed.
+    ' The licence server refuses an activation; its answer is shown and the licence stays closed.
     <Fact>
     Public Sub TheLicenceServerRefusesAnActivation()
         Using server As New ServerRun
@@ -263,13 +263,13 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
-    ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    ' Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
         Assert.True(HelpFileRuns(Function() New ExcelRun("15.0", Sub(r) r.Click("Button_Help"))))
     End Sub
 
-    ' Job 10: connect (autoconfig, login, rooms), choose a room and group, send the screen (relay,
+    ' Connect (autoconfig, login, rooms), choose a room and group, send the screen (relay,
     ' UDP broadcast and message server), then disconnect.
     <Fact>
     Public Sub TheScreenIsSentToTheChosenRoom()

@@ -53,7 +53,7 @@ Public Class MeetingJobsTests
         Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
     End Function
 
-    ' Job 3: one device found by UPnP is taken as is; autoconfig's address is handed on.
+    ' One device found by UPnP is taken as is; autoconfig's address is handed on.
     <Fact>
     Public Sub OneServerFoundByUPnPIsTakenAsIs()
         Using server As New ServerRun
@@ -66,7 +66,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 3: of several devices, the one chosen in DialogServer is used.
+    ' Of several devices, the one chosen in DialogServer is used.
     <Fact>
     Public Sub SeveralServersFoundAreChosenInDialogServer()
         Using server As New ServerRun(Function(seed) seed.Replace("telnoNor E-Server Main", "Some printer" & vbLf & "telnoNor E-Server East" & vbLf & "telnoNor E-Server West"))
@@ -80,7 +80,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 3: the servers autolist names are offered, and the chosen one becomes the address.
+    ' The servers autolist names are offered, and the chosen one becomes the address.
     <Fact>
     Public Sub AutolistEntriesAreChosenInDialogServer()
         Using server As New ServerRun(Function(seed) seed.Replace("[autolist]", "[autolist]" & vbLf & "127.0.0.1:18080/ivserver3;Main office"))
@@ -103,7 +103,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 4: a wrong password is refused with the program's own message, nothing is listed, and the program ends.
+    ' A wrong password is refused with the program's own message, nothing is listed, and the program ends.
     <Fact>
     Public Sub ARefusedLoginShowsTheMessage()
         Using server As New ServerRun
@@ -114,7 +114,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 5: this month's meetings, their rooms' legend and bold days; another month; the views.
+    ' This month's meetings, their rooms' legend and bold days; another month; the views.
     <Fact>
     Public Sub TheMonthsMeetingsAreShownAndAnotherMonthIsLoaded()
         Dim nextMonth As Date = New Date(Today.Year, Today.Month, 1).AddMonths(1)
@@ -143,7 +143,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 6: a double-click opens the meeting with its members and documents.
+    ' A double-click opens the meeting with its members and documents.
     <Fact>
     Public Sub DoubleClickingAMeetingOpensItWithMembersAndDocuments()
         Using server As New ServerRun
@@ -192,7 +192,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 7: Add opens a new meeting with the next free number and the rooms.
+    ' Add opens a new meeting with the next free number and the rooms.
     <Fact>
     Public Sub AddOpensANewMeetingWithTheNextNumberAndTheRooms()
         Using server As New ServerRun
@@ -287,7 +287,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 8: a Google Calendar event becomes a new meeting, with its attendees and room, and is sent.
+    ' A Google Calendar event becomes a new meeting, with its attendees and room, and is sent.
     <Fact>
     Public Sub AGoogleCalendarEventIsImportedAndSent()
         Using server As New ServerRun
@@ -325,7 +325,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 9: a meeting is sent with a new document, and the program closes as it does after a send.
+    ' A meeting is sent with a new document, and the program closes as it does after a send.
     <Fact>
     Public Sub SendingAMeetingStoresItsNewDocument()
         Using server As New ServerRun
@@ -373,7 +373,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 10: a member is removed, another found by a search is added, and the earlier ones stay.
+    ' A member is removed, another found by a search is added, and the earlier ones stay.
     <Fact>
     Public Sub MembersAreRemovedSearchedAndAdded()
         Using server As New ServerRun
@@ -403,7 +403,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 11: server documents are deleted and the list reloads; a .xdw needs DocuWorks.
+    ' Server documents are deleted and the list reloads; a .xdw needs DocuWorks.
     <Fact>
     Public Sub ServerDocumentsAreDeletedAndTheListReloads()
         Using server As New ServerRun
@@ -428,7 +428,7 @@ Public Class MeetingJobsTests
         End Using
     End Sub
 
-    ' Job 12: F1 and the help label open the meeting help file, looked up beside the program.
+    ' F1 and the help label open the meeting help file, looked up beside the program.
     <Fact>
     Public Sub HelpNamesTheMeetingHelpFile()
         Using server As New ServerRun

@@ -12,7 +12,7 @@ Public Class PowerPoint2013AddInTests
         Return Globals.Ribbons.Ribbon1
     End Function
 
-    ' Job 1: the tab shows in PowerPoint 2013 only, which reads the settings behind a closed licence.
+    ' The tab shows in PowerPoint 2013 only, which reads the settings behind a closed licence.
     <Theory>
     <InlineData("15.0", True)>
     <InlineData("14.0", False)>
@@ -27,7 +27,7 @@ Public Class PowerPoint2013AddInTests
         End Using
     End Sub
 
-    ' Job 2: a presentation whose PDF was made turns Preview on under the PDF's name; closing the last
+    ' A presentation whose PDF was made turns Preview on under the PDF's name; closing the last
     ' presentation hides the groups.
     <Fact>
     Public Sub OpeningAPresentationWithItsPdfTurnsPreviewOn()
@@ -49,7 +49,7 @@ Public Class PowerPoint2013AddInTests
         End Using
     End Sub
 
-    ' Job 5: each slide of a show is sent to the room (with none chosen, "#room1"), the show's end is
+    ' Each slide of a show is sent to the room (with none chosen, "#room1"), the show's end is
     ' announced when the show ends, and a second show of the same presentation is sent as the first.
     <Fact>
     Public Sub EachShowIsSentAndItsEndAnnounced()

@@ -23,7 +23,7 @@ Public Class PowerPointAddInTests
         Return pres.Slides(slide).Shapes(name).TextFrame.TextRange.Text
     End Function
 
-    ' Job 1: in PowerPoint 2010 the start reads the settings and keeps the licence gate closed; an
+    ' In PowerPoint 2010 the start reads the settings and keeps the licence gate closed; an
     ' OEM "@meeting" start asks the resource library for its titles, and reports that it is missing.
     <Fact>
     Public Sub StartIn2010ReadsTheSettingsBehindAClosedLicence()
@@ -52,7 +52,7 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 2: the ribbon's load applies its labels and the tab's title.
+    ' The ribbon's load applies its labels and the tab's title.
     <Fact>
     Public Sub RibbonLoadAppliesTheLabelsAndTheTabTitle()
         Dim labels As String() = Nothing
@@ -61,7 +61,7 @@ Public Class PowerPointAddInTests
         Assert.Equal("telnoNor Viewer", Ribbon().telnoNorViewerTab1.Label)
     End Sub
 
-    ' Job 3: a presentation whose PDF was made turns Preview on, under the PDF's name; closing the
+    ' A presentation whose PDF was made turns Preview on, under the PDF's name; closing the
     ' last presentation closes the slide list and hides the groups.
     <Fact>
     Public Sub OpeningAPresentationWithItsPdfTurnsPreviewOnAndClosingTheLastHidesTheGroups()
@@ -83,7 +83,7 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 4: a theme change gives the panes its colour.
+    ' A theme change gives the panes its colour.
     <Fact>
     Public Sub AThemeChangeGivesThePanesItsColour()
         Dim run As New PowerPointRun("14.0", Sub(r) r.Host.ChangeTheme(3))
@@ -91,7 +91,7 @@ Public Class PowerPointAddInTests
         Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\Microsoft\Office\14.0", False)
     End Sub
 
-    ' Job 5: the slide list shows the shown slides by their levels, titles and ticks; a rename,
+    ' The slide list shows the shown slides by their levels, titles and ticks; a rename,
     ' an untick and a move left are kept in the presentation and read again after it is reopened.
     <Fact>
     Public Sub TheSlideListKeepsItsChangesInThePresentation()
@@ -154,7 +154,7 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 6: Settings opens the options pane with its title and the stored settings; closing the
+    ' Settings opens the options pane with its title and the stored settings; closing the
     ' pane turns the toggle off.
     <Fact>
     Public Sub SettingsOpensTheOptionsPane()
@@ -202,7 +202,7 @@ Public Class PowerPointAddInTests
         End Using
     End Function
 
-    ' Job 7: the server found by UPnP, the slides' PDF, with bookmarks from the slide list (the
+    ' The server found by UPnP, the slides' PDF, with bookmarks from the slide list (the
     ' unticked slide left out), is registered to the meeting chosen in the calendar and shown.
     <Fact>
     Public Sub UploadPdfRegistersTheSlidesToAMeeting()
@@ -245,7 +245,7 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 8: Preview opens the PDF made for the presentation in the viewer.
+    ' Preview opens the PDF made for the presentation in the viewer.
     <Fact>
     Public Sub PreviewShowsThePdfMadeForThePresentation()
         Using server As New ServerRun
@@ -262,7 +262,7 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 9: Licence opens the licence dialog; after it the licence stays closed and the toggle resets.
+    ' Licence opens the licence dialog; after it the licence stays closed and the toggle resets.
     <Fact>
     Public Sub LicenceOpensTheLicenceDialog()
         Using server As New ServerRun
@@ -274,13 +274,13 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
-    ' Job 10: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    ' Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
         Assert.True(HelpFileRuns(Function() New PowerPointRun("14.0", Sub(r) r.Click("Button_Help"))))
     End Sub
 
-    ' Job 11: connect (autoconfig, login, rooms), choose a room and group, run the show: each slide
+    ' Connect (autoconfig, login, rooms), choose a room and group, run the show: each slide
     ' shown is sent to the relay and announced (UDP and message server), then the show's end.
     <Fact>
     Public Sub EachSlideOfTheShowIsSentToTheChosenRoom()

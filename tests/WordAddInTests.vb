@@ -35,7 +35,7 @@ Public Class WordAddInTests
         Return items.SelectMany(Function(o) {dashes & o.Title & "@" & o.PageNumber}.Concat(Outline(o.Items, dashes & "-"))).ToArray()
     End Function
 
-    ' Job 1: in Word 2010 the start reads the settings and keeps the licence gate closed; an OEM
+    ' In Word 2010 the start reads the settings and keeps the licence gate closed; an OEM
     ' "@meeting" start asks the resource library for its titles, and reports that it is missing.
     <Fact>
     Public Sub StartIn2010ReadsTheSettingsBehindAClosedLicence()
@@ -68,7 +68,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 2: the ribbon's load applies its labels; at 100 % the icons stay the designer's.
+    ' The ribbon's load applies its labels; at 100 % the icons stay the designer's.
     <Fact>
     Public Sub RibbonLoadAppliesTheLabels()
         Dim labels As String() = Nothing
@@ -77,7 +77,7 @@ Public Class WordAddInTests
         Assert.Equal(100, ThisAddIn.oDPIX)
     End Sub
 
-    ' Job 3: each document window gets its own panes, found again when the window is activated and
+    ' Each document window gets its own panes, found again when the window is activated and
     ' disposed when its document closes, past the twentieth window too; a document whose PDF was
     ' made names it for Preview, which the closed licence keeps disabled.
     <Fact>
@@ -111,7 +111,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 4: the heading list shows the three heading levels with their numbers; an unticked heading
+    ' The heading list shows the three heading levels with their numbers; an unticked heading
     ' is kept in the document; a click selects its paragraph, the node already selected too; saving
     ' builds the list again and leaves the selection where it was.
     <Fact>
@@ -191,7 +191,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 5: Settings opens the options pane with its title and the stored settings; closing the
+    ' Settings opens the options pane with its title and the stored settings; closing the
     ' pane turns the toggle off.
     <Fact>
     Public Sub SettingsOpensTheOptionsPane()
@@ -210,7 +210,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 6: the PDF of the document is made, with bookmarks for the headings not left out at their
+    ' The PDF of the document is made, with bookmarks for the headings not left out at their
     ' pages, registered to the meeting chosen in the calendar, and shown; the meeting's number is
     ' written into the document.
     <Fact>
@@ -252,7 +252,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 7: Preview opens the PDF made for the document in the viewer.
+    ' Preview opens the PDF made for the document in the viewer.
     <Fact>
     Public Sub PreviewShowsThePdfMadeForTheDocument()
         Using server As New ServerRun
@@ -269,7 +269,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 8: Licence opens the licence dialog; after it the licence stays closed and the toggle resets.
+    ' Licence opens the licence dialog; after it the licence stays closed and the toggle resets.
     <Fact>
     Public Sub LicenceOpensTheLicenceDialog()
         Using server As New ServerRun
@@ -281,7 +281,7 @@ Public Class WordAddInTests
         End Using
     End Sub
 
-    ' Job 9: Help starts the help file of the install folder (here a stand-in that notes it ran).
+    ' Help starts the help file of the install folder (here a stand-in that notes it ran).
     <Fact>
     Public Sub HelpStartsTheHelpFile()
         Assert.True(HelpFileRuns(Function() New WordRun(addIn, "14.0", Sub(r) r.Click("Button_Help"))))
