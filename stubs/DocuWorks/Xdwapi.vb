@@ -1,7 +1,7 @@
 ' Plain stand-in for the DocuWorks toolkit .NET interop (XdwApiNet, FujiXerox.DocuWorks.Toolkit.Xdwapi).
 ' It is not the toolkit and converts nothing: it holds only the types and calls FormPDFDialog makes
 ' (.xdw/.xbd to PDF) and answers as a machine without the DocuWorks toolkit does. Every call returns
-' the error code 0x80040001, which getDocWorkError (FormPDFDialog.2.vb) maps to MSG_PDFDailog_MSG209
+' the error code 0x80040001, which getDocWorkError (FormPDFDialog.Fields.vb) maps to MSG_PDFDailog_MSG209
 ' ("DocuWorks is not installed."). The enum values are this file's own.
 Namespace FujiXerox.DocuWorks.Toolkit
 
