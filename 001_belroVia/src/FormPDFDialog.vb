@@ -76,7 +76,7 @@ Public Class FormPDFDialog
         Dim stylename As String = ""
         Dim skipsw(1000) As Boolean
         Dim loop1 As Integer
-        Dim XPosTop2 As Integer
+        Dim paragraphCount As Integer
         Dim j As Integer
         Dim level As Integer
         Dim n As Integer
@@ -278,7 +278,7 @@ Public Class FormPDFDialog
         tbl_max = 0
         level = 1
         loop1 = 0
-        XPosTop2 = Globals.ThisAddIn.Application.ActiveDocument.Paragraphs.Count
+        paragraphCount = Globals.ThisAddIn.Application.ActiveDocument.Paragraphs.Count
         Dim tmpdis As String
         tmpdis = ""
         Try
@@ -287,7 +287,7 @@ Public Class FormPDFDialog
         End Try
         Dim disline() As String
         disline = tmpdis.Split(vbLf)
-        For loop1 = 1 To XPosTop2
+        For loop1 = 1 To paragraphCount
             Application.DoEvents()
             topic = Globals.ThisAddIn.Application.ActiveDocument.Paragraphs(loop1).Range.Text
             If Globals.ThisAddIn.Application.ActiveDocument.Paragraphs(loop1).Range.InlineShapes IsNot Nothing Then
