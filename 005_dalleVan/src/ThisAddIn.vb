@@ -478,7 +478,7 @@ Partial Public NotInheritable Class ThisAddIn
 
 
     ''' <summary>
-    ''' Theme 1, 2 and 3 map to fixed colours. A missing Office key (dwType stays 0) or any other
+    ''' Theme 1, 2 and 3 map to fixed colours. A missing Office key (iTheme stays 0) or any other
     ''' value leaves oBackColor unchanged. The default theme is 1 for version 12.0 and 2 otherwise.
     ''' </summary>
     Public Shared Sub GetBackColor()
@@ -489,23 +489,23 @@ Partial Public NotInheritable Class ThisAddIn
 
         regkeyL = Registry.CurrentUser.OpenSubKey(regkeyName + oVersion + "\Common")
 
-        Dim dwType As Integer
+        Dim iTheme As Integer
 
         If regkeyL IsNot Nothing Then
             If oVersion = "12.0" Then
-                dwType = regkeyL.GetValue("Theme", 1)
+                iTheme = regkeyL.GetValue("Theme", 1)
             Else
-                dwType = regkeyL.GetValue("Theme", 2)
+                iTheme = regkeyL.GetValue("Theme", 2)
             End If
             regkeyL.Close()
         End If
-        If dwType = 1 Then   'Blue
+        If iTheme = 1 Then   'Blue
             oBackColor = Color.FromArgb(213, 228, 242)
         End If
-        If dwType = 2 Then    'silver 238 238 244
+        If iTheme = 2 Then    'silver 238 238 244
             oBackColor = Color.FromArgb(238, 238, 244)
         End If
-        If dwType = 3 Then
+        If iTheme = 3 Then
 
             oBackColor = Color.FromArgb(235, 235, 235)
         End If
