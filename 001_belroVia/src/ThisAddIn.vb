@@ -239,13 +239,7 @@ Partial Public NotInheritable Class ThisAddIn
         If Not FlagWindow Then
             ' myMax_Count only grows. Closing a window never gives back its slot.
             myMax_Count = myMax_Count + 1
-            If myMax_Count > UBound(tbl_myWindow) Then
-                ReDim Preserve tbl_myControlL(myMax_Count)
-                ReDim Preserve tbl_myControlO(myMax_Count)
-                ReDim Preserve tbl_myTaskPaneL(myMax_Count)
-                ReDim Preserve tbl_myTaskPaneO(myMax_Count)
-                ReDim Preserve tbl_myWindow(myMax_Count)
-            End If
+            GrowTables()
 
             myControlL = New UserControlList()
             myTaskPaneL = Me.CustomTaskPanes.Add(myControlL, My.Resources.TITLE_BOOKMARK, Application.ActiveWindow)
@@ -323,16 +317,10 @@ L0:
 
         If Not FlagWindow Then
             myMax_Count = myMax_Count + 1
+            GrowTables()
 
             myControlL = New UserControlList()
             myTaskPaneL = Me.CustomTaskPanes.Add(myControlL, My.Resources.TITLE_BOOKMARK, Application.ActiveWindow)
-            If myMax_Count > UBound(tbl_myWindow) Then
-                ReDim Preserve tbl_myControlL(myMax_Count)
-                ReDim Preserve tbl_myControlO(myMax_Count)
-                ReDim Preserve tbl_myTaskPaneL(myMax_Count)
-                ReDim Preserve tbl_myTaskPaneO(myMax_Count)
-                ReDim Preserve tbl_myWindow(myMax_Count)
-            End If
             ' Unlike the new-document path, panes created on open have their dock restriction
             ' cleared.
             myTaskPaneL.DockPositionRestrict = Office.MsoCTPDockPositionRestrict.msoCTPDockPositionRestrictNone
@@ -547,6 +535,19 @@ L0:
 
         'ละเอียด 26/09/2558 Disabledrop down PreView
         Globals.Ribbons.Ribbon1.Button_Preview.Enabled = False
+    End Sub
+
+    ''' <summary>
+    ''' Grows the tables when myMax_Count has passed their last slot.
+    ''' </summary>
+    Private Sub GrowTables()
+        If myMax_Count > UBound(tbl_myWindow) Then
+            ReDim Preserve tbl_myControlL(myMax_Count)
+            ReDim Preserve tbl_myControlO(myMax_Count)
+            ReDim Preserve tbl_myTaskPaneL(myMax_Count)
+            ReDim Preserve tbl_myTaskPaneO(myMax_Count)
+            ReDim Preserve tbl_myWindow(myMax_Count)
+        End If
     End Sub
 
     ''' <summary>

@@ -74,9 +74,7 @@ Partial Public NotInheritable Class ThisAddIn
     ' A new slot is taken and both panes are created for this window. The panes are stored in
     ' the tables under the same index as the caption.
     If myFind = False Then
-      If myMax_Count >= UBound(tbl_myWindow) Then
-        ReDim Preserve tbl_myControlL(myMax_Count * 2), tbl_myControlO(myMax_Count * 2), tbl_myTaskPaneL(myMax_Count * 2), tbl_myTaskPaneO(myMax_Count * 2), tbl_myWindow(myMax_Count * 2)
-      End If
+      GrowTables()
       myMax_Count = myMax_Count + 1
 
       myControlL = New UserControlList
@@ -152,9 +150,7 @@ Err_Handler:
     Next
 
     If myFind = False Then
-      If myMax_Count >= UBound(tbl_myWindow) Then
-        ReDim Preserve tbl_myControlL(myMax_Count * 2), tbl_myControlO(myMax_Count * 2), tbl_myTaskPaneL(myMax_Count * 2), tbl_myTaskPaneO(myMax_Count * 2), tbl_myWindow(myMax_Count * 2)
-      End If
+      GrowTables()
       myMax_Count = myMax_Count + 1
 
       myControlL = New UserControlList
@@ -382,6 +378,13 @@ Err_Handler:
     Globals.Ribbons.Ribbon1.Button_Preview.Enabled = False
 
 
+  End Sub
+
+  ' Doubles the tables before a new slot would pass their last one.
+  Private Sub GrowTables()
+    If myMax_Count >= UBound(tbl_myWindow) Then
+      ReDim Preserve tbl_myControlL(myMax_Count * 2), tbl_myControlO(myMax_Count * 2), tbl_myTaskPaneL(myMax_Count * 2), tbl_myTaskPaneO(myMax_Count * 2), tbl_myWindow(myMax_Count * 2)
+    End If
   End Sub
 
   Public Sub Initialize_Panel(no As String)
