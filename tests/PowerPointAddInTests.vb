@@ -93,11 +93,12 @@ Public Class PowerPointAddInTests
 
     ' The slide list shows the shown slides by their levels, titles and ticks; a rename,
     ' an untick and a move left are kept in the presentation and read again after it is reopened.
+    ' A node chosen with the arrow keys, without a click, is renamed on its own slide.
     <Fact>
     Public Sub TheSlideListKeepsItsChangesInThePresentation()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            Dim before As String() = Nothing, after As String() = Nothing, shown As Integer
+            Dim before As String() = Nothing, after As String() = Nothing, shown As Integer, renamed As String = Nothing
             Dim run As New PowerPointRun("14.0",
                                          Sub(r)
                                              r.ClickBehindLicence(Ribbon().Button_SlideList)
@@ -115,10 +116,15 @@ Public Class PowerPointAddInTests
                                              r.Host.Open(PowerPointRun.Deck)
                                              ThisAddIn.myControlL.LoadItems()
                                              after = Texts(tree.Nodes)
+                                             Dim agenda = tree.Nodes(0).Nodes(0)
+                                             tree.SelectedNode = agenda
+                                             UiRunner.Raise(tree, "OnAfterLabelEdit", New NodeLabelEditEventArgs(agenda, "Plan"))
+                                             renamed = ShapeText(r.Host.Application.ActivePresentation, 2, "telnoNor-Desc")
                                          End Sub)
             Assert.Equal({"Quarterly review[Agenda[Sales],Questions (off)]"}, before)
             Assert.Equal(3, shown)
             Assert.Equal({"Quarterly review[Agenda,Sales by region (off),Questions (off)]"}, after)
+            Assert.Equal("Plan", renamed)
             Dim pres = New PowerPoint.Application("14.0").Presentations.Open(PowerPointRun.Deck)
             Assert.Equal({"Sales by region", "off", "2"}, {ShapeText(pres, 3, "telnoNor-Desc"), ShapeText(pres, 3, "telnoNor-Hidden"), ShapeText(pres, 3, "telnoNor-Level")})
         End Using

@@ -344,8 +344,7 @@ Public Class UserControlList
         ' スライドタイトル変更時
 
         Dim slide As Microsoft.Office.Interop.PowerPoint.Slide
-        ' The slide is found by g_curr_slideid, which Click sets, not by the edited node's Tag.
-        ' Click must have run on this node before the edit.
+        ' The slide is found by g_curr_slideid, which the node's selection sets.
         slide = PPApp.ActivePresentation.Slides.FindBySlideID(g_curr_slideid)
 
         Try
@@ -367,6 +366,8 @@ Public Class UserControlList
         Me.Button_Right.Enabled = False
 
         If e.Node IsNot Nothing Then
+            ' The selected node's slide, by click or by the arrow keys, is the one edited and moved.
+            g_curr_slideid = CInt(e.Node.Tag)
             ' Root nodes (Level 0) are already at slide level 1 and cannot be promoted.
             If e.Node.Level < 1 Then
                 Me.Button_Left.Enabled = False
@@ -460,7 +461,7 @@ Public Class UserControlList
 
     Private Sub Button_Right_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Right.Click
         ' Tree Level is zero-based and slide level is Level + 1, so Level + 2 moves the slide one
-        ' level deeper. Like Button_Left, this uses g_curr_slideid, so it must match SelectedNode.
+        ' level deeper. Like Button_Left, this uses g_curr_slideid, the selected node's slide.
         Call setSlideLevel(g_curr_slideid, Me.AdvTree1.SelectedNode.Level + 2)
 
         Dim c As Integer
