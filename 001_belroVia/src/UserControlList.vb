@@ -98,18 +98,18 @@ Public Class UserControlList
         maxParagraphs = WordApp.ActiveDocument.Paragraphs.Count
 
         '初期化
-        ReDim buf_maxlvl1(100)
-        ReDim buf_maxlvl2(100)
-        ReDim buf_maxlvl3(100)
+        ReDim buf_maxlvl1(word_max_entry)
+        ReDim buf_maxlvl2(word_max_entry)
+        ReDim buf_maxlvl3(word_max_entry)
         Dim buf_maxlvl1_cnt As Integer
         Dim buf_maxlvl2_cnt As Integer
         Dim buf_maxlvl3_cnt As Integer
 
         buf_count1 = 0
         buf_currlvl2 = 0
-        ReDim buf_parent1(100)
+        ReDim buf_parent1(word_max_entry)
         buf_currlvl3 = 0
-        ReDim buf_parent2(100)
+        ReDim buf_parent2(word_max_entry)
         Dim no_of_table As Integer
         Dim i_para As Integer
         Dim Hit As Boolean
