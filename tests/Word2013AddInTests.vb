@@ -28,7 +28,7 @@ Public Class Word2013AddInTests
         End Using
     End Sub
 
-    ' Each window gets its own panes, found again when activated; closing a document in the
+    ' Each window gets its own panes, found again when activated (after a save renamed it too); closing a document in the
     ' background disposes its panes, not the active window's; the found PDF is named for Preview;
     ' past the twentieth window a new one still gets its panes.
     <Fact>
@@ -43,21 +43,24 @@ Public Class Word2013AddInTests
                                        Dim first = ThisAddIn.myControlL
                                        r.Host.NewDocument()
                                        Dim second = ThisAddIn.myControlL
+                                       r.Host.Save()
                                        r.Host.Activate(report)
                                        Dim back As Boolean = ThisAddIn.myControlL Is first
                                        r.Host.Activate(r.Host.Application.Documents(2))
+                                       Dim again As Boolean = ThisAddIn.myControlL Is second
                                        r.Host.Run(Sub() report.Close())
-                                       found = {first IsNot second, back, first.IsDisposed, second.IsDisposed, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
+                                       found = {first IsNot second, back, again, first.IsDisposed, second.IsDisposed, ThisAddIn.saveFilename, Ribbon().Button_Preview.Enabled}
                                        For n As Integer = 1 To 20
                                            r.Host.NewDocument()
                                        Next
                                        many = ThisAddIn.myTaskPaneL.Window Is r.Host.Application.ActiveWindow AndAlso ThisAddIn.myControlL IsNot second
                                    End Sub,
                                    prepare:=Sub(d) AddProperty(d, telnoNorViewerWord2013AddIn.My.Resources.MSG_PDFDailog_DocID, "5"))
-            Assert.Equal(New Object() {True, True, True, False, "Report.pdf", False}, found)
+            Assert.Equal(New Object() {True, True, True, True, False, "Report.pdf", False}, found)
             Assert.True(many)
             Assert.Empty(run.Ui.Messages)
             Assert.Null(run.Host.LastError)
+            IO.File.Delete(IO.Path.GetFullPath("Document1.docx"))
         End Using
     End Sub
 

@@ -52,10 +52,10 @@ Partial Public NotInheritable Class ThisAddIn
     Private tbl_myTaskPaneL(20) As Microsoft.Office.Tools.CustomTaskPane
     Private tbl_myTaskPaneO(20) As Microsoft.Office.Tools.CustomTaskPane
     ''' <summary>
-    ''' This is the window caption for each slot and the only key used to find a window's panes. A
-    ''' closed window's entry is set to "", and the slot is never reused.
+    ''' This is the window for each slot and the only key used to find a window's panes. A closed
+    ''' window's entry is set to Nothing, and the slot is never reused.
     ''' </summary>
-    Private tbl_myWindow(20) As String
+    Private tbl_myWindow(20) As Word.Window
 
     Public Shared myControlL As UserControlList
     Public Shared myTaskPaneL As Microsoft.Office.Tools.CustomTaskPane
@@ -225,10 +225,10 @@ Partial Public NotInheritable Class ThisAddIn
 
         Dim FlagWindow As Boolean = False
 
-        ' Looks for an existing slot by the active window's caption, so a window that already has
-        ' panes gets no second pair.
+        ' Looks for an existing slot by the active window, so a window that already has panes gets
+        ' no second pair.
         For n As Integer = 1 To myMax_Count
-            If tbl_myWindow(n) = Application.ActiveWindow.Caption Then
+            If tbl_myWindow(n) Is Application.ActiveWindow Then
                 FlagWindow = True
                 myControlL = tbl_myControlL(n)
                 myControlO = tbl_myControlO(n)
@@ -257,7 +257,7 @@ Partial Public NotInheritable Class ThisAddIn
             tbl_myControlO(myMax_Count) = myControlO
             tbl_myTaskPaneO(myMax_Count) = myTaskPaneO
 
-            tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+            tbl_myWindow(myMax_Count) = Application.ActiveWindow
         End If
 
         ' Shows the edit group for every new document, whatever the licence state.
@@ -280,7 +280,7 @@ L0:
 
         On Error GoTo L0
         For n As Integer = 1 To myMax_Count
-            If tbl_myWindow(n) = Application.ActiveWindow.Caption Then
+            If tbl_myWindow(n) Is Application.ActiveWindow Then
                 myControlL = tbl_myControlL(n)
                 myTaskPaneL = tbl_myTaskPaneL(n)
                 ' Syncs the heading-list button to the activated window's own pane. The settings
@@ -307,7 +307,7 @@ L0:
         Dim FlagWindow As Boolean = False
 
         For n As Integer = 1 To myMax_Count
-            If tbl_myWindow(n) = Application.ActiveWindow.Caption Then
+            If tbl_myWindow(n) Is Application.ActiveWindow Then
                 FlagWindow = True
                 myControlL = tbl_myControlL(n)
                 myControlO = tbl_myControlO(n)
@@ -337,7 +337,7 @@ L0:
             tbl_myControlO(myMax_Count) = myControlO
             tbl_myTaskPaneO(myMax_Count) = myTaskPaneO
 
-            tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+            tbl_myWindow(myMax_Count) = Application.ActiveWindow
         End If
 
         Globals.Ribbons.Ribbon1.Group_Edit.Visible = True
@@ -370,8 +370,8 @@ L0:
         On Error GoTo L0
 
         For n As Integer = 1 To myMax_Count
-            ' Matches on the active window's caption, not on Doc.
-            If tbl_myWindow(n) = Application.ActiveWindow.Caption Then
+            ' Matches on the active window, not on Doc.
+            If tbl_myWindow(n) Is Application.ActiveWindow Then
 
                 ' Each pane is hidden before it is disposed.
                 If tbl_myTaskPaneL(n).Visible Then tbl_myTaskPaneL(n).Visible = False
@@ -384,9 +384,9 @@ L0:
 
                 tbl_myControlO(n).Dispose()
 
-                ' Clearing the caption makes later lookups skip this slot. The disposed objects
+                ' Clearing the window makes later lookups skip this slot. The disposed objects
                 ' stay in the tables until shutdown.
-                tbl_myWindow(n) = ""
+                tbl_myWindow(n) = Nothing
                 Exit For
             End If
         Next
@@ -552,7 +552,7 @@ L0:
 
     ''' <summary>
     ''' Accepts only "L" or "O", and any other value does nothing. It does not raise myMax_Count, so
-    ''' it overwrites the pane, control and caption in the current last slot.
+    ''' it overwrites the pane, control and window in the current last slot.
     ''' </summary>
     Public Sub Initialize_Panel(no As String)
         If no = "L" Then
@@ -564,7 +564,7 @@ L0:
             myControlL.BackColor = oBackColor
             tbl_myControlL(myMax_Count) = myControlL
             tbl_myTaskPaneL(myMax_Count) = myTaskPaneL
-            tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+            tbl_myWindow(myMax_Count) = Application.ActiveWindow
         End If
         If no = "O" Then
             myControlO = New UserControlOption()
@@ -574,7 +574,7 @@ L0:
             myControlO.BackColor = oBackColor
             tbl_myControlO(myMax_Count) = myControlO
             tbl_myTaskPaneO(myMax_Count) = myTaskPaneO
-            tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+            tbl_myWindow(myMax_Count) = Application.ActiveWindow
         End If
     End Sub
 

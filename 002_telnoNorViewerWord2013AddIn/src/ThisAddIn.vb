@@ -44,14 +44,14 @@ Partial Public NotInheritable Class ThisAddIn
 
   ''' <summary>
   ''' Per-window tables. Slots 1 to myMax_Count are used and slot 0 is never filled by these
-  ''' handlers. The count only grows: a closed window keeps its slot, and its caption is set to ""
-  ''' so the slot stops matching.
+  ''' handlers. The count only grows: a closed window keeps its slot, and its window is set to
+  ''' Nothing so the slot stops matching.
   ''' </summary>
   Private tbl_myControlL(20) As UserControlList
   Private tbl_myControlO(20) As UserControlOption
   Private tbl_myTaskPaneL(20) As Microsoft.Office.Tools.CustomTaskPane
   Private tbl_myTaskPaneO(20) As Microsoft.Office.Tools.CustomTaskPane
-  Private tbl_myWindow(20) As String
+  Private tbl_myWindow(20) As Microsoft.Office.Interop.Word.Window
   Private myMax_Count As Integer
 
   Private Sub Application_NewDocument(ByVal Doc As Microsoft.Office.Interop.Word.Document) Handles Application.NewDocument
@@ -61,9 +61,9 @@ Partial Public NotInheritable Class ThisAddIn
     myFind = False
 
     For i = 1 To myMax_Count
-      ' Windows are matched only by caption. If the active window's caption is already
+      ' Windows are matched only by the window itself. If the active window is already
       ' registered, its existing panes are reused and no new slot is taken.
-      If tbl_myWindow(i) = Application.ActiveWindow.Caption Then
+      If tbl_myWindow(i) Is Application.ActiveWindow Then
         myFind = True
         myControlL = tbl_myControlL(i)
         myControlO = tbl_myControlO(i)
@@ -72,7 +72,7 @@ Partial Public NotInheritable Class ThisAddIn
     Next
 
     ' A new slot is taken and both panes are created for this window. The panes are stored in
-    ' the tables under the same index as the caption.
+    ' the tables under the same index as the window.
     If myFind = False Then
       GrowTables()
       myMax_Count = myMax_Count + 1
@@ -92,7 +92,7 @@ Partial Public NotInheritable Class ThisAddIn
 
       tbl_myControlO(myMax_Count) = myControlO
       tbl_myTaskPaneO(myMax_Count) = myTaskPaneO
-      tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+      tbl_myWindow(myMax_Count) = Application.ActiveWindow
 
 
     End If
@@ -115,7 +115,7 @@ Err_Handler:
     ' ribbon handlers act on that window. It also syncs the heading-list toggle to the pane's
     ' visibility.
     For i = 1 To myMax_Count
-      If tbl_myWindow(i) = Application.ActiveWindow.Caption Then
+      If tbl_myWindow(i) Is Application.ActiveWindow Then
         myControlL = tbl_myControlL(i)
         myTaskPaneL = tbl_myTaskPaneL(i)
         If myTaskPaneL IsNot Nothing AndAlso myTaskPaneL.Visible = True Then
@@ -141,7 +141,7 @@ Err_Handler:
     myFind = False
 
     For i = 1 To myMax_Count
-      If tbl_myWindow(i) = Application.ActiveWindow.Caption Then
+      If tbl_myWindow(i) Is Application.ActiveWindow Then
         myFind = True
         myControlL = tbl_myControlL(i)
         myControlO = tbl_myControlO(i)
@@ -175,7 +175,7 @@ Err_Handler:
       tbl_myControlO(myMax_Count) = myControlO
       tbl_myTaskPaneO(myMax_Count) = myTaskPaneO
 
-      tbl_myWindow(myMax_Count) = Application.ActiveWindow.Caption
+      tbl_myWindow(myMax_Count) = Application.ActiveWindow
 
 
     End If
@@ -214,10 +214,10 @@ Err_Handler:
   Private Sub AppWord_DocumentBeforeClose(Doc As Microsoft.Office.Interop.Word.Document, ByRef cancel As Boolean) Handles Application.DocumentBeforeClose
     On Error GoTo Err_Handler
     For i = 1 To myMax_Count
-      ' Matches by the closing document's window caption. Each pane (a slot made from the ribbon
-      ' may hold only one) is hidden before it is disposed, and the caption is then cleared so
+      ' Matches by the closing document's window. Each pane (a slot made from the ribbon
+      ' may hold only one) is hidden before it is disposed, and the window is then cleared so
       ' later lookups skip this slot.
-      If tbl_myWindow(i) = Doc.ActiveWindow.Caption Then
+      If tbl_myWindow(i) Is Doc.ActiveWindow Then
 
         If tbl_myTaskPaneL(i)?.Visible Then
           tbl_myTaskPaneL(i).Visible = False
@@ -233,7 +233,7 @@ Err_Handler:
         tbl_myTaskPaneO(i)?.Dispose()
         tbl_myControlO(i)?.Dispose()
 
-        tbl_myWindow(i) = ""
+        tbl_myWindow(i) = Nothing
 
         Exit For
       End If
@@ -389,7 +389,7 @@ Err_Handler:
 
   Public Sub Initialize_Panel(no As String)
     ' The active window's slot, or a new one (the loops start at 1) when it has none yet.
-    Dim slot As Integer = Array.IndexOf(tbl_myWindow, Application.ActiveWindow.Caption, 1, myMax_Count)
+    Dim slot As Integer = Array.IndexOf(tbl_myWindow, Application.ActiveWindow, 1, myMax_Count)
     If slot < 0 Then myMax_Count = myMax_Count + 1 : slot = myMax_Count
     If no = "L" Then
 
@@ -403,7 +403,7 @@ Err_Handler:
 
       tbl_myControlL(slot) = myControlL
       tbl_myTaskPaneL(slot) = myTaskPaneL
-      tbl_myWindow(slot) = Application.ActiveWindow.Caption
+      tbl_myWindow(slot) = Application.ActiveWindow
 
     End If
 
@@ -417,7 +417,7 @@ Err_Handler:
 
       tbl_myControlO(slot) = myControlO
       tbl_myTaskPaneO(slot) = myTaskPaneO
-      tbl_myWindow(slot) = Application.ActiveWindow.Caption
+      tbl_myWindow(slot) = Application.ActiveWindow
 
     End If
 
