@@ -754,6 +754,9 @@ Public Class FormPDFDialog
                         s1 = s1.Replace("　", "")
                         users_hash.Add(s1, tab(6))
                         users_hashx.Add(s1, tab(0))
+                        tbl_user_max = tbl_user_max + 1
+                        tbl_username(tbl_user_max) = tab(0)
+                        tbl_userid(tbl_user_max) = tab(6)
                     End If
                 Next
             End If

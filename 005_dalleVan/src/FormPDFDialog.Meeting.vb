@@ -204,6 +204,9 @@ Partial Public Class FormPDFDialog
                         shopname = shopname.Replace("　", "")
                         users_hash.Add(shopname, userinfo(6))
                         users_hashx.Add(shopname, userinfo(0))
+                        tbl_user_max = tbl_user_max + 1
+                        tbl_username(tbl_user_max) = userinfo(0)
+                        tbl_userid(tbl_user_max) = userinfo(6)
                     End If
 
                 Next

@@ -212,6 +212,9 @@ Partial Public Class FormPDFDialog
                         ' throw ArgumentException, which the WebException handler does not catch.
                         users_hash.Add(data1, p1(6))
                         users_hashx.Add(data1, p1(0))
+                        tbl_user_max = tbl_user_max + 1
+                        tbl_username(tbl_user_max) = p1(0)
+                        tbl_userid(tbl_user_max) = p1(6)
                     End If
                 Next
             Else
