@@ -255,7 +255,7 @@ Partial Public Class FormPDFDialog
             Globals.ThisAddIn.Application.ScreenUpdating = False
 
             Dim ws As Excel.Worksheet
-            For Each ws In Globals.ThisAddIn.Application.ActiveWorkbook.Sheets
+            For Each ws In Globals.ThisAddIn.Application.ActiveWorkbook.Worksheets
                 Dim row_have_value As Boolean
                 row_have_value = False
                 Dim i As Integer
@@ -373,7 +373,7 @@ Partial Public Class FormPDFDialog
         ximestart = 1
         objplus = 0
 
-        For Each obj1 As Excel.Worksheet In Globals.ThisAddIn.Application.ActiveWorkbook.Sheets         'オリジナルのWorkbookのシートに対して
+        For Each obj1 As Excel.Worksheet In Globals.ThisAddIn.Application.ActiveWorkbook.Worksheets         'オリジナルのWorkbookのシートに対して
 
             ' In the all-sheets mode, a sheet without a temporary PDF is skipped entirely and
             ' takes no page number.

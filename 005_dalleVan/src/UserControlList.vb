@@ -75,7 +75,7 @@ Public Class UserControlList
 
         TreeView1.Nodes.Clear()
         Dim aSheet As Microsoft.Office.Interop.Excel.Worksheet
-        For Each aSheet In ExcelApp.ActiveWorkbook.Sheets
+        For Each aSheet In ExcelApp.ActiveWorkbook.Worksheets
             Dim flg As Boolean = False
             ' Only rows 1 to 100 are probed; a sheet whose first non-empty cell lies below row 100
             ' is left out of the tree.

@@ -52,7 +52,7 @@ Public Class HostWindow
             Return
         End If
         Text = IO.Path.GetFileName(book.FullName) & " - Excel " & host.Application.Version
-        For Each sheet As Excel.Worksheet In book.Sheets
+        For Each sheet As Excel.Worksheet In book.Worksheets
             Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .RowHeadersWidth = 50}
             Dim last As Excel.Range = sheet.Cells(1, 1).SpecialCells(Excel.XlCellType.xlCellTypeLastCell)
             For c As Integer = 1 To last.Column

@@ -1,7 +1,8 @@
 ' Plain stand-in of the Excel object model (Microsoft.Office.Interop.Excel / Microsoft.Office.Core),
 ' namespace Microsoft.Office.Interop.Excel: Workbook (an .xlsx file read when opened: its sheets, its
-' custom document properties and its Title; Saved, Save, Close) and Sheets, the workbook's worksheets
-' in order. Reading and writing the file is in XlsxFile.vb.
+' custom document properties and its Title; Saved, Save, Close), Sheets, the workbook's worksheets
+' and chart sheets in order, and Chart, a chart sheet by its name and position. Reading and writing
+' the file is in XlsxFile.vb.
 Imports System.IO
 Imports Microsoft.Office.Core
 
@@ -20,6 +21,7 @@ Namespace Microsoft.Office.Interop.Excel
             BuiltinDocumentProperties = New DocumentProperties(AddressOf MarkChanged)
             Window = New Window(Name)
             Sheets = New Sheets()
+            Worksheets = New Sheets()
             XlsxFile.Load(Me)
             Saved = True
         End Sub
@@ -37,15 +39,11 @@ Namespace Microsoft.Office.Interop.Excel
         ''' <summary>False after a change through the object model, True after opening or saving.</summary>
         Public Property Saved As Boolean
 
-        ''' <summary>The worksheets in their order in the file.</summary>
+        ''' <summary>The worksheets and chart sheets in their order in the file.</summary>
         Public ReadOnly Property Sheets As Sheets
 
-        ''' <summary>The worksheets, as Sheets.</summary>
+        ''' <summary>The worksheets alone, in their order in the file.</summary>
         Public ReadOnly Property Worksheets As Sheets
-            Get
-                Return Sheets
-            End Get
-        End Property
 
         ''' <summary>The custom document properties, read from the file and saved back by Save.</summary>
         Public ReadOnly Property CustomDocumentProperties As DocumentProperties
@@ -77,8 +75,9 @@ Namespace Microsoft.Office.Interop.Excel
             _app.Workbooks.Remove(Me)
         End Sub
 
-        Friend Sub AddSheet(sheet As Worksheet)
+        Friend Sub AddSheet(sheet As Object)
             Sheets.Items.Add(sheet)
+            If TypeOf sheet Is Worksheet Then Worksheets.Items.Add(sheet)
         End Sub
 
         Friend Sub SetActiveSheet(sheet As Worksheet)
@@ -90,13 +89,26 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
     End Class
 
-    ''' <summary>A workbook's worksheets in order, by 1-based position or by name.</summary>
+    ''' <summary>A workbook's sheets in order, by 1-based position or by name.</summary>
     Public Class Sheets
-        Inherits NamedItems(Of Worksheet)
+        Inherits NamedItems(Of Object)
 
         Friend Sub New()
             MyBase.New(Function(s) s.Name, "sheet")
         End Sub
+    End Class
+
+    ''' <summary>A chart sheet: its name and position only; its chart is not drawn.</summary>
+    Public Class Chart
+        Friend Sub New(name As String, index As Integer)
+            Me.Name = name
+            Me.Index = index
+        End Sub
+
+        Public ReadOnly Property Name As String
+
+        ''' <summary>The sheet's 1-based position in the workbook.</summary>
+        Public ReadOnly Property Index As Integer
     End Class
 
 End Namespace

@@ -1,7 +1,8 @@
 ' Plain stand-in of the Excel object model (Microsoft.Office.Interop.Excel / Microsoft.Office.Core):
 ' reading a workbook from its .xlsx file and saving it back, through DocumentFormat.OpenXml. Read: the
-' sheets in workbook.xml order with their cells (shared and inline strings, numbers, booleans, cached
-' formula results), the active tab, the custom file properties (docProps/custom.xml) and the core Title.
+' sheets in workbook.xml order (a chart sheet by its name only) with their cells (shared and inline
+' strings, numbers, booleans, cached formula results), the active tab, the custom file properties
+' (docProps/custom.xml) and the core Title.
 ' Saved: the custom properties and the Title (both in Package.vb, as for Word and PowerPoint).
 Imports System.Globalization
 Imports System.IO
@@ -25,15 +26,18 @@ Namespace Microsoft.Office.Interop.Excel
                 End If
                 For Each entry In wbPart.Workbook.Sheets.Elements(Of S.Sheet)()
                     Dim part = TryCast(wbPart.GetPartById(entry.Id.Value), WorksheetPart)
-                    If part Is Nothing Then Continue For ' a chart sheet
+                    If part Is Nothing Then
+                        book.AddSheet(New Chart(entry.Name.Value, book.Sheets.Count + 1))
+                        Continue For
+                    End If
                     Dim sheet As New Worksheet(book, entry.Name.Value, book.Sheets.Count + 1)
                     ReadCells(part, sst, sheet)
                     book.AddSheet(sheet)
                 Next
-                If book.Sheets.Count = 0 Then Throw New InvalidDataException("The workbook has no worksheet.")
+                If book.Worksheets.Count = 0 Then Throw New InvalidDataException("The workbook has no worksheet.")
                 Dim view = wbPart.Workbook.BookViews?.GetFirstChild(Of S.WorkbookView)()
                 Dim tab = If(view?.ActiveTab Is Nothing, 0, CInt(view.ActiveTab.Value))
-                book.SetActiveSheet(book.Sheets(System.Math.Min(tab, book.Sheets.Count - 1) + 1))
+                book.SetActiveSheet(If(TryCast(book.Sheets(System.Math.Min(tab, book.Sheets.Count - 1) + 1), Worksheet), book.Worksheets(1)))
 
                 Package.LoadProperties(doc, book.CustomDocumentProperties, book.BuiltinDocumentProperties)
             End Using
