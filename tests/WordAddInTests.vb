@@ -77,9 +77,9 @@ Public Class WordAddInTests
         Assert.Equal(100, ThisAddIn.oDPIX)
     End Sub
 
-    ' Each document window gets its own panes, found again when the window is activated and
-    ' disposed when its document closes, past the twentieth window too; a document whose PDF was
-    ' made names it for Preview, which the closed licence keeps disabled.
+    ' Each document window gets its own panes, found again when the window is activated (after a
+    ' save renamed it too) and disposed when its document closes, past the twentieth window too; a
+    ' document whose PDF was made names it for Preview, which the closed licence keeps disabled.
     <Fact>
     Public Sub EachWindowHasItsOwnPanes()
         Using server As New ServerRun
@@ -94,6 +94,7 @@ Public Class WordAddInTests
                                        r.Host.NewDocument()
                                        Dim second = ThisAddIn.myControlL
                                        Dim secondPane As Boolean = ThisAddIn.myTaskPaneL.Window Is r.Host.Application.ActiveWindow
+                                       r.Host.Save()
                                        r.Host.Activate(report)
                                        Dim back As Boolean = ThisAddIn.myControlL Is first
                                        r.Host.CloseDocument()
@@ -108,6 +109,7 @@ Public Class WordAddInTests
             Assert.Equal(New Object() {True, True, True, True, True, False, True, "Report.pdf", False}, found)
             Assert.True(many)
             Assert.Null(run.Host.LastError)
+            IO.File.Delete(IO.Path.GetFullPath("Document1.docx"))
         End Using
     End Sub
 
@@ -171,7 +173,8 @@ Public Class WordAddInTests
     End Sub
 
     ' Headings below a level that has not come yet have no parent: the list and the PDF leave them
-    ' at the top instead of failing.
+    ' at the top instead of failing. A document with more than a hundred headings of one level is
+    ' listed whole.
     <Fact>
     Public Sub HeadingsWithoutAParentAreNoFailure()
         Using server As New ServerRun
@@ -188,6 +191,14 @@ Public Class WordAddInTests
             Assert.Equal({"1. Main"}, shown)
             Assert.Equal({"1.1.1 Note@0", "1.1 Preface@0", "-1.1.1 Detail@0", "1. Main@0"}, bookmarks)
             Assert.Null(run.Host.LastError)
+            Dim longRun As New WordRun(addIn, "14.0",
+                                       Sub(r)
+                                           r.ClickBehindLicence(Ribbon().Button_HeaddingList)
+                                           shown = Headings()
+                                       End Sub, file:="Long.docx")
+            Assert.Equal(101, shown.Length)
+            Assert.Equal("101. Part 101", shown.Last())
+            Assert.Null(longRun.Host.LastError)
         End Using
     End Sub
 
@@ -235,6 +246,43 @@ Public Class WordAddInTests
             Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Report.pdf,Quarterly report,"))
             Assert.Equal(meeting, written)
             Assert.False(ThisAddIn.exeute_run)
+        End Using
+    End Sub
+
+    ' A Google Calendar event chosen in the calendar becomes the new meeting the document is
+    ' uploaded to, with the event's attendees sent as its members.
+    <Fact>
+    Public Sub AGoogleCalendarEventBecomesTheMeetingOfTheUpload()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            IO.File.WriteAllText(IO.Path.Combine(server.Data, "google.conf"), "CalendarId=primary" & vbLf & "BaseUrl=http://127.0.0.1:18080/calendar/v3" & vbLf)
+            Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
+                key.SetValue("Path", server.Data)
+            End Using
+            Dim pages As Integer
+            Dim run As New WordRun(addIn, "14.0",
+                                   Sub(r)
+                                       r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                       Viewed(Of FormPDFView)(Sub(v) pages = v.PdfDocument1.PageCount)
+                                   End Sub,
+                                   Function(f)
+                                       Select Case f.GetType().Name
+                                           Case "FormMeeting"
+                                               UiRunner.Find(Of Button)(f, "ButtonX_ImportGoogle").PerformClick()
+                                               Return False
+                                           Case "FormGoogleCalender"
+                                               UiRunner.Find(Of ListView)(f, "ListView_Events").Items(0).Selected = True
+                                               UiRunner.Find(Of Button)(f, "Button_OK").PerformClick()
+                                           Case "FormPDFDialog"
+                                               UiRunner.Find(Of Button)(f, "ButtonX1").PerformClick()
+                                       End Select
+                                       Return True
+                                   End Function)
+            Assert.Equal(2, pages)
+            Dim created = Lines(server.Post("restevent.php")).Single(Function(l) l.Contains(",Customer visit,"))
+            Dim meeting As String = created.Split(","c)(0)
+            Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Report.pdf,"))
+            Assert.Contains("user1,Jiro Sato", Lines(server.Post("resteventmember.php", "eventid", meeting)))
         End Using
     End Sub
 
