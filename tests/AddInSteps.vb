@@ -89,6 +89,37 @@ Public Module AddInSteps
                End Function
     End Function
 
+    ''' <summary>google.conf in the install folder the machine key names, reading the server stand-in's calendar.</summary>
+    Public Sub InstallGoogleCalendar(server As ServerRun)
+        IO.File.WriteAllText(IO.Path.Combine(server.Data, "google.conf"), "CalendarId=primary" & vbLf & "BaseUrl=http://127.0.0.1:18080/calendar/v3" & vbLf)
+        Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
+            key.SetValue("Path", server.Data)
+        End Using
+    End Sub
+
+    ''' <summary>FormMeeting imports the first Google Calendar event ("Customer visit"), and the new meeting's dialog uploads to it.</summary>
+    Public Function UploadToTheFirstGoogleEvent() As Func(Of Form, Boolean)
+        Return Function(f)
+                   Select Case f.GetType().Name
+                       Case "FormMeeting"
+                           UiRunner.Find(Of Button)(f, "ButtonX_ImportGoogle").PerformClick()
+                           Return False
+                       Case "FormGoogleCalender"
+                           UiRunner.Find(Of ListView)(f, "ListView_Events").Items(0).Selected = True
+                           UiRunner.Find(Of Button)(f, "Button_OK").PerformClick()
+                       Case "FormPDFDialog"
+                           UiRunner.Find(Of Button)(f, "ButtonX1").PerformClick()
+                   End Select
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>The meeting made from the Google event: its documents, then its members, as the server holds them.</summary>
+    Public Function TheGoogleMeeting(server As ServerRun) As String()()
+        Dim meeting As String = Lines(server.Post("restevent.php")).Single(Function(l) l.Contains(",Customer visit,")).Split(","c)(0)
+        Return {Lines(server.Post("restdoc.php", "eventid", meeting)), Lines(server.Post("resteventmember.php", "eventid", meeting))}
+    End Function
+
     ''' <summary>FormMeeting's button for a new meeting opens the dialog, which (with any other form) goes to <paramref name="fill"/>.</summary>
     Public Function NewMeeting(fill As Func(Of Form, Boolean)) As Func(Of Form, Boolean)
         Return Function(f)

@@ -174,6 +174,27 @@ Public Class ExcelAddInTests
         End Using
     End Sub
 
+    ' A Google Calendar event chosen in the calendar becomes the new meeting the workbook is
+    ' uploaded to, with the event's attendees sent as its members.
+    <Fact>
+    Public Sub AGoogleCalendarEventBecomesTheMeetingOfTheUpload()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            InstallGoogleCalendar(server)
+            Dim pages As Integer
+            Dim run As New ExcelRun("15.0",
+                                    Sub(r)
+                                        r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                        Viewed(Of FormPDFView)(Sub(v) pages = v.PdfDocument1.PageCount)
+                                    End Sub,
+                                    UploadToTheFirstGoogleEvent())
+            Assert.Equal(2, pages)
+            Dim meeting = TheGoogleMeeting(server)
+            Assert.Contains(meeting(0), Function(l) l.StartsWith("Book1.pdf,"))
+            Assert.Contains("user1,Jiro Sato", meeting(1))
+        End Using
+    End Sub
+
     ' A new meeting whose number is taken is warned of as it is typed, and refused by the server
     ' (E003): the dialog stays open.
     <Fact>

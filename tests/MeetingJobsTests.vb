@@ -292,10 +292,7 @@ Public Class MeetingJobsTests
     Public Sub AGoogleCalendarEventIsImportedAndSent()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            IO.File.WriteAllText(IO.Path.Combine(server.Data, "google.conf"), "CalendarId=primary" & vbLf & "BaseUrl=http://127.0.0.1:18080/calendar/v3" & vbLf)
-            Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
-                key.SetValue("Path", server.Data)
-            End Using
+            InstallGoogleCalendar(server)
             Dim imported As String() = Nothing, room As String = Nothing
             Dim ui = RunProgram(Sub(m)
                                     Assert.True(UiRunner.Find(Of DevComponents.DotNetBar.ButtonX)(m, "ButtonX_ImportGoogle").Visible)

@@ -220,6 +220,25 @@ Public Class PowerPointAddInTests
         End Using
     End Sub
 
+    ' A Google Calendar event chosen in the calendar becomes the new meeting the slides are
+    ' uploaded to, with the event's attendees sent as its members.
+    <Fact>
+    Public Sub AGoogleCalendarEventBecomesTheMeetingOfTheUpload()
+        Using server As New ServerRun
+            server.Settings("admin", "admin123")
+            InstallGoogleCalendar(server)
+            Dim run As New PowerPointRun("14.0",
+                                         Sub(r)
+                                             r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
+                                             Application.OpenForms.OfType(Of FormPDFView)().Single().Close()
+                                         End Sub,
+                                         UploadToTheFirstGoogleEvent())
+            Dim meeting = TheGoogleMeeting(server)
+            Assert.Contains(meeting(0), Function(l) l.StartsWith("Deck1.pdf,"))
+            Assert.Contains("user1,Jiro Sato", meeting(1))
+        End Using
+    End Sub
+
     ' The export modes PowerPoint prints: handouts of two a page (their bookmarks on the page that
     ' holds the slide), notes pages, and the outline with a single bookmark.
     <Theory>

@@ -255,34 +255,18 @@ Public Class WordAddInTests
     Public Sub AGoogleCalendarEventBecomesTheMeetingOfTheUpload()
         Using server As New ServerRun
             server.Settings("admin", "admin123")
-            IO.File.WriteAllText(IO.Path.Combine(server.Data, "google.conf"), "CalendarId=primary" & vbLf & "BaseUrl=http://127.0.0.1:18080/calendar/v3" & vbLf)
-            Using key = Registry.LocalMachine.CreateSubKey(ServerRun.machineKey)
-                key.SetValue("Path", server.Data)
-            End Using
+            InstallGoogleCalendar(server)
             Dim pages As Integer
             Dim run As New WordRun(addIn, "14.0",
                                    Sub(r)
                                        r.ClickBehindLicence(Ribbon().ButtonItem_PDFSave)
                                        Viewed(Of FormPDFView)(Sub(v) pages = v.PdfDocument1.PageCount)
                                    End Sub,
-                                   Function(f)
-                                       Select Case f.GetType().Name
-                                           Case "FormMeeting"
-                                               UiRunner.Find(Of Button)(f, "ButtonX_ImportGoogle").PerformClick()
-                                               Return False
-                                           Case "FormGoogleCalender"
-                                               UiRunner.Find(Of ListView)(f, "ListView_Events").Items(0).Selected = True
-                                               UiRunner.Find(Of Button)(f, "Button_OK").PerformClick()
-                                           Case "FormPDFDialog"
-                                               UiRunner.Find(Of Button)(f, "ButtonX1").PerformClick()
-                                       End Select
-                                       Return True
-                                   End Function)
+                                   UploadToTheFirstGoogleEvent())
             Assert.Equal(2, pages)
-            Dim created = Lines(server.Post("restevent.php")).Single(Function(l) l.Contains(",Customer visit,"))
-            Dim meeting As String = created.Split(","c)(0)
-            Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith("Report.pdf,"))
-            Assert.Contains("user1,Jiro Sato", Lines(server.Post("resteventmember.php", "eventid", meeting)))
+            Dim meeting = TheGoogleMeeting(server)
+            Assert.Contains(meeting(0), Function(l) l.StartsWith("Report.pdf,"))
+            Assert.Contains("user1,Jiro Sato", meeting(1))
         End Using
     End Sub
 
