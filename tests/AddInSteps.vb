@@ -114,11 +114,12 @@ Public Module AddInSteps
                End Function
     End Function
 
-    ''' <summary>The meeting made from the Google event: its documents, then its members, as the server holds them.</summary>
-    Public Function TheGoogleMeeting(server As ServerRun) As String()()
+    ''' <summary>The meeting made from the Google event holds the uploaded PDF and the event's attendee.</summary>
+    Public Sub TheGoogleMeetingHolds(server As ServerRun, pdf As String)
         Dim meeting As String = Lines(server.Post("restevent.php")).Single(Function(l) l.Contains(",Customer visit,")).Split(","c)(0)
-        Return {Lines(server.Post("restdoc.php", "eventid", meeting)), Lines(server.Post("resteventmember.php", "eventid", meeting))}
-    End Function
+        Xunit.Assert.Contains(Lines(server.Post("restdoc.php", "eventid", meeting)), Function(l) l.StartsWith(pdf & ","))
+        Xunit.Assert.Contains("user1,Jiro Sato", Lines(server.Post("resteventmember.php", "eventid", meeting)))
+    End Sub
 
     ''' <summary>FormMeeting's button for a new meeting opens the dialog, which (with any other form) goes to <paramref name="fill"/>.</summary>
     Public Function NewMeeting(fill As Func(Of Form, Boolean)) As Func(Of Form, Boolean)

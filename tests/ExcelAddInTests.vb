@@ -189,9 +189,7 @@ Public Class ExcelAddInTests
                                     End Sub,
                                     UploadToTheFirstGoogleEvent())
             Assert.Equal(2, pages)
-            Dim meeting = TheGoogleMeeting(server)
-            Assert.Contains(meeting(0), Function(l) l.StartsWith("Book1.pdf,"))
-            Assert.Contains("user1,Jiro Sato", meeting(1))
+            TheGoogleMeetingHolds(server, "Book1.pdf")
         End Using
     End Sub
 

@@ -233,9 +233,7 @@ Public Class PowerPointAddInTests
                                              Application.OpenForms.OfType(Of FormPDFView)().Single().Close()
                                          End Sub,
                                          UploadToTheFirstGoogleEvent())
-            Dim meeting = TheGoogleMeeting(server)
-            Assert.Contains(meeting(0), Function(l) l.StartsWith("Deck1.pdf,"))
-            Assert.Contains("user1,Jiro Sato", meeting(1))
+            TheGoogleMeetingHolds(server, "Deck1.pdf")
         End Using
     End Sub
 

@@ -264,9 +264,7 @@ Public Class WordAddInTests
                                    End Sub,
                                    UploadToTheFirstGoogleEvent())
             Assert.Equal(2, pages)
-            Dim meeting = TheGoogleMeeting(server)
-            Assert.Contains(meeting(0), Function(l) l.StartsWith("Report.pdf,"))
-            Assert.Contains("user1,Jiro Sato", meeting(1))
+            TheGoogleMeetingHolds(server, "Report.pdf")
         End Using
     End Sub
 
