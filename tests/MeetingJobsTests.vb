@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports Microsoft.Win32
 Imports Xunit
 Imports velsaRix
 
